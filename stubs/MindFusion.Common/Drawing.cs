@@ -1,0 +1,71 @@
+// Stand-in for the diagramming library's drawing types (namespace MindFusion.Drawing):
+// brushes and pens kept in diagram items, each making the GDI+ object it draws with,
+// and the image alignment values.
+using System.Drawing;
+
+namespace MindFusion.Drawing
+{
+	public abstract class Brush
+	{
+		internal abstract System.Drawing.Brush CreateGdiBrush(RectangleF bounds);
+	}
+
+	public class SolidBrush : Brush
+	{
+		public SolidBrush(Color color)
+		{
+			Color = color;
+		}
+
+		public Color Color { get; set; }
+
+		internal override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)
+		{
+			return new System.Drawing.SolidBrush(Color);
+		}
+	}
+
+	public class LinearGradientBrush : Brush
+	{
+		public LinearGradientBrush(Color color1, Color color2, float angle)
+		{
+			this.color1 = color1;
+			this.color2 = color2;
+			this.angle = angle;
+		}
+
+		private Color color1, color2;
+		private float angle;
+
+		internal override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)
+		{
+			if (bounds.Width <= 0 || bounds.Height <= 0)
+				return new System.Drawing.SolidBrush(color1);
+			return new System.Drawing.Drawing2D.LinearGradientBrush(bounds, color1, color2, angle);
+		}
+	}
+
+	public class Pen
+	{
+		public Pen(Color color)
+		{
+			Color = color;
+		}
+
+		public Color Color { get; set; }
+
+		internal System.Drawing.Pen CreateGdiPen()
+		{
+			return new System.Drawing.Pen(Color, 0);
+		}
+	}
+
+	public enum ImageAlign
+	{
+		TopLeft,
+		Center,
+		Fit,
+		Stretch,
+		Tile
+	}
+}
