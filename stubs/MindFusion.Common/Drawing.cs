@@ -2,6 +2,7 @@
 // brushes and pens kept in diagram items, each making the GDI+ object it draws with,
 // and the image alignment values.
 using System.Drawing;
+using System.Drawing.Drawing2D;
 
 namespace MindFusion.Drawing
 {
@@ -42,6 +43,44 @@ namespace MindFusion.Drawing
 			if (bounds.Width <= 0 || bounds.Height <= 0)
 				return new System.Drawing.SolidBrush(color1);
 			return new System.Drawing.Drawing2D.LinearGradientBrush(bounds, color1, color2, angle);
+		}
+	}
+
+	public class HatchBrush : Brush
+	{
+		public HatchBrush(HatchStyle style, Color foreColor, Color backColor)
+		{
+			this.style = style;
+			this.foreColor = foreColor;
+			this.backColor = backColor;
+		}
+
+		private HatchStyle style;
+		private Color foreColor, backColor;
+
+		internal override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)
+		{
+			return new System.Drawing.Drawing2D.HatchBrush(style, foreColor, backColor);
+		}
+	}
+
+	/// <summary>Tiles an image, at its size in millimetres, from the top-left corner of
+	/// the filled area.</summary>
+	public class TextureBrush : Brush
+	{
+		public TextureBrush(Image image)
+		{
+			this.image = image;
+		}
+
+		private Image image;
+
+		internal override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)
+		{
+			System.Drawing.TextureBrush brush = new System.Drawing.TextureBrush(image);
+			brush.TranslateTransform(bounds.X, bounds.Y);
+			brush.ScaleTransform(25.4f / image.HorizontalResolution, 25.4f / image.VerticalResolution);
+			return brush;
 		}
 	}
 

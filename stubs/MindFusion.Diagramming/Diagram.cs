@@ -1,22 +1,48 @@
 // Stand-in for the diagramming library's document: the Diagram holds the items and the
 // defaults new items take, fits its bounds to them and draws them in diagram units
-// (millimetres); the Factory creates items into it.
+// (millimetres) or into an image; the Factory creates items into it.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Drawing.Drawing2D;
 using MindFusion.Drawing;
 
 namespace MindFusion.Diagramming
 {
 	public enum Behavior
 	{
-		LinkShapes
+		LinkShapes,
+		DrawAndEdit
 	}
 
 	public enum RenderTarget
 	{
-		Printer
+		Printer,
+		File
 	}
+
+	public enum HyperLinkStyle
+	{
+		Explicit
+	}
+
+	public class DiagramEventArgs : EventArgs
+	{
+		internal DiagramEventArgs(Graphics graphics)
+		{
+			this.graphics = graphics;
+		}
+
+		/// <summary>Draws in diagram units.</summary>
+		public Graphics Graphics
+		{
+			get { return graphics; }
+		}
+
+		private Graphics graphics;
+	}
+
+	public delegate void DiagramEventHandler(object sender, DiagramEventArgs e);
 
 	/// <summary>What a drawing of the diagram includes.</summary>
 	internal class RenderOptions
@@ -94,6 +120,35 @@ namespace MindFusion.Diagramming
 			Invalidate();
 		}
 
+		/// <summary>Raised while the diagram is drawn, over the background and under the items.</summary>
+		public event DiagramEventHandler DrawBackground;
+
+		/// <summary>An image of the whole diagram at 96 pixels per inch.</summary>
+		public Bitmap CreateImage()
+		{
+			Bitmap image = Canvas.Rasterize(bounds, 96 / 25.4f, Color.Transparent,
+				g => Draw(new GdiCanvas(g), new RenderOptions()));
+			image.SetResolution(96, 96);
+			return image;
+		}
+
+		/// <summary>The topmost node at the point.</summary>
+		internal DiagramNode GetNodeAt(PointF point)
+		{
+			for (int i = items.Count - 1; i >= 0; i--)
+				if (items[i] is DiagramNode && items[i].HitTest(point))
+					return (DiagramNode)items[i];
+			return null;
+		}
+
+		/// <summary>Makes the item the only one selected; null clears the selection.</summary>
+		internal void Select(DiagramItem item)
+		{
+			foreach (DiagramItem i in items)
+				i.Selected = i == item;
+			Invalidate();
+		}
+
 		internal event EventHandler Changed;
 
 		internal void Invalidate()
@@ -103,13 +158,18 @@ namespace MindFusion.Diagramming
 		}
 
 		/// <summary>Draws the diagram in diagram units.</summary>
-		internal void Draw(Graphics graphics, RenderOptions options)
+		internal void Draw(Canvas canvas, RenderOptions options)
 		{
 			if (options.Background && BackBrush != null)
-				using (System.Drawing.Brush brush = BackBrush.CreateGdiBrush(bounds))
-					graphics.FillRectangle(brush, bounds);
+				using (GraphicsPath path = new GraphicsPath())
+				{
+					path.AddRectangle(bounds);
+					canvas.FillPath(BackBrush, path);
+				}
+			if (DrawBackground != null)
+				canvas.DrawCustom(bounds, g => DrawBackground(this, new DiagramEventArgs(g)));
 			foreach (DiagramItem item in items)
-				item.Draw(graphics, options);
+				item.Draw(canvas, options);
 		}
 
 		private RectangleF bounds = new RectangleF(0, 0, 210, 297);
@@ -127,7 +187,28 @@ namespace MindFusion.Diagramming
 
 		public ShapeNode CreateShapeNode(float x, float y, float width, float height)
 		{
-			ShapeNode node = new ShapeNode(diagram);
+			return Add(new ShapeNode(diagram), x, y, width, height);
+		}
+
+		public TableNode CreateTableNode(float x, float y, float width, float height)
+		{
+			return Add(new TableNode(diagram), x, y, width, height);
+		}
+
+		public ContainerNode CreateContainerNode(float x, float y, float width, float height)
+		{
+			return Add(new ContainerNode(diagram), x, y, width, height);
+		}
+
+		public DiagramLink CreateDiagramLink(DiagramNode origin, DiagramNode destination)
+		{
+			DiagramLink link = new DiagramLink(origin, destination);
+			diagram.Add(link);
+			return link;
+		}
+
+		private T Add<T>(T node, float x, float y, float width, float height) where T : DiagramNode
+		{
 			node.Bounds = new RectangleF(x, y, width, height);
 			diagram.Add(node);
 			return node;

@@ -30,7 +30,17 @@ namespace MindFusion.Diagramming
 				Parent.Invalidate();
 		}
 
-		internal abstract void Draw(Graphics graphics, RenderOptions options);
+		/// <summary>Selected items show handles in the view.</summary>
+		internal bool Selected { get; set; }
+
+		internal abstract RectangleF GetBounds();
+
+		internal virtual bool HitTest(PointF point)
+		{
+			return GetBounds().Contains(point);
+		}
+
+		internal abstract void Draw(Canvas canvas, RenderOptions options);
 	}
 
 	public abstract class DiagramNode : DiagramItem
@@ -45,6 +55,8 @@ namespace MindFusion.Diagramming
 				bounds = value;
 				if (subordinateGroup != null)
 					subordinateGroup.Update();
+				foreach (DiagramLink link in links)
+					link.UpdateEnds();
 				Repaint();
 			}
 		}
@@ -63,6 +75,38 @@ namespace MindFusion.Diagramming
 				node.subordinateGroup = new Group(node);
 			node.subordinateGroup.Attach(this, attachTo);
 		}
+
+		public MindFusion.Drawing.Brush Brush { get; set; }
+
+		public Font Font { get; set; }
+
+		/// <summary>The colour of the node's shadow; Color.Empty takes the diagram's.</summary>
+		public Color ShadowColor { get; set; }
+
+		internal override RectangleF GetBounds()
+		{
+			return bounds;
+		}
+
+		/// <summary>Draws the shadow, fill and outline of the given outline path.</summary>
+		internal void DrawFrame(Canvas canvas, RenderOptions options, GraphicsPath path)
+		{
+			Color shadow = ShadowColor.IsEmpty ? Parent.ShadowColor : ShadowColor;
+			if (options.Shadows && shadow.A > 0)
+			{
+				using (GraphicsPath offset = (GraphicsPath)path.Clone())
+				{
+					offset.Transform(new Matrix(1, 0, 0, 1, 1, 1));
+					canvas.FillPath(shadow, offset);
+				}
+			}
+			if (options.Interior && Brush != null)
+				canvas.FillPath(Brush, path);
+			canvas.DrawPath(Pen.Color, path);
+		}
+
+		/// <summary>The links that start or end at this node.</summary>
+		internal List<DiagramLink> links = new List<DiagramLink>();
 
 		private RectangleF bounds;
 		private Group subordinateGroup;
@@ -145,44 +189,42 @@ namespace MindFusion.Diagramming
 			set { text = value; Repaint(); }
 		}
 
+		public Color TextColor { get; set; } = Color.Black;
+
+		/// <summary>When set, the tags in Text are read as formatting.</summary>
+		public bool EnableStyledText { get; set; }
+
+		/// <summary>Lays the text out within the shape's outline.</summary>
+		public bool PolygonalTextLayout { get; set; }
+
 		/// <summary>A transparent node draws only its text: no fill, outline or shadow.</summary>
 		public bool Transparent { get; set; }
 
-		public MindFusion.Drawing.Brush Brush { get; set; }
+		public MindFusion.Drawing.ImageAlign ImageAlign { get; set; }
 
-		public Font Font { get; set; }
-
-		internal override void Draw(Graphics graphics, RenderOptions options)
+		internal override void Draw(Canvas canvas, RenderOptions options)
 		{
 			if (!Transparent)
-			{
 				using (GraphicsPath path = Shape.CreatePath(Bounds))
-				{
-					if (options.Shadows)
-					{
-						using (GraphicsPath shadow = (GraphicsPath)path.Clone())
-						using (System.Drawing.Brush brush = new System.Drawing.SolidBrush(Parent.ShadowColor))
-						{
-							shadow.Transform(new Matrix(1, 0, 0, 1, 1, 1));
-							graphics.FillPath(brush, shadow);
-						}
-					}
-					if (options.Interior && Brush != null)
-						using (System.Drawing.Brush brush = Brush.CreateGdiBrush(Bounds))
-							graphics.FillPath(brush, path);
-					using (System.Drawing.Pen pen = Pen.CreateGdiPen())
-						graphics.DrawPath(pen, path);
-				}
-			}
+					DrawFrame(canvas, options, path);
 			if (!string.IsNullOrEmpty(text))
+				canvas.DrawText(text, EnableStyledText, Font, TextColor, PolygonalTextLayout ? InnerRect() : Bounds);
+		}
+
+		/// <summary>The largest rectangle centred in the bounds whose corners lie inside
+		/// the shape's outline.</summary>
+		private RectangleF InnerRect()
+		{
+			RectangleF r = Bounds;
+			float dx = r.Width / 40, dy = r.Height / 40;
+			using (GraphicsPath path = Shape.CreatePath(Bounds))
 			{
-				using (StringFormat format = new StringFormat())
-				{
-					format.Alignment = StringAlignment.Center;
-					format.LineAlignment = StringAlignment.Center;
-					graphics.DrawString(text, Font, Brushes.Black, Bounds, format);
-				}
+				do
+					r.Inflate(-dx, -dy);
+				while (r.Width > 2 * dx && !(path.IsVisible(r.Left, r.Top) && path.IsVisible(r.Right, r.Top)
+					&& path.IsVisible(r.Left, r.Bottom) && path.IsVisible(r.Right, r.Bottom)));
 			}
+			return r;
 		}
 
 		private Shape shape;

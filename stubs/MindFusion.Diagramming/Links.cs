@@ -1,0 +1,106 @@
+// Stand-in for the diagramming library's links: a polyline between two nodes whose ends
+// stay on the nodes' bounds as they move, with an arrowhead at the destination.
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Drawing.Drawing2D;
+
+namespace MindFusion.Diagramming
+{
+	public class DiagramLink : DiagramItem
+	{
+		internal DiagramLink(DiagramNode origin, DiagramNode destination)
+		{
+			this.origin = origin;
+			this.destination = destination;
+			points.Add(Center(origin.Bounds));
+			points.Add(Center(destination.Bounds));
+			origin.links.Add(this);
+			destination.links.Add(this);
+			UpdateEnds();
+		}
+
+		public MindFusion.Drawing.Pen Pen { get; set; } = new MindFusion.Drawing.Pen(Color.Black);
+
+		/// <summary>Moves the end points onto the nodes' bounds, towards their neighbours.</summary>
+		internal void UpdateEnds()
+		{
+			int last = points.Count - 1;
+			PointF next = last > 1 ? points[1] : Center(destination.Bounds);
+			PointF previous = last > 1 ? points[last - 1] : Center(origin.Bounds);
+			points[0] = Exit(origin.Bounds, next);
+			points[last] = Exit(destination.Bounds, previous);
+			Repaint();
+		}
+
+		private static PointF Center(RectangleF r)
+		{
+			return new PointF(r.X + r.Width / 2, r.Y + r.Height / 2);
+		}
+
+		/// <summary>Where the line from the rectangle's centre to the point leaves it.</summary>
+		private static PointF Exit(RectangleF r, PointF toward)
+		{
+			PointF c = Center(r);
+			float dx = toward.X - c.X, dy = toward.Y - c.Y;
+			if (dx == 0 && dy == 0)
+				return c;
+			float t = Math.Min(
+				dx == 0 ? float.MaxValue : r.Width / 2 / Math.Abs(dx),
+				dy == 0 ? float.MaxValue : r.Height / 2 / Math.Abs(dy));
+			t = Math.Min(t, 1);
+			return new PointF(c.X + dx * t, c.Y + dy * t);
+		}
+
+		internal override RectangleF GetBounds()
+		{
+			float left = float.MaxValue, top = float.MaxValue, right = float.MinValue, bottom = float.MinValue;
+			foreach (PointF p in points)
+			{
+				left = Math.Min(left, p.X);
+				top = Math.Min(top, p.Y);
+				right = Math.Max(right, p.X);
+				bottom = Math.Max(bottom, p.Y);
+			}
+			return RectangleF.FromLTRB(left, top, right, bottom);
+		}
+
+		internal override bool HitTest(PointF point)
+		{
+			using (GraphicsPath path = new GraphicsPath())
+			using (System.Drawing.Pen pen = new System.Drawing.Pen(Color.Black, 2))
+			{
+				path.AddLines(points.ToArray());
+				return path.IsOutlineVisible(point, pen);
+			}
+		}
+
+		internal override void Draw(Canvas canvas, RenderOptions options)
+		{
+			using (GraphicsPath path = new GraphicsPath())
+			{
+				path.AddLines(points.ToArray());
+				canvas.DrawPath(Pen.Color, path);
+			}
+			PointF end = points[points.Count - 1], from = points[points.Count - 2];
+			float dx = end.X - from.X, dy = end.Y - from.Y;
+			float length = (float)Math.Sqrt(dx * dx + dy * dy);
+			if (length == 0)
+				return;
+			dx *= HeadSize / length;
+			dy *= HeadSize / length;
+			using (GraphicsPath head = new GraphicsPath())
+			{
+				head.AddPolygon(new PointF[] { end,
+					new PointF(end.X - dx - dy / 2, end.Y - dy + dx / 2),
+					new PointF(end.X - dx + dy / 2, end.Y - dy - dx / 2) });
+				canvas.FillPath(Pen.Color, head);
+			}
+		}
+
+		private const float HeadSize = 3;
+
+		private DiagramNode origin, destination;
+		private List<PointF> points = new List<PointF>();
+	}
+}

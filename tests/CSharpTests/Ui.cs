@@ -1,0 +1,72 @@
+using System;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Xunit;
+
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+/// <summary>Reaches into forms as a user would: their controls, mouse and dialogs.</summary>
+static class Ui
+{
+	const BindingFlags Any = BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance;
+
+	public static T Field<T>(object owner, string name)
+	{
+		for (Type type = owner.GetType(); type != null; type = type.BaseType)
+		{
+			FieldInfo field = type.GetField(name, Any);
+			if (field != null)
+				return (T)field.GetValue(owner);
+		}
+		throw new MissingFieldException(owner.GetType().Name, name);
+	}
+
+	public static object Call(object owner, string name, params object[] args)
+	{
+		for (Type type = owner.GetType(); type != null; type = type.BaseType)
+		{
+			MethodInfo method = type.GetMethod(name, Any | BindingFlags.DeclaredOnly, null,
+				args.Select(a => a.GetType()).ToArray(), null);
+			if (method != null)
+				return method.Invoke(owner, args);
+		}
+		throw new MissingMethodException(owner.GetType().Name, name);
+	}
+
+	/// <summary>Presses, moves and releases the left button at client points of the control.</summary>
+	public static void Drag(Control control, int x1, int y1, int x2, int y2)
+	{
+		Call(control, "OnMouseDown", new MouseEventArgs(MouseButtons.Left, 1, x1, y1, 0));
+		Call(control, "OnMouseMove", new MouseEventArgs(MouseButtons.Left, 0, (x1 + x2) / 2, (y1 + y2) / 2, 0));
+		Call(control, "OnMouseMove", new MouseEventArgs(MouseButtons.Left, 0, x2, y2, 0));
+		Call(control, "OnMouseUp", new MouseEventArgs(MouseButtons.Left, 1, x2, y2, 0));
+	}
+
+	/// <summary>Runs the action; the first modal window that opens meanwhile is handed to
+	/// answer, which must close it.</summary>
+	public static Form AnswerDialog(Action action, Action<Form> answer)
+	{
+		Form dialog = null;
+		Timer timer = new Timer { Interval = 100 };
+		timer.Tick += (s, e) =>
+		{
+			dialog = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Modal);
+			if (dialog != null)
+			{
+				timer.Stop();
+				answer(dialog);
+			}
+		};
+		timer.Start();
+		try
+		{
+			action();
+		}
+		finally
+		{
+			timer.Dispose();
+		}
+		return dialog;
+	}
+}
