@@ -35,6 +35,15 @@ namespace MindFusion.Drawing
 			this.angle = angle;
 		}
 
+		/// <summary>From the brush's string form: "angle;#AARRGGBB;#AARRGGBB;...".</summary>
+		public LinearGradientBrush(string value)
+		{
+			string[] parts = value.Split(';');
+			angle = float.Parse(parts[0], System.Globalization.CultureInfo.InvariantCulture);
+			color1 = Color.FromArgb(System.Convert.ToInt32(parts[1].Substring(1), 16));
+			color2 = Color.FromArgb(System.Convert.ToInt32(parts[2].Substring(1), 16));
+		}
+
 		private Color color1, color2;
 		private float angle;
 

@@ -1,6 +1,6 @@
 // Stand-in for the diagramming library's Windows Forms view: a scrolling control that
-// draws its Diagram (diagram units are millimetres) at a zoom, lets the mouse select, move
-// and draw nodes and links, and shows a print preview of the diagram.
+// draws its Diagram (diagram units are millimetres) at a zoom and shows a print preview of
+// it; DiagramView.Mouse.cs holds what the mouse and keyboard do.
 using System;
 using System.Drawing;
 using System.Drawing.Drawing2D;
@@ -8,7 +8,7 @@ using System.Windows.Forms;
 
 namespace MindFusion.Diagramming.WinForms
 {
-	public class DiagramView : ScrollableControl
+	public partial class DiagramView : ScrollableControl
 	{
 		public DiagramView()
 		{
@@ -75,6 +75,15 @@ namespace MindFusion.Diagramming.WinForms
 				(point.Y - AutoScrollPosition.Y) / scale + diagram.Bounds.Y);
 		}
 
+		internal Rectangle DocToClient(RectangleF rect)
+		{
+			float scale = PixelsPerUnit;
+			return Rectangle.Round(new RectangleF(
+				(rect.X - diagram.Bounds.X) * scale + AutoScrollPosition.X,
+				(rect.Y - diagram.Bounds.Y) * scale + AutoScrollPosition.Y,
+				rect.Width * scale, rect.Height * scale));
+		}
+
 		private void OnDiagramChanged(object sender, EventArgs e)
 		{
 			if (diagram != null)
@@ -100,111 +109,7 @@ namespace MindFusion.Diagramming.WinForms
 			g.TranslateTransform(-diagram.Bounds.X, -diagram.Bounds.Y);
 			diagram.Draw(new GdiCanvas(g), new RenderOptions());
 
-			using (Pen pen = new Pen(Color.Black, 0))
-			{
-				float handle = 6 / scale;
-				foreach (DiagramItem item in diagram.Items)
-				{
-					if (!item.Selected || !(item is DiagramNode))
-						continue;
-					RectangleF r = item.GetBounds();
-					g.DrawRectangle(pen, r.X, r.Y, r.Width, r.Height);
-					for (int i = 0; i < 3; i++)
-						for (int j = 0; j < 3; j++)
-							if (i != 1 || j != 1)
-								g.FillRectangle(Brushes.Black, r.X + r.Width * i / 2 - handle / 2,
-									r.Y + r.Height * j / 2 - handle / 2, handle, handle);
-				}
-				pen.DashStyle = DashStyle.Dash;
-				if (drag == Drag.Create)
-				{
-					RectangleF r = DragRect();
-					g.DrawRectangle(pen, r.X, r.Y, r.Width, r.Height);
-				}
-				else if (drag == Drag.Link)
-				{
-					RectangleF o = dragNode.Bounds;
-					g.DrawLine(pen, o.X + o.Width / 2, o.Y + o.Height / 2, dragPoint.X, dragPoint.Y);
-				}
-			}
-		}
-
-		private enum Drag { None, Create, Link, Move }
-
-		private RectangleF DragRect()
-		{
-			return RectangleF.FromLTRB(Math.Min(dragStart.X, dragPoint.X), Math.Min(dragStart.Y, dragPoint.Y),
-				Math.Max(dragStart.X, dragPoint.X), Math.Max(dragStart.Y, dragPoint.Y));
-		}
-
-		/// <summary>Left button: dragging a selected node moves it, dragging from another
-		/// node draws a link to the node where the button is released, and dragging on empty
-		/// space draws a shape node; a click selects.</summary>
-		protected override void OnMouseDown(MouseEventArgs e)
-		{
-			base.OnMouseDown(e);
-			Focus();
-			if (diagram == null || e.Button != MouseButtons.Left)
-				return;
-			dragStart = dragPoint = ClientToDoc(e.Location);
-			dragPixel = e.Location;
-			dragNode = diagram.GetNodeAt(dragStart);
-			if (dragNode != null)
-				drag = dragNode.Selected && !dragNode.Locked ? Drag.Move : Drag.Link;
-			else
-				drag = Drag.Create;
-		}
-
-		protected override void OnMouseMove(MouseEventArgs e)
-		{
-			base.OnMouseMove(e);
-			if (drag == Drag.None)
-				return;
-			PointF point = ClientToDoc(e.Location);
-			if (drag == Drag.Move)
-			{
-				RectangleF r = dragNode.Bounds;
-				r.Offset(point.X - dragPoint.X, point.Y - dragPoint.Y);
-				dragNode.Bounds = r;
-			}
-			dragPoint = point;
-			Invalidate();
-		}
-
-		protected override void OnMouseUp(MouseEventArgs e)
-		{
-			base.OnMouseUp(e);
-			if (drag == Drag.None)
-				return;
-			Drag done = drag;
-			drag = Drag.None;
-			dragPoint = ClientToDoc(e.Location);
-			bool moved = Math.Abs(e.X - dragPixel.X) + Math.Abs(e.Y - dragPixel.Y) > 4;
-			if (done == Drag.Create)
-			{
-				if (moved)
-				{
-					RectangleF r = DragRect();
-					ShapeNode node = diagram.Factory.CreateShapeNode(r.X, r.Y, r.Width, r.Height);
-					if (diagram.SelectAfterCreate)
-						diagram.Select(node);
-				}
-				else
-					diagram.Select(null);
-			}
-			else if (done == Drag.Link)
-			{
-				DiagramNode target = diagram.GetNodeAt(dragPoint);
-				if (!moved)
-					diagram.Select(dragNode);
-				else if (target != null && target != dragNode)
-				{
-					DiagramLink link = diagram.Factory.CreateDiagramLink(dragNode, target);
-					if (diagram.SelectAfterCreate)
-						diagram.Select(link);
-				}
-			}
-			Invalidate();
+			DrawInteraction(g, scale);
 		}
 
 		/// <summary>Shows a preview of the diagram printed on an A4 page as PrintOptions
@@ -257,10 +162,6 @@ namespace MindFusion.Diagramming.WinForms
 		private Diagram diagram;
 		private PrintOptions printOptions = new PrintOptions();
 		private float zoomFactor = 100;
-		private Drag drag;
-		private PointF dragStart, dragPoint;
-		private Point dragPixel;
-		private DiagramNode dragNode;
 	}
 
 	public class PrintOptions

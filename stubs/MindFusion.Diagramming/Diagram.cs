@@ -2,48 +2,12 @@
 // defaults new items take, fits its bounds to them and draws them in diagram units
 // (millimetres) or into an image; the Factory creates items into it.
 using System;
-using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using MindFusion.Drawing;
 
 namespace MindFusion.Diagramming
 {
-	public enum Behavior
-	{
-		LinkShapes,
-		DrawAndEdit
-	}
-
-	public enum RenderTarget
-	{
-		Printer,
-		File
-	}
-
-	public enum HyperLinkStyle
-	{
-		Explicit
-	}
-
-	public class DiagramEventArgs : EventArgs
-	{
-		internal DiagramEventArgs(Graphics graphics)
-		{
-			this.graphics = graphics;
-		}
-
-		/// <summary>Draws in diagram units.</summary>
-		public Graphics Graphics
-		{
-			get { return graphics; }
-		}
-
-		private Graphics graphics;
-	}
-
-	public delegate void DiagramEventHandler(object sender, DiagramEventArgs e);
-
 	/// <summary>What a drawing of the diagram includes.</summary>
 	internal class RenderOptions
 	{
@@ -52,19 +16,13 @@ namespace MindFusion.Diagramming
 		public bool Shadows = true;
 	}
 
-	public class DiagramItemCollection : List<DiagramItem>
-	{
-	}
-
-	public class DiagramNodeCollection : List<DiagramNode>
-	{
-	}
-
 	public class Diagram
 	{
 		public Diagram()
 		{
 			factory = new Factory(this);
+			selection = new Selection(this);
+			items.owner = nodes.owner = links.owner = this;
 		}
 
 		public bool SelectAfterCreate { get; set; } = true;
@@ -76,6 +34,13 @@ namespace MindFusion.Diagramming
 		public SizeF ContainerMinimumSize { get; set; }
 		public ImageAlign BackgroundImageAlign { get; set; }
 		public object Interaction { get; set; }
+		public bool AllowSelfLoops { get; set; } = true;
+		public bool AllowLinksRepeat { get; set; } = true;
+
+		public RoutingOptions RoutingOptions
+		{
+			get { return routingOptions; }
+		}
 
 		public RectangleF Bounds
 		{
@@ -98,6 +63,16 @@ namespace MindFusion.Diagramming
 			get { return nodes; }
 		}
 
+		public DiagramLinkCollection Links
+		{
+			get { return links; }
+		}
+
+		public Selection Selection
+		{
+			get { return selection; }
+		}
+
 		/// <summary>Sets the bounds to those of all nodes, widened by the margin; unless
 		/// allowShrink is set, the bounds only grow.</summary>
 		public void ResizeToFitItems(float margin, bool allowShrink)
@@ -114,10 +89,69 @@ namespace MindFusion.Diagramming
 		internal void Add(DiagramItem item)
 		{
 			item.Parent = this;
-			items.Add(item);
+			items.AddItem(item);
 			if (item is DiagramNode)
-				nodes.Add((DiagramNode)item);
+				nodes.AddItem((DiagramNode)item);
+			if (item is DiagramLink)
+				links.AddItem((DiagramLink)item);
 			Invalidate();
+		}
+
+		/// <summary>Takes the item out of the diagram, a node with its links.</summary>
+		internal void Remove(DiagramItem item)
+		{
+			DiagramNode node = item as DiagramNode;
+			if (node != null)
+				foreach (DiagramLink link in node.links.ToArray())
+					Remove(link);
+			DiagramLink l = item as DiagramLink;
+			if (l != null)
+			{
+				l.Origin.links.Remove(l);
+				l.Destination.links.Remove(l);
+				links.RemoveItem(l);
+			}
+			if (node != null)
+				nodes.RemoveItem(node);
+			items.RemoveItem(item);
+			item.Parent = null;
+			Invalidate();
+		}
+
+		/// <summary>Whether the user may draw a link between the nodes.</summary>
+		internal bool CanLink(DiagramNode origin, DiagramNode destination)
+		{
+			if (!origin.AllowOutgoingLinks || !destination.AllowIncomingLinks)
+				return false;
+			if (origin == destination)
+				return AllowSelfLoops;
+			if (!AllowLinksRepeat)
+				foreach (DiagramLink link in links)
+					if (link.Origin == origin && link.Destination == destination)
+						return false;
+			return true;
+		}
+
+		public event NodeEventHandler NodeCreated;
+		public event NodeEventHandler NodeModified;
+		public event LinkEventHandler LinkCreated;
+
+		internal void RaiseNodeCreated(DiagramNode node)
+		{
+			if (NodeCreated != null)
+				NodeCreated(this, new NodeEventArgs(node));
+		}
+
+		internal void RaiseNodeModified(DiagramNode node)
+		{
+			if (NodeModified != null)
+				NodeModified(this, new NodeEventArgs(node));
+		}
+
+		internal void RaiseLinkCreated(DiagramLink link)
+		{
+			if (LinkCreated != null)
+				LinkCreated(this, new LinkEventArgs(link));
 		}
 
 		/// <summary>Raised while the diagram is drawn, over the background and under the items.</summary>
@@ -141,6 +175,18 @@ namespace MindFusion.Diagramming
 			return null;
 		}
 
+		/// <summary>The topmost node at the point, else a link passing through it.</summary>
+		internal DiagramItem GetItemAt(PointF point)
+		{
+			DiagramItem node = GetNodeAt(point);
+			if (node != null)
+				return node;
+			for (int i = links.Count - 1; i >= 0; i--)
+				if (links[i].HitTest(point))
+					return links[i];
+			return null;
+		}
+
 		/// <summary>Makes the item the only one selected; null clears the selection.</summary>
 		internal void Select(DiagramItem item)
 		{
@@ -151,7 +197,8 @@ namespace MindFusion.Diagramming
 
 		internal event EventHandler Changed;
 
-		internal void Invalidate()
+		/// <summary>Repaints the views of the diagram.</summary>
+		public void Invalidate()
 		{
 			if (Changed != null)
 				Changed(this, EventArgs.Empty);
@@ -176,6 +223,32 @@ namespace MindFusion.Diagramming
 		private Factory factory;
 		private DiagramItemCollection items = new DiagramItemCollection();
 		private DiagramNodeCollection nodes = new DiagramNodeCollection();
+		private DiagramLinkCollection links = new DiagramLinkCollection();
+		private RoutingOptions routingOptions = new RoutingOptions();
+		private Selection selection;
+	}
+
+	/// <summary>The selected items of a diagram.</summary>
+	public class Selection
+	{
+		internal Selection(Diagram diagram)
+		{
+			this.diagram = diagram;
+		}
+
+		public DiagramItemCollection Items
+		{
+			get
+			{
+				DiagramItemCollection selected = new DiagramItemCollection();
+				foreach (DiagramItem item in diagram.Items)
+					if (item.Selected)
+						selected.Add(item);
+				return selected;
+			}
+		}
+
+		private Diagram diagram;
 	}
 
 	public class Factory
@@ -202,7 +275,7 @@ namespace MindFusion.Diagramming
 
 		public DiagramLink CreateDiagramLink(DiagramNode origin, DiagramNode destination)
 		{
-			DiagramLink link = new DiagramLink(origin, destination);
+			DiagramLink link = new DiagramLink(diagram, origin, destination);
 			diagram.Add(link);
 			return link;
 		}

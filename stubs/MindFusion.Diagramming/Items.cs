@@ -80,6 +80,18 @@ namespace MindFusion.Diagramming
 
 		public Font Font { get; set; }
 
+		public bool AllowIncomingLinks { get; set; } = true;
+		public bool AllowOutgoingLinks { get; set; } = true;
+		public HandlesStyle HandlesStyle { get; set; }
+
+		/// <summary>The handles by which the user may resize or move the node.</summary>
+		public AdjustmentHandles EnabledHandles { get; set; } = AdjustmentHandles.All;
+
+		public NodeConstraints Constraints
+		{
+			get { return constraints; }
+		}
+
 		/// <summary>The colour of the node's shadow; Color.Empty takes the diagram's.</summary>
 		public Color ShadowColor { get; set; }
 
@@ -110,6 +122,13 @@ namespace MindFusion.Diagramming
 
 		private RectangleF bounds;
 		private Group subordinateGroup;
+		private NodeConstraints constraints = new NodeConstraints();
+	}
+
+	public class NodeConstraints
+	{
+		/// <summary>The only direction in which the user may move the node.</summary>
+		public DirectionConstraint MoveDirection { get; set; }
 	}
 
 	/// <summary>Nodes attached to a main node, each kept at its offset from a point of
@@ -170,7 +189,7 @@ namespace MindFusion.Diagramming
 
 	public class ShapeNode : DiagramNode
 	{
-		internal ShapeNode(Diagram diagram)
+		public ShapeNode(Diagram diagram)
 		{
 			Shape = Shape.FromId("Rectangle");
 			Brush = diagram.ShapeBrush;
@@ -205,10 +224,15 @@ namespace MindFusion.Diagramming
 		internal override void Draw(Canvas canvas, RenderOptions options)
 		{
 			if (!Transparent)
+			{
 				using (GraphicsPath path = Shape.CreatePath(Bounds))
 					DrawFrame(canvas, options, path);
+				using (GraphicsPath decorations = Shape.CreateDecorationPath(Bounds))
+					if (decorations != null)
+						canvas.DrawPath(Pen.Color, decorations);
+			}
 			if (!string.IsNullOrEmpty(text))
-				canvas.DrawText(text, EnableStyledText, Font, TextColor, PolygonalTextLayout ? InnerRect() : Bounds);
+				canvas.DrawText(text, EnableStyledText, Font, TextColor, PolygonalTextLayout ? InnerRect() : Shape.GetTextRect(Bounds));
 		}
 
 		/// <summary>The largest rectangle centred in the bounds whose corners lie inside

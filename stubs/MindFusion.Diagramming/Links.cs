@@ -1,5 +1,6 @@
-// Stand-in for the diagramming library's links: a polyline between two nodes whose ends
-// stay on the nodes' bounds as they move, with an arrowhead at the destination.
+// Stand-in for the diagramming library's links: a polyline through control points between
+// two nodes, whose ends stay on the nodes' bounds as they move, with an arrowhead at the
+// destination; Route makes it horizontal and vertical segments.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -9,8 +10,9 @@ namespace MindFusion.Diagramming
 {
 	public class DiagramLink : DiagramItem
 	{
-		internal DiagramLink(DiagramNode origin, DiagramNode destination)
+		internal DiagramLink(Diagram diagram, DiagramNode origin, DiagramNode destination)
 		{
+			Parent = diagram;
 			this.origin = origin;
 			this.destination = destination;
 			points.Add(Center(origin.Bounds));
@@ -21,6 +23,75 @@ namespace MindFusion.Diagramming
 		}
 
 		public MindFusion.Drawing.Pen Pen { get; set; } = new MindFusion.Drawing.Pen(Color.Black);
+
+		public DiagramNode Origin
+		{
+			get { return origin; }
+		}
+
+		public DiagramNode Destination
+		{
+			get { return destination; }
+		}
+
+		public LinkStyle Style { get; set; }
+		public bool AutoRoute { get; set; }
+
+		/// <summary>The points the link passes through, from origin to destination.</summary>
+		public List<PointF> ControlPoints
+		{
+			get { return points; }
+		}
+
+		/// <summary>Setting the count spreads that many segments evenly between the ends.</summary>
+		public short SegmentCount
+		{
+			get { return (short)(points.Count - 1); }
+			set
+			{
+				PointF first = points[0], last = points[points.Count - 1];
+				points.Clear();
+				for (int i = 0; i <= value; i++)
+					points.Add(new PointF(first.X + (last.X - first.X) * i / value, first.Y + (last.Y - first.Y) * i / value));
+				Repaint();
+			}
+		}
+
+		/// <summary>Routes the link between its end points in horizontal and vertical
+		/// segments, leaving and entering in the directions of the diagram's
+		/// RoutingOptions (Auto takes the longer distance).</summary>
+		public void Route()
+		{
+			PointF start = points[0], end = points[points.Count - 1];
+			RoutingOptions options = Parent.RoutingOptions;
+			bool wide = Math.Abs(end.X - start.X) >= Math.Abs(end.Y - start.Y);
+			bool startHorizontal = options.StartOrientation == Orientation.Auto ? wide : options.StartOrientation == Orientation.Horizontal;
+			bool endHorizontal = options.EndOrientation == Orientation.Auto ? wide : options.EndOrientation == Orientation.Horizontal;
+			points.Clear();
+			points.Add(start);
+			if (startHorizontal && endHorizontal)
+			{
+				float x = (start.X + end.X) / 2;
+				points.Add(new PointF(x, start.Y));
+				points.Add(new PointF(x, end.Y));
+			}
+			else if (!startHorizontal && !endHorizontal)
+			{
+				float y = (start.Y + end.Y) / 2;
+				points.Add(new PointF(start.X, y));
+				points.Add(new PointF(end.X, y));
+			}
+			else
+				points.Add(startHorizontal ? new PointF(end.X, start.Y) : new PointF(start.X, end.Y));
+			points.Add(end);
+			Repaint();
+		}
+
+		/// <summary>Redraws the link along its control points as they were set.</summary>
+		public void UpdateFromPoints()
+		{
+			Repaint();
+		}
 
 		/// <summary>Moves the end points onto the nodes' bounds, towards their neighbours.</summary>
 		internal void UpdateEnds()

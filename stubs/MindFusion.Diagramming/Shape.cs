@@ -1,12 +1,13 @@
-// Stand-in for the diagramming library's node shapes: a shape is an outline drawn in a
-// 0..100 square and stretched over a node's bounds; Shape.Shapes lists the predefined ones.
+// Stand-in for the diagramming library's node shapes: a shape is an outline, with lines
+// drawn over it and an area for text, in a 0..100 square stretched over a node's bounds;
+// Shape.Shapes lists the predefined ones.
 using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 
 namespace MindFusion.Diagramming
 {
-	internal abstract class ElementTemplate
+	public abstract class ElementTemplate
 	{
 		internal abstract void AddTo(GraphicsPath path, RectangleF bounds);
 
@@ -16,7 +17,7 @@ namespace MindFusion.Diagramming
 		}
 	}
 
-	internal class LineTemplate : ElementTemplate
+	public class LineTemplate : ElementTemplate
 	{
 		public LineTemplate(float x1, float y1, float x2, float y2)
 		{
@@ -64,6 +65,16 @@ namespace MindFusion.Diagramming
 			this.outline = outline;
 		}
 
+		/// <summary>A shape with lines drawn over its fill and the area its text goes in.</summary>
+		public Shape(ElementTemplate[] outline, ElementTemplate[] decorations, ElementTemplate[] textArea,
+			FillMode fillMode, string id)
+			: this(id, outline)
+		{
+			this.decorations = decorations;
+			this.textArea = textArea;
+			this.fillMode = fillMode;
+		}
+
 		/// <summary>A closed polygon through the given 0..100 points.</summary>
 		private Shape(string id, params float[] points)
 			: this(id, Polygon(points))
@@ -87,6 +98,9 @@ namespace MindFusion.Diagramming
 			get { return id; }
 		}
 
+		/// <summary>The name shown for the shape in lists.</summary>
+		public string DisplayName { get; set; }
+
 		public static List<Shape> Shapes
 		{
 			get { return shapes; }
@@ -102,15 +116,41 @@ namespace MindFusion.Diagramming
 
 		internal GraphicsPath CreatePath(RectangleF bounds)
 		{
-			GraphicsPath path = new GraphicsPath();
-			foreach (ElementTemplate element in outline)
+			return CreatePath(outline, bounds, true);
+		}
+
+		/// <summary>The decoration lines, not closed; null for none.</summary>
+		internal GraphicsPath CreateDecorationPath(RectangleF bounds)
+		{
+			return decorations == null ? null : CreatePath(decorations, bounds, false);
+		}
+
+		/// <summary>Where the text goes: the bounds of the text area, else all of them.</summary>
+		internal RectangleF GetTextRect(RectangleF bounds)
+		{
+			if (textArea == null)
+				return bounds;
+			using (GraphicsPath path = CreatePath(textArea, bounds, true))
+				return path.GetBounds();
+		}
+
+		private GraphicsPath CreatePath(ElementTemplate[] elements, RectangleF bounds, bool closed)
+		{
+			GraphicsPath path = new GraphicsPath(fillMode);
+			foreach (ElementTemplate element in elements)
+			{
+				if (!closed)
+					path.StartFigure();
 				element.AddTo(path, bounds);
-			path.CloseFigure();
+			}
+			if (closed)
+				path.CloseFigure();
 			return path;
 		}
 
 		private string id;
-		private ElementTemplate[] outline;
+		private ElementTemplate[] outline, decorations, textArea;
+		private FillMode fillMode = FillMode.Alternate;
 
 		private static List<Shape> shapes = new List<Shape>
 		{

@@ -1,4 +1,5 @@
 using System;
+using System.Drawing;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
@@ -34,6 +35,12 @@ static class Ui
 		throw new MissingMethodException(owner.GetType().Name, name);
 	}
 
+	/// <summary>The client pixel of a point in millimetres of an unscrolled view at 100%.</summary>
+	public static Point Px(float x, float y)
+	{
+		return new Point((int)Math.Round(x * 96 / 25.4), (int)Math.Round(y * 96 / 25.4));
+	}
+
 	/// <summary>Presses, moves and releases the left button at client points of the control.</summary>
 	public static void Drag(Control control, int x1, int y1, int x2, int y2)
 	{
@@ -41,6 +48,30 @@ static class Ui
 		Call(control, "OnMouseMove", new MouseEventArgs(MouseButtons.Left, 0, (x1 + x2) / 2, (y1 + y2) / 2, 0));
 		Call(control, "OnMouseMove", new MouseEventArgs(MouseButtons.Left, 0, x2, y2, 0));
 		Call(control, "OnMouseUp", new MouseEventArgs(MouseButtons.Left, 1, x2, y2, 0));
+	}
+
+	public static void Drag(Control control, Point from, Point to)
+	{
+		Drag(control, from.X, from.Y, to.X, to.Y);
+	}
+
+	public static void Click(Control control, MouseButtons button, Point at)
+	{
+		Call(control, "OnMouseDown", new MouseEventArgs(button, 1, at.X, at.Y, 0));
+		Call(control, "OnMouseUp", new MouseEventArgs(button, 1, at.X, at.Y, 0));
+	}
+
+	/// <summary>Drops the data on the control at one of its client points.</summary>
+	public static void Drop(Control control, object data, Point at)
+	{
+		Point screen = control.PointToScreen(at);
+		Call(control, "OnDragDrop", new DragEventArgs(new DataObject(data), 0, screen.X, screen.Y,
+			DragDropEffects.Copy, DragDropEffects.Copy));
+	}
+
+	public static void Key(Control control, Keys key)
+	{
+		Call(control, "OnKeyDown", new KeyEventArgs(key));
 	}
 
 	/// <summary>Runs the action; the first modal window that opens meanwhile is handed to

@@ -1,0 +1,312 @@
+// Stand-in for the diagramming library's view interaction: selecting, moving and resizing
+// nodes by their handles, drawing nodes and links as Behavior allows, deleting with the Del
+// key, in-place text editing and dropping shapes from a ShapeListBox.
+using System;
+using System.Drawing;
+using System.Drawing.Drawing2D;
+using System.Linq;
+using System.Windows.Forms;
+
+namespace MindFusion.Diagramming.WinForms
+{
+	public partial class DiagramView
+	{
+		public bool AllowInplaceEdit { get; set; }
+		public HandlesStyle ControlHandlesStyle { get; set; }
+		public ControlMouseAction ControlMouseAction { get; set; }
+		public DelKeyAction DelKeyAction { get; set; } = DelKeyAction.DeleteSelectedItems;
+		public MouseButtonActions MiddleButtonActions { get; set; }
+		public MouseButtonActions RightButtonActions { get; set; }
+
+		/// <summary>Only selected items can be moved or resized.</summary>
+		public ModificationStart ModificationStart { get; set; }
+
+		private enum Drag { None, Create, Link, Modify }
+
+		private const int HandleSize = 6;
+
+		/// <summary>The handles in the order of AdjustmentHandles, as fractions of the bounds.</summary>
+		private static readonly PointF[] Handles =
+		{
+			new PointF(0, 0), new PointF(0.5f, 0), new PointF(1, 0), new PointF(1, 0.5f),
+			new PointF(1, 1), new PointF(0.5f, 1), new PointF(0, 1), new PointF(0, 0.5f)
+		};
+
+		private bool CreatesNodes
+		{
+			get { return Behavior == Behavior.LinkShapes || Behavior == Behavior.DrawAndEdit; }
+		}
+
+		/// <summary>Where every drag from a node draws a link, a node is moved by the handle
+		/// at its centre, elsewhere by its whole interior.</summary>
+		private bool MovesByCenter
+		{
+			get { return Behavior == Behavior.LinkShapes || Behavior == Behavior.DrawLinks; }
+		}
+
+		/// <summary>The index in Handles of the enabled handle of a selected node under the
+		/// pixel, 8 for the move handle, -1 for none.</summary>
+		private int HandleAt(DiagramNode node, Point pixel)
+		{
+			if (node.Locked)
+				return -1;
+			Rectangle r = DocToClient(node.Bounds);
+			for (int i = 0; i <= Handles.Length; i++)
+			{
+				PointF h = i < Handles.Length ? Handles[i] : new PointF(0.5f, 0.5f);
+				Point p = new Point(r.X + (int)(r.Width * h.X), r.Y + (int)(r.Height * h.Y));
+				if ((node.EnabledHandles & (AdjustmentHandles)(1 << i)) != 0 &&
+					Math.Abs(pixel.X - p.X) <= HandleSize / 2 + 1 && Math.Abs(pixel.Y - p.Y) <= HandleSize / 2 + 1)
+					return i;
+			}
+			return !MovesByCenter && r.Contains(pixel) && (node.EnabledHandles & AdjustmentHandles.Move) != 0 ? 8 : -1;
+		}
+
+		private void DrawInteraction(Graphics g, float scale)
+		{
+			using (Pen pen = new Pen(Color.Black, 0))
+			{
+				float size = HandleSize / scale;
+				foreach (DiagramItem item in diagram.Items)
+				{
+					DiagramNode node = item as DiagramNode;
+					if (!item.Selected)
+						continue;
+					if (node == null)
+					{
+						foreach (PointF p in ((DiagramLink)item).ControlPoints)
+							g.FillRectangle(Brushes.Black, p.X - size / 2, p.Y - size / 2, size, size);
+						continue;
+					}
+					RectangleF r = node.Bounds;
+					g.DrawRectangle(pen, r.X, r.Y, r.Width, r.Height);
+					for (int i = 0; i <= Handles.Length; i++)
+					{
+						PointF p = i < Handles.Length ? Handles[i] : new PointF(0.5f, 0.5f);
+						bool enabled = (node.EnabledHandles & (AdjustmentHandles)(1 << i)) != 0;
+						if (i == Handles.Length && !(enabled && MovesByCenter))
+							continue;
+						RectangleF h = new RectangleF(r.X + r.Width * p.X - size / 2, r.Y + r.Height * p.Y - size / 2, size, size);
+						Brush brush = enabled ? Brushes.Black : Brushes.LightGray;
+						if (node.HandlesStyle == HandlesStyle.Round)
+							g.FillEllipse(brush, h);
+						else
+							g.FillRectangle(brush, h);
+					}
+				}
+				pen.DashStyle = DashStyle.Dash;
+				if (drag == Drag.Create)
+				{
+					RectangleF r = DragRect();
+					g.DrawRectangle(pen, r.X, r.Y, r.Width, r.Height);
+				}
+				else if (drag == Drag.Link)
+				{
+					RectangleF o = dragNode.Bounds;
+					g.DrawLine(pen, o.X + o.Width / 2, o.Y + o.Height / 2, dragPoint.X, dragPoint.Y);
+				}
+			}
+		}
+
+		private RectangleF DragRect()
+		{
+			return RectangleF.FromLTRB(Math.Min(dragStart.X, dragPoint.X), Math.Min(dragStart.Y, dragPoint.Y),
+				Math.Max(dragStart.X, dragPoint.X), Math.Max(dragStart.Y, dragPoint.Y));
+		}
+
+		/// <summary>Left button: a selected node is moved or resized by its enabled handles;
+		/// from another node a link is drawn to the node where the button is released, on
+		/// empty space a shape node, as Behavior allows; a click selects. Right button
+		/// selects when RightButtonActions says so.</summary>
+		protected override void OnMouseDown(MouseEventArgs e)
+		{
+			base.OnMouseDown(e);
+			Focus();
+			if (diagram == null)
+				return;
+			PointF point = ClientToDoc(e.Location);
+			if (e.Button == MouseButtons.Right && RightButtonActions == MouseButtonActions.SelectObject
+				|| e.Button == MouseButtons.Middle && MiddleButtonActions == MouseButtonActions.SelectObject)
+				diagram.Select(diagram.GetItemAt(point));
+			if (e.Button != MouseButtons.Left)
+				return;
+			EndEdit(true);
+			dragStart = dragPoint = point;
+			dragPixel = e.Location;
+			dragNode = diagram.GetNodeAt(point);
+			DiagramNode selected = null;
+			foreach (DiagramNode node in diagram.Nodes)
+				if (node.Selected)
+					selected = node;
+			dragHandle = selected != null ? HandleAt(selected, e.Location) : -1;
+			if (dragHandle >= 0)
+			{
+				dragNode = selected;
+				drag = Drag.Modify;
+			}
+			else if (dragNode != null)
+				drag = Drag.Link;
+			else
+				drag = Drag.Create;
+		}
+
+		protected override void OnMouseMove(MouseEventArgs e)
+		{
+			base.OnMouseMove(e);
+			if (drag == Drag.None)
+				return;
+			PointF point = ClientToDoc(e.Location);
+			if (drag == Drag.Modify)
+				dragNode.Bounds = Modify(dragNode, point.X - dragPoint.X, point.Y - dragPoint.Y);
+			dragPoint = point;
+			Invalidate();
+		}
+
+		/// <summary>The node's bounds moved by the offset, or resized by the dragged handle.</summary>
+		private RectangleF Modify(DiagramNode node, float dx, float dy)
+		{
+			RectangleF r = node.Bounds;
+			if (dragHandle == 8)
+			{
+				DirectionConstraint direction = node.Constraints.MoveDirection;
+				r.Offset(direction == DirectionConstraint.Vertical ? 0 : dx, direction == DirectionConstraint.Horizontal ? 0 : dy);
+				return r;
+			}
+			float left = r.Left, top = r.Top, right = r.Right, bottom = r.Bottom;
+			PointF h = Handles[dragHandle];
+			if (h.X == 0) left = Math.Min(left + dx, right - 1);
+			if (h.X == 1) right = Math.Max(right + dx, left + 1);
+			if (h.Y == 0) top = Math.Min(top + dy, bottom - 1);
+			if (h.Y == 1) bottom = Math.Max(bottom + dy, top + 1);
+			return RectangleF.FromLTRB(left, top, right, bottom);
+		}
+
+		protected override void OnMouseUp(MouseEventArgs e)
+		{
+			base.OnMouseUp(e);
+			if (drag == Drag.None)
+				return;
+			Drag done = drag;
+			drag = Drag.None;
+			dragPoint = ClientToDoc(e.Location);
+			bool moved = Math.Abs(e.X - dragPixel.X) + Math.Abs(e.Y - dragPixel.Y) > 4;
+			if (done == Drag.Modify && moved)
+				diagram.RaiseNodeModified(dragNode);
+			else if (done == Drag.Create && moved && CreatesNodes)
+			{
+				RectangleF r = DragRect();
+				CreateNode(diagram.Factory.CreateShapeNode(r.X, r.Y, r.Width, r.Height));
+			}
+			else if (done == Drag.Link && moved)
+			{
+				DiagramNode target = diagram.GetNodeAt(dragPoint);
+				if (target != null && diagram.CanLink(dragNode, target))
+				{
+					DiagramLink link = diagram.Factory.CreateDiagramLink(dragNode, target);
+					if (diagram.SelectAfterCreate)
+						diagram.Select(link);
+					diagram.RaiseLinkCreated(link);
+				}
+			}
+			else if (!moved)
+				diagram.Select(diagram.GetItemAt(dragPoint));
+			Invalidate();
+		}
+
+		/// <summary>Selects a node the user created, if the diagram says so, and tells of it.</summary>
+		private void CreateNode(DiagramNode node)
+		{
+			if (diagram.SelectAfterCreate)
+				diagram.Select(node);
+			diagram.RaiseNodeCreated(node);
+		}
+
+		protected override void OnMouseDoubleClick(MouseEventArgs e)
+		{
+			base.OnMouseDoubleClick(e);
+			if (diagram != null && AllowInplaceEdit)
+			{
+				ShapeNode node = diagram.GetNodeAt(ClientToDoc(e.Location)) as ShapeNode;
+				if (node != null && !node.Locked)
+					BeginEdit(node);
+			}
+		}
+
+		protected override void OnKeyDown(KeyEventArgs e)
+		{
+			base.OnKeyDown(e);
+			if (e.KeyCode == Keys.Delete && DelKeyAction == DelKeyAction.DeleteSelectedItems && diagram != null)
+				foreach (DiagramItem item in diagram.Items.ToArray())
+					if (item.Selected && item.Parent != null)
+						diagram.Items.Remove(item);
+		}
+
+		/// <summary>Shows a text box over the node for editing its text; Enter or leaving the
+		/// box keeps the text, Escape drops it.</summary>
+		public void BeginEdit(ShapeNode node)
+		{
+			EndEdit(false);
+			editNode = node;
+			editBox = new TextBox { Text = node.Text, Bounds = DocToClient(node.Bounds) };
+			if (InplaceEditFont != null)
+				editBox.Font = InplaceEditFont;
+			editBox.KeyDown += (sender, e) =>
+			{
+				if (e.KeyCode == Keys.Enter || e.KeyCode == Keys.Escape)
+				{
+					EndEdit(e.KeyCode == Keys.Enter);
+					e.Handled = true;
+				}
+			};
+			editBox.LostFocus += (sender, e) => EndEdit(true);
+			Controls.Add(editBox);
+			editBox.Focus();
+			editBox.SelectAll();
+		}
+
+		/// <summary>Ends the in-place edit, if any, setting the node's text when accept is set.</summary>
+		public void EndEdit(bool accept)
+		{
+			TextBox box = editBox;
+			if (box == null)
+				return;
+			editBox = null;
+			if (accept)
+				editNode.Text = box.Text;
+			Controls.Remove(box);
+			box.Dispose();
+			Focus();
+		}
+
+		protected override void OnDragOver(DragEventArgs e)
+		{
+			base.OnDragOver(e);
+			if (e.Data.GetDataPresent(typeof(Shape)))
+				e.Effect = DragDropEffects.Copy;
+		}
+
+		/// <summary>A shape dropped here becomes a node of that shape centred on the drop point.</summary>
+		protected override void OnDragDrop(DragEventArgs e)
+		{
+			base.OnDragDrop(e);
+			Shape shape = e.Data.GetData(typeof(Shape)) as Shape;
+			if (shape == null || diagram == null)
+				return;
+			PointF point = ClientToDoc(PointToClient(new Point(e.X, e.Y)));
+			RectangleF r = new RectangleF(point.X - DropSize / 2, point.Y - DropSize / 2, DropSize, DropSize);
+			ShapeNode node = diagram.Factory.CreateShapeNode(r.X, r.Y, r.Width, r.Height);
+			node.Shape = shape;
+			CreateNode(node);
+		}
+
+		private const float DropSize = 24;
+
+		private Drag drag;
+		private PointF dragStart, dragPoint;
+		private Point dragPixel;
+		private DiagramNode dragNode;
+		private int dragHandle;
+		private TextBox editBox;
+		private ShapeNode editNode;
+	}
+}
