@@ -137,7 +137,7 @@ namespace FormEditor
 			// before the first drawing.
 			palette.SelectedIndex = 0;
 			// Replaces the white designer brush so the canvas matches the window color.
-			form.BackBrush = new SolidBrush(BackColor);
+			form.BackBrush = new MindFusion.Drawing.SolidBrush(BackColor);
 			form.ShowGrid = true;
 		}
 

@@ -18,6 +18,12 @@ namespace MindFusion.Drawing
 			Color = color;
 		}
 
+		/// <summary>From the brush's string form: "#AARRGGBB".</summary>
+		public SolidBrush(string value)
+			: this(Color.FromArgb(System.Convert.ToInt32(value.Substring(1), 16)))
+		{
+		}
+
 		public Color Color { get; set; }
 
 		internal override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)

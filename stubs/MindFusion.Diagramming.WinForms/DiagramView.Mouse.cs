@@ -2,6 +2,7 @@
 // nodes by their handles, drawing nodes and links as Behavior allows, deleting with the Del
 // key, in-place text editing and dropping shapes from a ShapeListBox.
 using System;
+using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Linq;
@@ -12,6 +13,9 @@ namespace MindFusion.Diagramming.WinForms
 	public partial class DiagramView
 	{
 		public bool AllowInplaceEdit { get; set; }
+
+		/// <summary>The type of control that Behavior.DrawControls hosts in new nodes.</summary>
+		public Type DefaultControlType { get; set; } = typeof(Button);
 		public HandlesStyle ControlHandlesStyle { get; set; }
 		public ControlMouseAction ControlMouseAction { get; set; }
 		public DelKeyAction DelKeyAction { get; set; } = DelKeyAction.DeleteSelectedItems;
@@ -34,7 +38,12 @@ namespace MindFusion.Diagramming.WinForms
 
 		private bool CreatesNodes
 		{
-			get { return Behavior == Behavior.LinkShapes || Behavior == Behavior.DrawAndEdit; }
+			get { return Behavior == Behavior.LinkShapes || Behavior == Behavior.DrawAndEdit || Behavior == Behavior.DrawControls; }
+		}
+
+		private bool DrawsLinks
+		{
+			get { return Behavior == Behavior.LinkShapes || Behavior == Behavior.DrawAndEdit || Behavior == Behavior.DrawLinks; }
 		}
 
 		/// <summary>Where every drag from a node draws a link, a node is moved by the handle
@@ -144,8 +153,15 @@ namespace MindFusion.Diagramming.WinForms
 				dragNode = selected;
 				drag = Drag.Modify;
 			}
-			else if (dragNode != null)
+			else if (dragNode != null && DrawsLinks)
 				drag = Drag.Link;
+			else if (dragNode != null)
+			{
+				// Where no links are drawn, pressing on a node selects it and starts moving it.
+				diagram.Select(dragNode);
+				dragHandle = HandleAt(dragNode, e.Location);
+				drag = dragHandle >= 0 ? Drag.Modify : Drag.None;
+			}
 			else
 				drag = Drag.Create;
 		}
@@ -195,7 +211,10 @@ namespace MindFusion.Diagramming.WinForms
 			else if (done == Drag.Create && moved && CreatesNodes)
 			{
 				RectangleF r = DragRect();
-				CreateNode(diagram.Factory.CreateShapeNode(r.X, r.Y, r.Width, r.Height));
+				if (Behavior == Behavior.DrawControls)
+					CreateNode(diagram.Factory.CreateControlNode(r, (Control)Activator.CreateInstance(DefaultControlType)));
+				else
+					CreateNode(diagram.Factory.CreateShapeNode(r.X, r.Y, r.Width, r.Height));
 			}
 			else if (done == Drag.Link && moved)
 			{
@@ -216,9 +235,69 @@ namespace MindFusion.Diagramming.WinForms
 		/// <summary>Selects a node the user created, if the diagram says so, and tells of it.</summary>
 		private void CreateNode(DiagramNode node)
 		{
+			diagram.RaiseInitializeNode(node);
 			if (diagram.SelectAfterCreate)
 				diagram.Select(node);
 			diagram.RaiseNodeCreated(node);
+		}
+
+		/// <summary>Places the controls of the diagram's control nodes over their nodes, adding
+		/// new ones to the view and taking away those of removed nodes.</summary>
+		private void PlaceControls()
+		{
+			List<Control> current = new List<Control>();
+			if (diagram != null)
+				foreach (DiagramNode node in diagram.Nodes)
+				{
+					ControlNode controlNode = node as ControlNode;
+					if (controlNode == null)
+						continue;
+					Control control = controlNode.Control;
+					current.Add(control);
+					control.Bounds = DocToClient(node.Bounds);
+					if (!hosted.Contains(control))
+					{
+						hosted.Add(control);
+						Controls.Add(control);
+						control.MouseDown += OnControlMouseDown;
+						control.MouseMove += OnControlMouseMove;
+						control.MouseUp += OnControlMouseUp;
+					}
+				}
+			foreach (Control control in hosted.Except(current).ToList())
+			{
+				hosted.Remove(control);
+				Controls.Remove(control);
+				control.MouseDown -= OnControlMouseDown;
+				control.MouseMove -= OnControlMouseMove;
+				control.MouseUp -= OnControlMouseUp;
+			}
+		}
+
+		/// <summary>With ControlMouseAction.SelectNode, the mouse on a hosted control acts
+		/// as on its node in the view.</summary>
+		private MouseEventArgs ToView(object control, MouseEventArgs e)
+		{
+			Point location = ((Control)control).Location;
+			return new MouseEventArgs(e.Button, e.Clicks, e.X + location.X, e.Y + location.Y, e.Delta);
+		}
+
+		private void OnControlMouseDown(object sender, MouseEventArgs e)
+		{
+			if (ControlMouseAction == ControlMouseAction.SelectNode)
+				OnMouseDown(ToView(sender, e));
+		}
+
+		private void OnControlMouseMove(object sender, MouseEventArgs e)
+		{
+			if (ControlMouseAction == ControlMouseAction.SelectNode)
+				OnMouseMove(ToView(sender, e));
+		}
+
+		private void OnControlMouseUp(object sender, MouseEventArgs e)
+		{
+			if (ControlMouseAction == ControlMouseAction.SelectNode)
+				OnMouseUp(ToView(sender, e));
 		}
 
 		protected override void OnMouseDoubleClick(MouseEventArgs e)
@@ -308,5 +387,6 @@ namespace MindFusion.Diagramming.WinForms
 		private int dragHandle;
 		private TextBox editBox;
 		private ShapeNode editNode;
+		private List<Control> hosted = new List<Control>();
 	}
 }

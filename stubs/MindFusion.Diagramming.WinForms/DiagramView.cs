@@ -93,6 +93,14 @@ namespace MindFusion.Diagramming.WinForms
 					(int)Math.Ceiling(diagram.Bounds.Width * scale),
 					(int)Math.Ceiling(diagram.Bounds.Height * scale));
 			}
+			PlaceControls();
+			Invalidate();
+		}
+
+		protected override void OnScroll(ScrollEventArgs se)
+		{
+			base.OnScroll(se);
+			PlaceControls();
 			Invalidate();
 		}
 

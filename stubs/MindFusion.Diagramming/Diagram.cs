@@ -16,7 +16,7 @@ namespace MindFusion.Diagramming
 		public bool Shadows = true;
 	}
 
-	public class Diagram
+	public partial class Diagram
 	{
 		public Diagram()
 		{
@@ -132,7 +132,12 @@ namespace MindFusion.Diagramming
 			return true;
 		}
 
+		public bool ShowGrid { get; set; }
+
+		/// <summary>Raised for a node the user draws, before NodeCreated.</summary>
+		public event NodeEventHandler InitializeNode;
 		public event NodeEventHandler NodeCreated;
+		public event NodeEventHandler NodeActivated;
 		public event NodeEventHandler NodeModified;
 		public event LinkEventHandler LinkCreated;
 
@@ -140,6 +145,12 @@ namespace MindFusion.Diagramming
 		{
 			if (NodeCreated != null)
 				NodeCreated(this, new NodeEventArgs(node));
+		}
+
+		internal void RaiseInitializeNode(DiagramNode node)
+		{
+			if (InitializeNode != null)
+				InitializeNode(this, new NodeEventArgs(node));
 		}
 
 		internal void RaiseNodeModified(DiagramNode node)
@@ -187,12 +198,16 @@ namespace MindFusion.Diagramming
 			return null;
 		}
 
-		/// <summary>Makes the item the only one selected; null clears the selection.</summary>
+		/// <summary>Makes the item the only one selected; null clears the selection. A node
+		/// that was not selected before is activated.</summary>
 		internal void Select(DiagramItem item)
 		{
+			bool activated = item is DiagramNode && !item.Selected;
 			foreach (DiagramItem i in items)
 				i.Selected = i == item;
 			Invalidate();
+			if (activated && NodeActivated != null)
+				NodeActivated(this, new NodeEventArgs((DiagramNode)item));
 		}
 
 		internal event EventHandler Changed;
@@ -213,11 +228,17 @@ namespace MindFusion.Diagramming
 					path.AddRectangle(bounds);
 					canvas.FillPath(BackBrush, path);
 				}
+			if (ShowGrid)
+				for (float x = bounds.Left; x <= bounds.Right; x += GridSize)
+					for (float y = bounds.Top; y <= bounds.Bottom; y += GridSize)
+						canvas.FillRectangle(Color.Gray, new RectangleF(x, y, 0.3f, 0.3f));
 			if (DrawBackground != null)
 				canvas.DrawCustom(bounds, g => DrawBackground(this, new DiagramEventArgs(g)));
 			foreach (DiagramItem item in items)
 				item.Draw(canvas, options);
 		}
+
+		private const float GridSize = 4;
 
 		private RectangleF bounds = new RectangleF(0, 0, 210, 297);
 		private Factory factory;
@@ -271,6 +292,11 @@ namespace MindFusion.Diagramming
 		public ContainerNode CreateContainerNode(float x, float y, float width, float height)
 		{
 			return Add(new ContainerNode(diagram), x, y, width, height);
+		}
+
+		internal ControlNode CreateControlNode(RectangleF bounds, System.Windows.Forms.Control control)
+		{
+			return Add(new ControlNode(diagram, control), bounds.X, bounds.Y, bounds.Width, bounds.Height);
 		}
 
 		public DiagramLink CreateDiagramLink(DiagramNode origin, DiagramNode destination)

@@ -8,7 +8,8 @@ namespace MindFusion.Diagramming
 	{
 		LinkShapes,
 		DrawAndEdit,
-		DrawLinks
+		DrawLinks,
+		DrawControls
 	}
 
 	public enum RenderTarget
@@ -129,8 +130,10 @@ namespace MindFusion.Diagramming
 		DeleteSelectedItems
 	}
 
+	/// <summary>What pressing the mouse on a control node's control does.</summary>
 	public enum ControlMouseAction
 	{
+		SelectNode,
 		Pan
 	}
 

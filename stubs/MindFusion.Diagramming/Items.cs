@@ -18,7 +18,7 @@ namespace MindFusion.Diagramming
 		MiddleLeft
 	}
 
-	public abstract class DiagramItem
+	public abstract partial class DiagramItem
 	{
 		public bool Locked { get; set; }
 
@@ -43,7 +43,7 @@ namespace MindFusion.Diagramming
 		internal abstract void Draw(Canvas canvas, RenderOptions options);
 	}
 
-	public abstract class DiagramNode : DiagramItem
+	public abstract partial class DiagramNode : DiagramItem
 	{
 		public MindFusion.Drawing.Pen Pen { get; set; } = new MindFusion.Drawing.Pen(Color.Black);
 
@@ -187,7 +187,7 @@ namespace MindFusion.Diagramming
 		private List<Attachment> attachments = new List<Attachment>();
 	}
 
-	public class ShapeNode : DiagramNode
+	public partial class ShapeNode : DiagramNode
 	{
 		public ShapeNode(Diagram diagram)
 		{

@@ -8,7 +8,7 @@ using System.Drawing.Drawing2D;
 
 namespace MindFusion.Diagramming
 {
-	public class DiagramLink : DiagramItem
+	public partial class DiagramLink : DiagramItem
 	{
 		internal DiagramLink(Diagram diagram, DiagramNode origin, DiagramNode destination)
 		{

@@ -74,6 +74,23 @@ static class Ui
 		Call(control, "OnKeyDown", new KeyEventArgs(key));
 	}
 
+	/// <summary>Types the path into a file dialog's name box and presses its OK button.</summary>
+	public static void ChooseFile(Form dialog, string path)
+	{
+		Controls(dialog).OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = path;
+		((Button)dialog.AcceptButton).PerformClick();
+	}
+
+	static System.Collections.Generic.IEnumerable<Control> Controls(Control parent)
+	{
+		foreach (Control child in parent.Controls)
+		{
+			yield return child;
+			foreach (Control grandchild in Controls(child))
+				yield return grandchild;
+		}
+	}
+
 	/// <summary>Runs the action; the first modal window that opens meanwhile is handed to
 	/// answer, which must close it.</summary>
 	public static Form AnswerDialog(Action action, Action<Form> answer)
