@@ -106,12 +106,17 @@ namespace MindFusion.Drawing
 			Color = color;
 		}
 
-		public Color Color { get; set; }
-
-		internal System.Drawing.Pen CreateGdiPen()
+		/// <summary>From the pen's string form, fields separated by '/'; the stand-in reads
+		/// the colour, the field in "#AARRGGBB" form.</summary>
+		public Pen(string value)
+			: this(Color.Black)
 		{
-			return new System.Drawing.Pen(Color, 0);
+			foreach (string field in value.Split('/'))
+				if (field.StartsWith("#"))
+					Color = Color.FromArgb(System.Convert.ToInt32(field.Substring(1), 16));
 		}
+
+		public Color Color { get; set; }
 	}
 
 	public enum ImageAlign

@@ -38,12 +38,12 @@ namespace MindFusion.Diagramming.WinForms
 
 		private bool CreatesNodes
 		{
-			get { return Behavior == Behavior.LinkShapes || Behavior == Behavior.DrawAndEdit || Behavior == Behavior.DrawControls; }
+			get { return Behavior != Behavior.DrawLinks; }
 		}
 
 		private bool DrawsLinks
 		{
-			get { return Behavior == Behavior.LinkShapes || Behavior == Behavior.DrawAndEdit || Behavior == Behavior.DrawLinks; }
+			get { return Behavior != Behavior.DrawControls; }
 		}
 
 		/// <summary>Where every drag from a node draws a link, a node is moved by the handle

@@ -58,13 +58,17 @@ namespace MindFusion.Diagramming.WinForms
 		}
 
 		/// <summary>Pixels per diagram unit at the current zoom.</summary>
-		private float PixelsPerUnit
+		internal float PixelsPerUnit
 		{
-			get
-			{
-				using (Graphics g = CreateGraphics())
-					return g.DpiX / 25.4f * zoomFactor / 100;
-			}
+			get { return dpi / 25.4f * zoomFactor / 100; }
+		}
+
+		protected override void OnHandleCreated(EventArgs e)
+		{
+			base.OnHandleCreated(e);
+			using (Graphics g = CreateGraphics())
+				dpi = g.DpiX;
+			OnDiagramChanged(this, EventArgs.Empty);
 		}
 
 		private PointF ClientToDoc(Point point)
@@ -73,6 +77,26 @@ namespace MindFusion.Diagramming.WinForms
 			return new PointF(
 				(point.X - AutoScrollPosition.X) / scale + diagram.Bounds.X,
 				(point.Y - AutoScrollPosition.Y) / scale + diagram.Bounds.Y);
+		}
+
+		/// <summary>The part of the diagram the view shows, in diagram units.</summary>
+		internal RectangleF VisibleRect
+		{
+			get
+			{
+				PointF topLeft = ClientToDoc(Point.Empty);
+				float scale = PixelsPerUnit;
+				return new RectangleF(topLeft, new SizeF(ClientSize.Width / scale, ClientSize.Height / scale));
+			}
+		}
+
+		/// <summary>Scrolls the view so that its top-left corner shows the diagram point.</summary>
+		internal void ScrollTo(PointF point)
+		{
+			float scale = PixelsPerUnit;
+			AutoScrollPosition = new Point((int)((point.X - diagram.Bounds.X) * scale), (int)((point.Y - diagram.Bounds.Y) * scale));
+			PlaceControls();
+			Invalidate();
 		}
 
 		internal Rectangle DocToClient(RectangleF rect)
@@ -170,6 +194,7 @@ namespace MindFusion.Diagramming.WinForms
 		private Diagram diagram;
 		private PrintOptions printOptions = new PrintOptions();
 		private float zoomFactor = 100;
+		private float dpi = 96;
 	}
 
 	public class PrintOptions

@@ -216,15 +216,20 @@ namespace MindFusion.Diagramming
 			return font.Unit == GraphicsUnit.Point ? font.Size * 25.4f / 72 : font.Size;
 		}
 
+		/// <summary>The width of the text, its spaces included.</summary>
 		public static float Measure(string text, Font font)
 		{
-			if (text.Length == 0)
-				return 0;
-			using (StringFormat format = (StringFormat)StringFormat.GenericTypographic.Clone())
-			{
-				format.FormatFlags |= StringFormatFlags.MeasureTrailingSpaces;
-				return Measurer.MeasureString(text, font, PointF.Empty, format).Width;
-			}
+			string trimmed = text.Trim(' ');
+			float spaces = (text.Length - trimmed.Length) * (Width("a a", font) - Width("aa", font));
+			return (trimmed.Length == 0 ? 0 : Width(trimmed, font)) + spaces;
+		}
+
+		/// <summary>Measured at a hundred times the size: fonts of a few units measure
+		/// coarsely.</summary>
+		private static float Width(string text, Font font)
+		{
+			using (Font large = new Font(font.FontFamily, font.Size * 100, font.Style, GraphicsUnit.World))
+				return Measurer.MeasureString(text, large, PointF.Empty, StringFormat.GenericTypographic).Width / 100;
 		}
 
 		/// <summary>Measures world-unit fonts in their own units.</summary>

@@ -134,6 +134,12 @@ namespace MindFusion.Diagramming
 
 		public bool ShowGrid { get; set; }
 
+		/// <summary>The shape of the shape nodes created from now on.</summary>
+		public Shape DefaultShape { get; set; } = Shape.FromId("Rectangle");
+
+		/// <summary>The pen of the shape nodes created from now on.</summary>
+		public MindFusion.Drawing.Pen ShapePen { get; set; } = new MindFusion.Drawing.Pen(Color.Black);
+
 		/// <summary>Raised for a node the user draws, before NodeCreated.</summary>
 		public event NodeEventHandler InitializeNode;
 		public event NodeEventHandler NodeCreated;

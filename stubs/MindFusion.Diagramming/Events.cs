@@ -9,7 +9,8 @@ namespace MindFusion.Diagramming
 		LinkShapes,
 		DrawAndEdit,
 		DrawLinks,
-		DrawControls
+		DrawControls,
+		Design
 	}
 
 	public enum RenderTarget
@@ -74,6 +75,23 @@ namespace MindFusion.Diagramming
 	}
 
 	public delegate void LinkEventHandler(object sender, LinkEventArgs e);
+
+	public class ShapeEventArgs : EventArgs
+	{
+		internal ShapeEventArgs(Shape shape)
+		{
+			this.shape = shape;
+		}
+
+		public Shape Shape
+		{
+			get { return shape; }
+		}
+
+		private Shape shape;
+	}
+
+	public delegate void ShapeEventHandler(object sender, ShapeEventArgs e);
 
 	public enum HandlesStyle
 	{

@@ -31,7 +31,13 @@ namespace MindFusion.Diagramming
 		}
 
 		/// <summary>Selected items show handles in the view.</summary>
-		internal bool Selected { get; set; }
+		public bool Selected
+		{
+			get { return selected; }
+			set { selected = value; Repaint(); }
+		}
+
+		private bool selected;
 
 		internal abstract RectangleF GetBounds();
 
@@ -191,8 +197,9 @@ namespace MindFusion.Diagramming
 	{
 		public ShapeNode(Diagram diagram)
 		{
-			Shape = Shape.FromId("Rectangle");
+			Shape = diagram.DefaultShape;
 			Brush = diagram.ShapeBrush;
+			Pen = new MindFusion.Drawing.Pen(diagram.ShapePen.Color);
 			Font = diagram.Font;
 		}
 

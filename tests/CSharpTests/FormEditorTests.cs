@@ -13,7 +13,7 @@ public class FormEditorTests : IDisposable
 	Form1 form;
 	Diagram diagram;
 	DiagramView view;
-	readonly string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".form");
+	readonly string file = Ui.TempFile(".form");
 
 	public FormEditorTests()
 	{
@@ -116,10 +116,10 @@ public class FormEditorTests : IDisposable
 	public void CancellingTheFileDialogsChangesNothing()
 	{
 		DrawOneOfEach();
-		int files = Directory.GetFiles(Path.GetTempPath(), "*.form").Length;
+		int files = Directory.GetFiles(Path.GetDirectoryName(file), "*.form").Length;
 		Press("btnSave", d => ((Button)d.CancelButton).PerformClick());
 		Press("btnLoad", d => ((Button)d.CancelButton).PerformClick());
 		Assert.Equal(3, diagram.Nodes.Count);
-		Assert.Equal(files, Directory.GetFiles(Path.GetTempPath(), "*.form").Length);
+		Assert.Equal(files, Directory.GetFiles(Path.GetDirectoryName(file), "*.form").Length);
 	}
 }

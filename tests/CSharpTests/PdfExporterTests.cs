@@ -16,7 +16,7 @@ public class PdfExporterTests : IDisposable
 	readonly Form1 form = new Form1();
 	readonly Diagram diagram;
 	readonly DiagramView view;
-	readonly string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
+	readonly string file = Ui.TempFile("");
 
 	public PdfExporterTests()
 	{
@@ -29,7 +29,7 @@ public class PdfExporterTests : IDisposable
 	public void Dispose()
 	{
 		form.Close();
-		foreach (string f in Directory.GetFiles(Path.GetTempPath(), Path.GetFileName(file) + "*"))
+		foreach (string f in Directory.GetFiles(Path.GetDirectoryName(file), Path.GetFileName(file) + "*"))
 			File.Delete(f);
 	}
 
@@ -103,7 +103,7 @@ public class PdfExporterTests : IDisposable
 		var images = svg.Descendants(ns + "image").ToList();
 		Assert.NotEmpty(images);
 		Assert.All(images, i => Assert.StartsWith("data:image/png;base64,", (string)i.Attribute(xlink + "href")));
-		Assert.Single(Directory.GetFiles(Path.GetTempPath(), Path.GetFileName(file) + "*"));
+		Assert.Single(Directory.GetFiles(Path.GetDirectoryName(file), Path.GetFileName(file) + "*"));
 	}
 
 	[Fact]

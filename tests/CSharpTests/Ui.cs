@@ -35,6 +35,15 @@ static class Ui
 		throw new MissingMethodException(owner.GetType().Name, name);
 	}
 
+	/// <summary>A new file name in a folder of the tests' own, which the file dialogs then
+	/// list quickly.</summary>
+	public static string TempFile(string extension)
+	{
+		string folder = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "SamplesTests");
+		System.IO.Directory.CreateDirectory(folder);
+		return System.IO.Path.Combine(folder, Guid.NewGuid().ToString("N") + extension);
+	}
+
 	/// <summary>The client pixel of a point in millimetres of an unscrolled view at 100%.</summary>
 	public static Point Px(float x, float y)
 	{
@@ -92,15 +101,19 @@ static class Ui
 	}
 
 	/// <summary>Runs the action; the first modal window that opens meanwhile is handed to
-	/// answer, which must close it.</summary>
+	/// answer, which must close it. It is answered once it has been up for a second: Mono's
+	/// file dialogs hang when answered while they still list their folder.</summary>
 	public static Form AnswerDialog(Action action, Action<Form> answer)
 	{
 		Form dialog = null;
+		int ticks = 0;
 		Timer timer = new Timer { Interval = 100 };
 		timer.Tick += (s, e) =>
 		{
-			dialog = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Modal);
-			if (dialog != null)
+			Form open = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Modal && f.Visible);
+			ticks = open != null && open == dialog ? ticks + 1 : 0;
+			dialog = open;
+			if (ticks == 10)
 			{
 				timer.Stop();
 				answer(dialog);
