@@ -9,6 +9,19 @@ namespace MindFusion.Drawing
 	public abstract class Brush
 	{
 		internal abstract System.Drawing.Brush CreateGdiBrush(RectangleF bounds);
+
+		/// <summary>The string form that the brush's constructor reads, or null for a brush
+		/// that has none.</summary>
+		internal virtual string Format()
+		{
+			return null;
+		}
+
+		/// <summary>The brush of a string form that Format wrote.</summary>
+		internal static Brush Parse(string value)
+		{
+			return value.Contains(";") ? (Brush)new LinearGradientBrush(value) : new SolidBrush(value);
+		}
 	}
 
 	public class SolidBrush : Brush
@@ -25,10 +38,19 @@ namespace MindFusion.Drawing
 		}
 
 		public Color Color { get; set; }
+		public float Width { get; set; }
+
+		/// <summary>Splits the line into parallel strokes, as GDI+ pens do.</summary>
+		public float[] CompoundArray { get; set; }
 
 		internal override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)
 		{
 			return new System.Drawing.SolidBrush(Color);
+		}
+
+		internal override string Format()
+		{
+			return "#" + Color.ToArgb().ToString("X8");
 		}
 	}
 
@@ -58,6 +80,12 @@ namespace MindFusion.Drawing
 			if (bounds.Width <= 0 || bounds.Height <= 0)
 				return new System.Drawing.SolidBrush(color1);
 			return new System.Drawing.Drawing2D.LinearGradientBrush(bounds, color1, color2, angle);
+		}
+
+		internal override string Format()
+		{
+			return angle.ToString(System.Globalization.CultureInfo.InvariantCulture) + ";#" +
+				color1.ToArgb().ToString("X8") + ";#" + color2.ToArgb().ToString("X8") + ";";
 		}
 	}
 
@@ -106,6 +134,12 @@ namespace MindFusion.Drawing
 			Color = color;
 		}
 
+		public Pen(Color color, float width)
+			: this(color)
+		{
+			Width = width;
+		}
+
 		/// <summary>From the pen's string form, fields separated by '/'; the stand-in reads
 		/// the colour, the field in "#AARRGGBB" form.</summary>
 		public Pen(string value)
@@ -117,6 +151,10 @@ namespace MindFusion.Drawing
 		}
 
 		public Color Color { get; set; }
+		public float Width { get; set; }
+
+		/// <summary>Splits the line into parallel strokes, as GDI+ pens do.</summary>
+		public float[] CompoundArray { get; set; }
 	}
 
 	public enum ImageAlign

@@ -93,14 +93,16 @@ namespace MindFusion.Diagramming.WinForms
 					{
 						PointF p = i < Handles.Length ? Handles[i] : new PointF(0.5f, 0.5f);
 						bool enabled = (node.EnabledHandles & (AdjustmentHandles)(1 << i)) != 0;
-						if (i == Handles.Length && !(enabled && MovesByCenter))
+						if (i == Handles.Length && !(enabled && MovesByCenter) || !enabled && !diagram.ShowDisabledHandles)
 							continue;
 						RectangleF h = new RectangleF(r.X + r.Width * p.X - size / 2, r.Y + r.Height * p.Y - size / 2, size, size);
-						Brush brush = enabled ? Brushes.Black : Brushes.LightGray;
-						if (node.HandlesStyle == HandlesStyle.Round)
-							g.FillEllipse(brush, h);
-						else
-							g.FillRectangle(brush, h);
+						using (Brush brush = new SolidBrush(enabled ? Color.Black : diagram.DisabledHandlesColor))
+						{
+							if (node.HandlesStyle == HandlesStyle.Round)
+								g.FillEllipse(brush, h);
+							else
+								g.FillRectangle(brush, h);
+						}
 					}
 				}
 				pen.DashStyle = DashStyle.Dash;
@@ -138,7 +140,12 @@ namespace MindFusion.Diagramming.WinForms
 				|| e.Button == MouseButtons.Middle && MiddleButtonActions == MouseButtonActions.SelectObject)
 				diagram.Select(diagram.GetItemAt(point));
 			if (e.Button != MouseButtons.Left)
+			{
+				DiagramNode clicked = diagram.GetNodeAt(point);
+				if (clicked != null)
+					diagram.RaiseNodeClicked(clicked, e.Button, point);
 				return;
+			}
 			EndEdit(true);
 			dragStart = dragPoint = point;
 			dragPixel = e.Location;
@@ -228,7 +235,11 @@ namespace MindFusion.Diagramming.WinForms
 				}
 			}
 			else if (!moved)
+			{
 				diagram.Select(diagram.GetItemAt(dragPoint));
+				if (dragNode != null)
+					diagram.RaiseNodeClicked(dragNode, MouseButtons.Left, dragPoint);
+			}
 			Invalidate();
 		}
 

@@ -99,6 +99,12 @@ namespace MindFusion.Diagramming.WinForms
 			Invalidate();
 		}
 
+		/// <summary>The client pixel of a point of the diagram.</summary>
+		public Point DocToClient(PointF point)
+		{
+			return DocToClient(new RectangleF(point, SizeF.Empty)).Location;
+		}
+
 		internal Rectangle DocToClient(RectangleF rect)
 		{
 			float scale = PixelsPerUnit;

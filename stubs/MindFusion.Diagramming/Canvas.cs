@@ -42,7 +42,13 @@ namespace MindFusion.Diagramming
 
 		public void DrawText(string text, bool styled, Font font, Color color, RectangleF rect)
 		{
-			foreach (TextRun run in TextLayout.Layout(text, styled, font, color, rect))
+			DrawText(text, styled, font, color, rect, null);
+		}
+
+		/// <summary>Draws the text aligned in the rectangle as the format says; null centres it.</summary>
+		public void DrawText(string text, bool styled, Font font, Color color, RectangleF rect, StringFormat format)
+		{
+			foreach (TextRun run in TextLayout.Layout(text, styled, font, color, rect, format))
 				DrawText(run);
 		}
 
@@ -129,8 +135,9 @@ namespace MindFusion.Diagramming
 
 	internal static class TextLayout
 	{
-		/// <summary>Wraps the text at word breaks into lines centred in the rectangle.</summary>
-		public static List<TextRun> Layout(string text, bool styled, Font font, Color color, RectangleF rect)
+		/// <summary>Wraps the text at word breaks into lines aligned in the rectangle as the
+		/// format says; null centres them.</summary>
+		public static List<TextRun> Layout(string text, bool styled, Font font, Color color, RectangleF rect, StringFormat format)
 		{
 			List<List<TextRun>> lines = new List<List<TextRun>>();
 			List<TextRun> line = new List<TextRun>();
@@ -156,13 +163,13 @@ namespace MindFusion.Diagramming
 			float lineHeight;
 			using (Font world = new Font(font.FontFamily, SizeInUnits(font), font.Style, GraphicsUnit.World))
 				lineHeight = world.GetHeight(Measurer);
-			float y = rect.Y + (rect.Height - lineHeight * lines.Count) / 2;
+			float y = rect.Y + (rect.Height - lineHeight * lines.Count) * Fraction(format == null ? StringAlignment.Center : format.LineAlignment);
 			foreach (List<TextRun> l in lines)
 			{
 				float width = 0;
 				foreach (TextRun run in l)
 					width = run.Location.X + Measure(run.Text.TrimEnd(), run.Font);
-				float left = rect.X + (rect.Width - width) / 2;
+				float left = rect.X + (rect.Width - width) * Fraction(format == null ? StringAlignment.Center : format.Alignment);
 				foreach (TextRun run in l)
 				{
 					run.Location = new PointF(left + run.Location.X, y);
@@ -207,6 +214,12 @@ namespace MindFusion.Diagramming
 				foreach (Match m in Regex.Matches(part, @"\n|[^ \n]+ *| +"))
 					yield return new TextRun { Text = m.Value, Font = new Font(font.FontFamily, size, style, GraphicsUnit.World), Color = colors.Peek() };
 			}
+		}
+
+		/// <summary>How much of the free space goes before the text.</summary>
+		private static float Fraction(StringAlignment alignment)
+		{
+			return alignment == StringAlignment.Near ? 0 : alignment == StringAlignment.Far ? 1 : 0.5f;
 		}
 
 		/// <summary>Runs take world-unit fonts, which keep their size in millimetres under a

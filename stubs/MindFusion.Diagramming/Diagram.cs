@@ -35,6 +35,36 @@ namespace MindFusion.Diagramming
 		public ImageAlign BackgroundImageAlign { get; set; }
 		public object Interaction { get; set; }
 		public bool AllowSelfLoops { get; set; } = true;
+		public Image BackgroundImage { get; set; }
+		public CellFrameStyle CellFrameStyle { get; set; }
+		public Color DisabledHandlesColor { get; set; } = Color.LightGray;
+		public bool ShowDisabledHandles { get; set; } = true;
+		public bool DynamicLinks { get; set; }
+		public float ShadowOffsetX { get; set; } = 1;
+		public float ShadowOffsetY { get; set; } = 1;
+		public ShadowsStyle ShadowsStyle { get; set; }
+		public HandlesStyle ShapeHandlesStyle { get; set; }
+		public HandlesStyle TableHandlesStyle { get; set; }
+		public SnapToAnchor SnapToAnchor { get; set; }
+
+		/// <summary>The look of the links drawn from now on.</summary>
+		public MindFusion.Drawing.Brush LinkBrush { get; set; } = new MindFusion.Drawing.SolidBrush(Color.Black);
+		public ArrowHead LinkHeadShape { get; set; }
+		public LinkStyle LinkStyle { get; set; }
+		public short LinkSegments { get; set; } = 1;
+		public Orientation LinkCascadeOrientation { get; set; }
+
+		/// <summary>What the tables created from now on start with.</summary>
+		public MindFusion.Drawing.Brush TableBrush { get; set; } = new MindFusion.Drawing.SolidBrush(Color.LightBlue);
+		public string TableCaption { get; set; } = "Table";
+		public float TableCaptionHeight { get; set; } = 5;
+		public int TableColumnCount { get; set; } = 2;
+		public int TableRowCount { get; set; } = 4;
+		public float TableRowHeight { get; set; } = 6;
+		public TableConnectionStyle TableConnectionStyle { get; set; }
+
+		/// <summary>Set by every change to the diagram, cleared by saving or loading it.</summary>
+		public bool Dirty { get; set; }
 		public bool AllowLinksRepeat { get; set; } = true;
 
 		public RoutingOptions RoutingOptions
@@ -116,6 +146,8 @@ namespace MindFusion.Diagramming
 			items.RemoveItem(item);
 			item.Parent = null;
 			Invalidate();
+			if (l != null && LinkDeleted != null)
+				LinkDeleted(this, new LinkEventArgs(l));
 		}
 
 		/// <summary>Whether the user may draw a link between the nodes.</summary>
@@ -144,6 +176,19 @@ namespace MindFusion.Diagramming
 		public event NodeEventHandler InitializeNode;
 		public event NodeEventHandler NodeCreated;
 		public event NodeEventHandler NodeActivated;
+		public event NodeEventHandler NodeClicked;
+		public event CellEventHandler CellClicked;
+		public event LinkEventHandler LinkDeleted;
+
+		internal void RaiseNodeClicked(DiagramNode node, System.Windows.Forms.MouseButtons button, PointF position)
+		{
+			if (NodeClicked != null)
+				NodeClicked(this, new NodeEventArgs(node, button, position));
+			TableNode table = node as TableNode;
+			int row = 0, column = 0;
+			if (CellClicked != null && table != null && table.CellFromPoint(position, ref row, ref column))
+				CellClicked(this, new CellEventArgs(table[column, row]));
+		}
 		public event NodeEventHandler NodeModified;
 		public event LinkEventHandler LinkCreated;
 
@@ -183,6 +228,32 @@ namespace MindFusion.Diagramming
 			return image;
 		}
 
+		/// <summary>Draws BackgroundImage at its size in millimetres as BackgroundImageAlign
+		/// places it.</summary>
+		private void DrawBackgroundImage(Canvas canvas)
+		{
+			SizeF size = new SizeF(BackgroundImage.Width * 25.4f / BackgroundImage.HorizontalResolution,
+				BackgroundImage.Height * 25.4f / BackgroundImage.VerticalResolution);
+			switch (BackgroundImageAlign)
+			{
+				case ImageAlign.Tile:
+					for (float x = bounds.Left; x < bounds.Right; x += size.Width)
+						for (float y = bounds.Top; y < bounds.Bottom; y += size.Height)
+							canvas.DrawImage(BackgroundImage, new RectangleF(new PointF(x, y), size));
+					break;
+				case ImageAlign.Stretch:
+					canvas.DrawImage(BackgroundImage, bounds);
+					break;
+				case ImageAlign.Center:
+					canvas.DrawImage(BackgroundImage, new RectangleF(bounds.X + (bounds.Width - size.Width) / 2,
+						bounds.Y + (bounds.Height - size.Height) / 2, size.Width, size.Height));
+					break;
+				default:
+					canvas.DrawImage(BackgroundImage, new RectangleF(bounds.Location, size));
+					break;
+			}
+		}
+
 		/// <summary>The topmost node at the point.</summary>
 		internal DiagramNode GetNodeAt(PointF point)
 		{
@@ -210,16 +281,23 @@ namespace MindFusion.Diagramming
 		{
 			bool activated = item is DiagramNode && !item.Selected;
 			foreach (DiagramItem i in items)
-				i.Selected = i == item;
-			Invalidate();
+				i.selected = i == item;
+			Repaint();
 			if (activated && NodeActivated != null)
 				NodeActivated(this, new NodeEventArgs((DiagramNode)item));
 		}
 
 		internal event EventHandler Changed;
 
-		/// <summary>Repaints the views of the diagram.</summary>
+		/// <summary>Repaints the views of the diagram, which has changed.</summary>
 		public void Invalidate()
+		{
+			Dirty = true;
+			Repaint();
+		}
+
+		/// <summary>Repaints the views of the diagram.</summary>
+		internal void Repaint()
 		{
 			if (Changed != null)
 				Changed(this, EventArgs.Empty);
@@ -234,6 +312,8 @@ namespace MindFusion.Diagramming
 					path.AddRectangle(bounds);
 					canvas.FillPath(BackBrush, path);
 				}
+			if (BackgroundImage != null)
+				DrawBackgroundImage(canvas);
 			if (ShowGrid)
 				for (float x = bounds.Left; x <= bounds.Right; x += GridSize)
 					for (float y = bounds.Top; y <= bounds.Bottom; y += GridSize)
@@ -255,9 +335,25 @@ namespace MindFusion.Diagramming
 		private Selection selection;
 	}
 
+	/// <summary>The predefined shapes by name.</summary>
+	public static class Shapes
+	{
+		public static Shape Rectangle
+		{
+			get { return Shape.FromId("Rectangle"); }
+		}
+
+		public static Shape Ellipse
+		{
+			get { return Shape.FromId("Ellipse"); }
+		}
+	}
+
 	/// <summary>The selected items of a diagram.</summary>
 	public class Selection
 	{
+		public SelectionStyle Style { get; set; }
+
 		internal Selection(Diagram diagram)
 		{
 			this.diagram = diagram;

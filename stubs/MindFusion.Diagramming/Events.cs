@@ -16,7 +16,8 @@ namespace MindFusion.Diagramming
 	public enum RenderTarget
 	{
 		Printer,
-		File
+		File,
+		ReferenceGraphics
 	}
 
 	public enum HyperLinkStyle
@@ -49,13 +50,43 @@ namespace MindFusion.Diagramming
 			this.node = node;
 		}
 
+		internal NodeEventArgs(DiagramNode node, System.Windows.Forms.MouseButtons button, PointF position)
+			: this(node)
+		{
+			MouseButton = button;
+			MousePosition = position;
+		}
+
 		public DiagramNode Node
 		{
 			get { return node; }
 		}
 
+		/// <summary>The button of a click, else None.</summary>
+		public System.Windows.Forms.MouseButtons MouseButton { get; private set; }
+
+		/// <summary>Where a click was, in diagram units.</summary>
+		public PointF MousePosition { get; private set; }
+
 		private DiagramNode node;
 	}
+
+	public class CellEventArgs : EventArgs
+	{
+		internal CellEventArgs(Cell cell)
+		{
+			this.cell = cell;
+		}
+
+		public Cell Cell
+		{
+			get { return cell; }
+		}
+
+		private Cell cell;
+	}
+
+	public delegate void CellEventHandler(object sender, CellEventArgs e);
 
 	public delegate void NodeEventHandler(object sender, NodeEventArgs e);
 
@@ -134,6 +165,58 @@ namespace MindFusion.Diagramming
 	{
 		Polyline,
 		Cascading
+	}
+
+	/// <summary>The shape drawn at a link's destination.</summary>
+	public enum ArrowHead
+	{
+		Arrow,
+		LineEnds,
+		Diamond,
+		None
+	}
+
+	public enum ColumnStyle
+	{
+		FixedWidth,
+		AutoWidth
+	}
+
+	/// <summary>Whether table cells get frame lines.</summary>
+	public enum CellFrameStyle
+	{
+		Simple,
+		None
+	}
+
+	/// <summary>Whether nodes cast shadows.</summary>
+	public enum ShadowsStyle
+	{
+		OneLevel,
+		None
+	}
+
+	public enum SnapToAnchor
+	{
+		OnCreate,
+		OnCreateOrModify
+	}
+
+	public enum TableConnectionStyle
+	{
+		Table
+	}
+
+	public enum SelectionStyle
+	{
+		Hot
+	}
+
+	/// <summary>Where links may end at a node.</summary>
+	public class AnchorPattern
+	{
+		/// <summary>Links come in at the top and go out at the bottom.</summary>
+		public static readonly AnchorPattern TopInBottomOut = new AnchorPattern();
 	}
 
 	public enum MouseButtonActions

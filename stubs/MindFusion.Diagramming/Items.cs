@@ -37,7 +37,7 @@ namespace MindFusion.Diagramming
 			set { selected = value; Repaint(); }
 		}
 
-		private bool selected;
+		internal bool selected;
 
 		internal abstract RectangleF GetBounds();
 
@@ -93,6 +93,9 @@ namespace MindFusion.Diagramming
 		/// <summary>The handles by which the user may resize or move the node.</summary>
 		public AdjustmentHandles EnabledHandles { get; set; } = AdjustmentHandles.All;
 
+		/// <summary>Where links end on the node; null for the side facing the other end.</summary>
+		public AnchorPattern AnchorPattern { get; set; }
+
 		public NodeConstraints Constraints
 		{
 			get { return constraints; }
@@ -110,11 +113,11 @@ namespace MindFusion.Diagramming
 		internal void DrawFrame(Canvas canvas, RenderOptions options, GraphicsPath path)
 		{
 			Color shadow = ShadowColor.IsEmpty ? Parent.ShadowColor : ShadowColor;
-			if (options.Shadows && shadow.A > 0)
+			if (options.Shadows && shadow.A > 0 && Parent.ShadowsStyle != ShadowsStyle.None)
 			{
 				using (GraphicsPath offset = (GraphicsPath)path.Clone())
 				{
-					offset.Transform(new Matrix(1, 0, 0, 1, 1, 1));
+					offset.Transform(new Matrix(1, 0, 0, 1, Parent.ShadowOffsetX, Parent.ShadowOffsetY));
 					canvas.FillPath(shadow, offset);
 				}
 			}
@@ -139,7 +142,7 @@ namespace MindFusion.Diagramming
 
 	/// <summary>Nodes attached to a main node, each kept at its offset from a point of
 	/// the main node's bounds.</summary>
-	public class Group
+	public partial class Group
 	{
 		internal Group(DiagramNode mainItem)
 		{
@@ -182,6 +185,12 @@ namespace MindFusion.Diagramming
 			}
 		}
 
+		/// <summary>Lets the node go its own way again.</summary>
+		public void Detach(DiagramNode node)
+		{
+			attachments.RemoveAll(a => a.Node == node);
+		}
+
 		private class Attachment
 		{
 			public DiagramNode Node;
@@ -217,6 +226,9 @@ namespace MindFusion.Diagramming
 
 		public Color TextColor { get; set; } = Color.Black;
 
+		/// <summary>How the text is aligned in the node; centred by default.</summary>
+		public StringFormat TextFormat { get; set; } = new StringFormat { Alignment = StringAlignment.Center, LineAlignment = StringAlignment.Center };
+
 		/// <summary>When set, the tags in Text are read as formatting.</summary>
 		public bool EnableStyledText { get; set; }
 
@@ -239,7 +251,7 @@ namespace MindFusion.Diagramming
 						canvas.DrawPath(Pen.Color, decorations);
 			}
 			if (!string.IsNullOrEmpty(text))
-				canvas.DrawText(text, EnableStyledText, Font, TextColor, PolygonalTextLayout ? InnerRect() : Shape.GetTextRect(Bounds));
+				canvas.DrawText(text, EnableStyledText, Font, TextColor, PolygonalTextLayout ? InnerRect() : Shape.GetTextRect(Bounds), TextFormat);
 		}
 
 		/// <summary>The largest rectangle centred in the bounds whose corners lie inside

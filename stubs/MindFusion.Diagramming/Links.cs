@@ -19,7 +19,41 @@ namespace MindFusion.Diagramming
 			points.Add(Center(destination.Bounds));
 			origin.links.Add(this);
 			destination.links.Add(this);
+			HeadShape = diagram.LinkHeadShape;
+			Brush = diagram.LinkBrush;
+			Style = diagram.LinkStyle;
+			cascadeOrientation = diagram.LinkCascadeOrientation;
 			UpdateEnds();
+			if (Style == LinkStyle.Cascading)
+				Cascade(diagram.LinkSegments);
+			else if (diagram.LinkSegments > 1)
+				SegmentCount = diagram.LinkSegments;
+		}
+
+		public ArrowHead HeadShape { get; set; }
+
+		/// <summary>Fills the arrowhead.</summary>
+		public MindFusion.Drawing.Brush Brush { get; set; }
+
+		/// <summary>Lays the link out in alternating horizontal and vertical segments, the
+		/// first along the cascade orientation; three segments bend at the middle.</summary>
+		private void Cascade(int segments)
+		{
+			PointF start = points[0], end = points[points.Count - 1];
+			bool vertical = cascadeOrientation == Orientation.Vertical ||
+				cascadeOrientation == Orientation.Auto && Math.Abs(end.Y - start.Y) > Math.Abs(end.X - start.X);
+			points.Clear();
+			points.Add(start);
+			if (segments >= 3)
+			{
+				float middle = vertical ? (start.Y + end.Y) / 2 : (start.X + end.X) / 2;
+				points.Add(vertical ? new PointF(start.X, middle) : new PointF(middle, start.Y));
+				points.Add(vertical ? new PointF(end.X, middle) : new PointF(middle, end.Y));
+			}
+			else if (segments == 2)
+				points.Add(vertical ? new PointF(start.X, end.Y) : new PointF(end.X, start.Y));
+			points.Add(end);
+			Repaint();
 		}
 
 		public MindFusion.Drawing.Pen Pen { get; set; } = new MindFusion.Drawing.Pen(Color.Black);
@@ -99,8 +133,13 @@ namespace MindFusion.Diagramming
 			int last = points.Count - 1;
 			PointF next = last > 1 ? points[1] : Center(destination.Bounds);
 			PointF previous = last > 1 ? points[last - 1] : Center(origin.Bounds);
-			points[0] = Exit(origin.Bounds, next);
-			points[last] = Exit(destination.Bounds, previous);
+			RectangleF o = origin.Bounds, d = destination.Bounds;
+			points[0] = origin.AnchorPattern == AnchorPattern.TopInBottomOut ?
+				new PointF(o.X + o.Width / 2, o.Bottom) : Exit(o, next);
+			points[last] = destination.AnchorPattern == AnchorPattern.TopInBottomOut ?
+				new PointF(d.X + d.Width / 2, d.Top) : Exit(d, previous);
+			if (Style == LinkStyle.Cascading && last >= 2 && Parent != null && Parent.DynamicLinks)
+				Cascade(last);
 			Repaint();
 		}
 
@@ -156,22 +195,37 @@ namespace MindFusion.Diagramming
 			PointF end = points[points.Count - 1], from = points[points.Count - 2];
 			float dx = end.X - from.X, dy = end.Y - from.Y;
 			float length = (float)Math.Sqrt(dx * dx + dy * dy);
-			if (length == 0)
+			if (length == 0 || HeadShape == ArrowHead.None)
 				return;
 			dx *= HeadSize / length;
 			dy *= HeadSize / length;
+			PointF left = new PointF(end.X - dx - dy / 2, end.Y - dy + dx / 2);
+			PointF right = new PointF(end.X - dx + dy / 2, end.Y - dy - dx / 2);
 			using (GraphicsPath head = new GraphicsPath())
 			{
-				head.AddPolygon(new PointF[] { end,
-					new PointF(end.X - dx - dy / 2, end.Y - dy + dx / 2),
-					new PointF(end.X - dx + dy / 2, end.Y - dy - dx / 2) });
-				canvas.FillPath(Pen.Color, head);
+				if (HeadShape == ArrowHead.LineEnds)
+				{
+					head.AddLine(left, end);
+					head.AddLine(end, right);
+					canvas.DrawPath(Pen.Color, head);
+					return;
+				}
+				if (HeadShape == ArrowHead.Diamond)
+					head.AddPolygon(new PointF[] { end, left, new PointF(end.X - 2 * dx, end.Y - 2 * dy), right });
+				else
+					head.AddPolygon(new PointF[] { end, left, right });
+				if (HeadShape == ArrowHead.Diamond && Brush != null)
+					canvas.FillPath(Brush, head);
+				else
+					canvas.FillPath(Pen.Color, head);
+				canvas.DrawPath(Pen.Color, head);
 			}
 		}
 
 		private const float HeadSize = 3;
 
 		private DiagramNode origin, destination;
+		private Orientation cascadeOrientation;
 		private List<PointF> points = new List<PointF>();
 	}
 }

@@ -24,6 +24,22 @@ namespace MindFusion.Diagramming
 			LoadXml(document);
 		}
 
+		/// <param name="clearDirty">Whether the diagram counts as saved afterwards.</param>
+		public string SaveToString(MindFusion.Common.SaveToStringFormat format, bool clearDirty)
+		{
+			string xml = CreateXml().OuterXml;
+			if (clearDirty)
+				Dirty = false;
+			return xml;
+		}
+
+		public void LoadFromString(string value)
+		{
+			XmlDocument document = new XmlDocument();
+			document.LoadXml(value);
+			LoadXml(document);
+		}
+
 		internal XmlDocument CreateXml()
 		{
 			XmlDocument document = new XmlDocument();
@@ -53,6 +69,7 @@ namespace MindFusion.Diagramming
 				switch (element.Name)
 				{
 					case "ShapeNode": item = new ShapeNode(this); break;
+					case "TableNode": item = new TableNode(this); break;
 					case "ControlNode":
 						Control control = (Control)Activator.CreateInstance(Type.GetType(element.GetAttribute("ControlType"), true));
 						item = new ControlNode(this, control);
@@ -67,6 +84,17 @@ namespace MindFusion.Diagramming
 				Add(item);
 				loaded.Add(item);
 			}
+			// Attachments name nodes that may come after their main node.
+			foreach (XmlElement attach in root.SelectNodes("*/Attach"))
+				((DiagramNode)loaded[int.Parse(attach.GetAttribute("Node"))]).AttachTo(
+					(DiagramNode)loaded[IndexOf(root, (XmlElement)attach.ParentNode)],
+					(AttachToNode)Enum.Parse(typeof(AttachToNode), attach.GetAttribute("To")));
+			Dirty = false;
+		}
+
+		private static int IndexOf(XmlElement root, XmlElement child)
+		{
+			return root.ChildNodes.OfType<XmlElement>().ToList().IndexOf(child);
 		}
 	}
 
@@ -114,12 +142,79 @@ namespace MindFusion.Diagramming
 		{
 			base.Save(element);
 			element.SetAttribute("Bounds", Xml.Format(Bounds));
+			element.SetAttribute("EnabledHandles", EnabledHandles.ToString());
+			element.SetAttribute("AnchorPattern", (AnchorPattern == AnchorPattern.TopInBottomOut).ToString());
+			if (Brush != null && Brush.Format() != null)
+				element.SetAttribute("Brush", Brush.Format());
+			if (Font != null)
+				element.SetAttribute("Font", new FontConverter().ConvertToInvariantString(Font));
+			if (subordinateGroup != null)
+				subordinateGroup.Save(element);
 		}
 
 		internal override void Load(XmlElement element)
 		{
 			base.Load(element);
 			Bounds = Xml.ParseRect(element.GetAttribute("Bounds"));
+			EnabledHandles = (AdjustmentHandles)Enum.Parse(typeof(AdjustmentHandles), element.GetAttribute("EnabledHandles"));
+			if (bool.Parse(element.GetAttribute("AnchorPattern")))
+				AnchorPattern = AnchorPattern.TopInBottomOut;
+			if (element.HasAttribute("Brush"))
+				Brush = MindFusion.Drawing.Brush.Parse(element.GetAttribute("Brush"));
+			if (element.HasAttribute("Font"))
+				Font = (Font)new FontConverter().ConvertFromInvariantString(element.GetAttribute("Font"));
+		}
+	}
+
+	public partial class Group
+	{
+		/// <summary>Writes an Attach element per attached node, naming it by its index.</summary>
+		internal void Save(XmlElement element)
+		{
+			foreach (Attachment a in attachments)
+			{
+				XmlElement attach = element.OwnerDocument.CreateElement("Attach");
+				attach.SetAttribute("Node", a.Node.Parent.Items.IndexOf(a.Node).ToString());
+				attach.SetAttribute("To", a.AttachTo.ToString());
+				element.AppendChild(attach);
+			}
+		}
+	}
+
+	public partial class TableNode
+	{
+		internal override void Save(XmlElement element)
+		{
+			base.Save(element);
+			element.SetAttribute("Caption", Caption);
+			element.SetAttribute("Columns", Columns.Count.ToString());
+			element.SetAttribute("RowHeight", Xml.Format(RowHeight));
+			for (int r = 0; r < RowCount; r++)
+			{
+				XmlElement row = element.OwnerDocument.CreateElement("Row");
+				for (int c = 0; c < Columns.Count; c++)
+					row.AppendChild(element.OwnerDocument.CreateElement("Cell")).InnerText = this[c, r].Text;
+				element.AppendChild(row);
+			}
+		}
+
+		internal override void Load(XmlElement element)
+		{
+			base.Load(element);
+			Caption = element.GetAttribute("Caption");
+			RowHeight = Xml.ParseFloats(element.GetAttribute("RowHeight"))[0];
+			Columns.Clear();
+			for (int c = int.Parse(element.GetAttribute("Columns")); c > 0; c--)
+				Columns.Add(new Column());
+			while (RowCount > 0)
+				DeleteRow(0);
+			foreach (XmlElement row in element.SelectNodes("Row"))
+			{
+				InsertRow(RowCount);
+				int c = 0;
+				foreach (XmlElement cell in row.SelectNodes("Cell"))
+					this[c++, RowCount - 1].Text = cell.InnerText;
+			}
 		}
 	}
 
@@ -131,6 +226,7 @@ namespace MindFusion.Diagramming
 			element.SetAttribute("Shape", Shape.Id);
 			element.SetAttribute("Text", Text);
 			element.SetAttribute("Transparent", Transparent.ToString());
+			element.SetAttribute("TextAlignment", TextFormat.Alignment + "," + TextFormat.LineAlignment);
 		}
 
 		internal override void Load(XmlElement element)
@@ -139,6 +235,9 @@ namespace MindFusion.Diagramming
 			Shape = Shape.FromId(element.GetAttribute("Shape")) ?? Shape;
 			Text = element.GetAttribute("Text");
 			Transparent = bool.Parse(element.GetAttribute("Transparent"));
+			string[] alignment = element.GetAttribute("TextAlignment").Split(',');
+			TextFormat.Alignment = (StringAlignment)Enum.Parse(typeof(StringAlignment), alignment[0]);
+			TextFormat.LineAlignment = (StringAlignment)Enum.Parse(typeof(StringAlignment), alignment[1]);
 		}
 	}
 
@@ -167,6 +266,9 @@ namespace MindFusion.Diagramming
 			element.SetAttribute("Origin", items.IndexOf(Origin).ToString());
 			element.SetAttribute("Destination", items.IndexOf(Destination).ToString());
 			element.SetAttribute("Style", Style.ToString());
+			element.SetAttribute("HeadShape", HeadShape.ToString());
+			if (Brush != null && Brush.Format() != null)
+				element.SetAttribute("Brush", Brush.Format());
 			element.SetAttribute("Points", string.Join(",", ControlPoints.Select(p => Xml.Format(p.X) + "," + Xml.Format(p.Y))));
 		}
 
@@ -174,6 +276,9 @@ namespace MindFusion.Diagramming
 		{
 			base.Load(element);
 			Style = (LinkStyle)Enum.Parse(typeof(LinkStyle), element.GetAttribute("Style"));
+			HeadShape = (ArrowHead)Enum.Parse(typeof(ArrowHead), element.GetAttribute("HeadShape"));
+			if (element.HasAttribute("Brush"))
+				Brush = MindFusion.Drawing.Brush.Parse(element.GetAttribute("Brush"));
 			float[] v = Xml.ParseFloats(element.GetAttribute("Points"));
 			ControlPoints.Clear();
 			for (int i = 0; i + 1 < v.Length; i += 2)
