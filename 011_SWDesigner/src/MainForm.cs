@@ -238,7 +238,7 @@ namespace SWDesigner
 					frm.Save();
 				}
 
-				bool fDel = false;
+				bool fDel = true;
 				if(_project.IsModified)
 				{
 					DialogResult res = MessageBox.Show("The current project has been modified. Save?", "Closing project", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question);

@@ -83,6 +83,19 @@ static class Ui
 		Call(control, "OnKeyDown", new KeyEventArgs(key));
 	}
 
+	/// <summary>Runs the action, which pops up the context menu; the menu is then dismissed.
+	/// Mono's menus hold the caller in a loop of their own until their tracker is
+	/// deactivated, which is done from another thread since that loop runs no timers.</summary>
+	public static void DismissMenu(Action action, Menu menu)
+	{
+		using (new System.Threading.Timer(state =>
+		{
+			object tracker = Field<object>(menu, "tracker");
+			tracker.GetType().GetMethod("Deactivate", Any).Invoke(tracker, null);
+		}, null, 300, System.Threading.Timeout.Infinite))
+			action();
+	}
+
 	/// <summary>Types the path into a file dialog's name box and presses its OK button.</summary>
 	public static void ChooseFile(Form dialog, string path)
 	{
