@@ -62,6 +62,19 @@ public class SWDesignerTests : IDisposable
 		return form.MdiChildren.Cast<DiagramForm>().Single(f => f.Text == "Class diagram - [" + name + "]");
 	}
 
+	static MindFusion.Diagramming.Diagram Chart(DiagramForm window)
+	{
+		return Ui.Field<MindFusion.Diagramming.Diagram>(window, "diagram");
+	}
+
+	/// <summary>Moves the window's note to 60,40 and draws a link from it to the table at 10,10.</summary>
+	static void LinkNoteToTable(DiagramForm window, ShapeNode note)
+	{
+		DiagramView view = Ui.Field<DiagramView>(window, "diagramView");
+		note.Bounds = new RectangleF(60, 40, 25, 15);
+		Ui.Drag(view, view.DocToClient(new PointF(70, 50)), view.DocToClient(new PointF(20, 12)));
+	}
+
 	void NewProjectWithDiagram()
 	{
 		Menu("_menuNew", Type(title));
@@ -102,7 +115,7 @@ public class SWDesignerTests : IDisposable
 	{
 		NewProjectWithDiagram();
 		DiagramForm window = Window("Main");
-		MindFusion.Diagramming.Diagram diagram = Ui.Field<MindFusion.Diagramming.Diagram>(window, "diagram");
+		MindFusion.Diagramming.Diagram diagram = Chart(window);
 		foreach (string button in new[] { "_btnNewClass", "_btnNewIface", "_btnNewEnum", "_btnNotation" })
 			Ui.Field<Button>(window, button).PerformClick();
 		TableNode[] tables = diagram.Nodes.OfType<TableNode>().ToArray();
@@ -131,7 +144,7 @@ public class SWDesignerTests : IDisposable
 	{
 		NewProjectWithDiagram();
 		DiagramForm window = Window("Main");
-		MindFusion.Diagramming.Diagram diagram = Ui.Field<MindFusion.Diagramming.Diagram>(window, "diagram");
+		MindFusion.Diagramming.Diagram diagram = Chart(window);
 		DiagramView view = Ui.Field<DiagramView>(window, "diagramView");
 		Ui.Field<Button>(window, "_btnNewClass").PerformClick();
 		TableNode table = (TableNode)diagram.Nodes[0];
@@ -162,14 +175,12 @@ public class SWDesignerTests : IDisposable
 	{
 		NewProjectWithDiagram();
 		DiagramForm window = Window("Main");
-		MindFusion.Diagramming.Diagram diagram = Ui.Field<MindFusion.Diagramming.Diagram>(window, "diagram");
-		DiagramView view = Ui.Field<DiagramView>(window, "diagramView");
+		MindFusion.Diagramming.Diagram diagram = Chart(window);
 		Ui.Field<Button>(window, "_btnNewClass").PerformClick();
 		Ui.Field<Button>(window, "_btnNotation").PerformClick();
 		TableNode table = (TableNode)diagram.Nodes[0];
 		ShapeNode note = (ShapeNode)diagram.Nodes[1];
-		note.Bounds = new RectangleF(60, 40, 25, 15);
-		Ui.Drag(view, view.DocToClient(new PointF(70, 50)), view.DocToClient(new PointF(20, 12)));
+		LinkNoteToTable(window, note);
 		DiagramLink link = diagram.Links.Single();
 
 		table.Bounds = new RectangleF(20, 30, 30, table.Bounds.Height);
@@ -185,15 +196,13 @@ public class SWDesignerTests : IDisposable
 	{
 		NewProjectWithDiagram();
 		DiagramForm window = Window("Main");
-		MindFusion.Diagramming.Diagram diagram = Ui.Field<MindFusion.Diagramming.Diagram>(window, "diagram");
+		MindFusion.Diagramming.Diagram diagram = Chart(window);
 		Ui.Field<Button>(window, "_btnNewIface").PerformClick();
 		Ui.Field<Button>(window, "_btnNotation").PerformClick();
 		TableNode table = (TableNode)diagram.Nodes[0];
 		table.InsertRow(0);
 		table[0, 0].Text = "Pay()";
-		diagram.Nodes[1].Bounds = new RectangleF(60, 40, 25, 15);
-		DiagramView view = Ui.Field<DiagramView>(window, "diagramView");
-		Ui.Drag(view, view.DocToClient(new PointF(70, 50)), view.DocToClient(new PointF(20, 12)));
+		LinkNoteToTable(window, (ShapeNode)diagram.Nodes[1]);
 		Ui.Field<MenuItem>(form, "_menuSave").PerformClick();
 		Assert.True(File.Exists(MainForm.ProjectFolder + title + "/Project.cdp"));
 		Assert.True(File.Exists(MainForm.ProjectFolder + title + "/Main.cdg"));
@@ -206,7 +215,7 @@ public class SWDesignerTests : IDisposable
 		tree.SelectedNode = Root.Nodes.Cast<TreeNode>().Single(n => n.Text == "Main");
 		Ui.Call(tree, "OnKeyDown", new KeyEventArgs(Keys.Return));
 
-		diagram = Ui.Field<MindFusion.Diagramming.Diagram>(Window("Main"), "diagram");
+		diagram = Chart(Window("Main"));
 		table = diagram.Nodes.OfType<TableNode>().Single();
 		Assert.Equal("Interface", table.Caption);
 		Assert.True(table.Font.Italic);
