@@ -64,6 +64,22 @@ Public Class Form1
         local.ClearAll()
     End Sub
 
+    ''' <summary>
+    ''' A new box stands for a new person: its Person goes into the Tag, and its row is saved at
+    ''' once, so that the RowUpdated handler gives the row the database's ID.
+    ''' </summary>
+    Private Sub afterBoxCreated(ByVal b As MindFusion.Diagramming.DiagramNode)
+        Dim p As New Person()
+        Dim row As PersonDataSet.PersonRow = personSet.Person.NewPersonRow()
+        row.Name = p.Name
+        row.BirthDate = p.BirthDate
+        row.Male = p.MaleOrFemale
+        personSet.Person.AddPersonRow(row)
+        dbPersonAdapter.Update(personSet)
+        p.Id = row.ID
+        b.Tag = p
+    End Sub
+
     Private Sub Form1_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
         ' The chart table is emptied before the insert, so it holds a single row, which is the
         ' only row Form1_Load reads back.

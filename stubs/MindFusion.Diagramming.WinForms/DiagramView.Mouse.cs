@@ -1,6 +1,7 @@
 // Stand-in for the diagramming library's view interaction: selecting, moving and resizing
 // nodes by their handles, drawing nodes and links as Behavior allows, deleting with the Del
-// key, in-place text editing and dropping shapes from a ShapeListBox.
+// key unless a Deleting handler refuses, in-place text editing and dropping shapes from a
+// ShapeListBox.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -327,7 +328,7 @@ namespace MindFusion.Diagramming.WinForms
 			base.OnKeyDown(e);
 			if (e.KeyCode == Keys.Delete && DelKeyAction == DelKeyAction.DeleteSelectedItems && diagram != null)
 				foreach (DiagramItem item in diagram.Items.ToArray())
-					if (item.Selected && item.Parent != null)
+					if (item.Selected && item.Parent != null && diagram.ConfirmDelete(item))
 						diagram.Items.Remove(item);
 		}
 

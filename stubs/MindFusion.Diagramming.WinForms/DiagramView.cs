@@ -99,6 +99,14 @@ namespace MindFusion.Diagramming.WinForms
 			Invalidate();
 		}
 
+		/// <summary>Scrolls the view to centre the item unless all of it is in sight.</summary>
+		public void BringIntoView(DiagramItem item)
+		{
+			RectangleF r = item.GetBounds(), visible = VisibleRect;
+			if (!visible.Contains(r))
+				ScrollTo(new PointF(r.X + (r.Width - visible.Width) / 2, r.Y + (r.Height - visible.Height) / 2));
+		}
+
 		/// <summary>The client pixel of a point of the diagram.</summary>
 		public Point DocToClient(PointF point)
 		{

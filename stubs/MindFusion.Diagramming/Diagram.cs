@@ -4,6 +4,7 @@
 using System;
 using System.Drawing;
 using System.Drawing.Drawing2D;
+using System.Linq;
 using MindFusion.Drawing;
 
 namespace MindFusion.Diagramming
@@ -66,6 +67,11 @@ namespace MindFusion.Diagramming
 		/// <summary>Set by every change to the diagram, cleared by saving or loading it.</summary>
 		public bool Dirty { get; set; }
 		public bool AllowLinksRepeat { get; set; } = true;
+
+		/// <summary>Whether the user may add segments to links and move their ends; the
+		/// stand-in's view does neither.</summary>
+		public bool AllowSplitLinks { get; set; }
+		public bool LinkEndsMovable { get; set; }
 
 		public RoutingOptions RoutingOptions
 		{
@@ -180,6 +186,43 @@ namespace MindFusion.Diagramming
 		public event CellEventHandler CellClicked;
 		public event LinkEventHandler LinkDeleted;
 
+		/// <summary>Raised before the user deletes a node or a link; a handler may refuse.</summary>
+		public event NodeValidationEventHandler NodeDeleting;
+		public event LinkValidationEventHandler LinkDeleting;
+
+		/// <summary>Whether the Deleting handlers let the user delete the item.</summary>
+		internal bool ConfirmDelete(DiagramItem item)
+		{
+			DiagramNode node = item as DiagramNode;
+			if (node != null)
+			{
+				NodeValidationEventArgs e = new NodeValidationEventArgs(node);
+				if (NodeDeleting != null)
+					NodeDeleting(this, e);
+				return !e.Cancel;
+			}
+			LinkValidationEventArgs l = new LinkValidationEventArgs((DiagramLink)item);
+			if (LinkDeleting != null)
+				LinkDeleting(this, l);
+			return !l.Cancel;
+		}
+
+		/// <summary>The first node whose Tag equals the given one, else null.</summary>
+		public DiagramNode FindNode(object tag)
+		{
+			foreach (DiagramNode node in nodes)
+				if (Equals(node.Tag, tag))
+					return node;
+			return null;
+		}
+
+		/// <summary>Takes every item out of the diagram.</summary>
+		public void ClearAll()
+		{
+			foreach (DiagramItem item in items.ToArray())
+				Remove(item);
+		}
+
 		internal void RaiseNodeClicked(DiagramNode node, System.Windows.Forms.MouseButtons button, PointF position)
 		{
 			if (NodeClicked != null)
@@ -228,28 +271,35 @@ namespace MindFusion.Diagramming
 			return image;
 		}
 
-		/// <summary>Draws BackgroundImage at its size in millimetres as BackgroundImageAlign
-		/// places it.</summary>
-		private void DrawBackgroundImage(Canvas canvas)
+		/// <summary>Draws the image in the bounds as the alignment places it, at its size in
+		/// millimetres (96 pixels per inch where the image names no resolution) unless it is
+		/// stretched or fitted.</summary>
+		internal static void DrawImage(Canvas canvas, Image image, RectangleF bounds, ImageAlign align)
 		{
-			SizeF size = new SizeF(BackgroundImage.Width * 25.4f / BackgroundImage.HorizontalResolution,
-				BackgroundImage.Height * 25.4f / BackgroundImage.VerticalResolution);
-			switch (BackgroundImageAlign)
+			SizeF size = new SizeF(image.Width * 25.4f / (image.HorizontalResolution > 0 ? image.HorizontalResolution : 96),
+				image.Height * 25.4f / (image.VerticalResolution > 0 ? image.VerticalResolution : 96));
+			switch (align)
 			{
 				case ImageAlign.Tile:
 					for (float x = bounds.Left; x < bounds.Right; x += size.Width)
 						for (float y = bounds.Top; y < bounds.Bottom; y += size.Height)
-							canvas.DrawImage(BackgroundImage, new RectangleF(new PointF(x, y), size));
+							canvas.DrawImage(image, new RectangleF(new PointF(x, y), size));
 					break;
 				case ImageAlign.Stretch:
-					canvas.DrawImage(BackgroundImage, bounds);
+					canvas.DrawImage(image, bounds);
 					break;
+				case ImageAlign.Fit:
 				case ImageAlign.Center:
-					canvas.DrawImage(BackgroundImage, new RectangleF(bounds.X + (bounds.Width - size.Width) / 2,
+					if (align == ImageAlign.Fit)
+					{
+						float scale = Math.Min(bounds.Width / size.Width, bounds.Height / size.Height);
+						size = new SizeF(size.Width * scale, size.Height * scale);
+					}
+					canvas.DrawImage(image, new RectangleF(bounds.X + (bounds.Width - size.Width) / 2,
 						bounds.Y + (bounds.Height - size.Height) / 2, size.Width, size.Height));
 					break;
 				default:
-					canvas.DrawImage(BackgroundImage, new RectangleF(bounds.Location, size));
+					canvas.DrawImage(image, new RectangleF(bounds.Location, size));
 					break;
 			}
 		}
@@ -313,7 +363,7 @@ namespace MindFusion.Diagramming
 					canvas.FillPath(BackBrush, path);
 				}
 			if (BackgroundImage != null)
-				DrawBackgroundImage(canvas);
+				DrawImage(canvas, BackgroundImage, bounds, BackgroundImageAlign);
 			if (ShowGrid)
 				for (float x = bounds.Left; x <= bounds.Right; x += GridSize)
 					for (float y = bounds.Top; y <= bounds.Bottom; y += GridSize)
@@ -384,6 +434,11 @@ namespace MindFusion.Diagramming
 		public ShapeNode CreateShapeNode(float x, float y, float width, float height)
 		{
 			return Add(new ShapeNode(diagram), x, y, width, height);
+		}
+
+		public ShapeNode CreateShapeNode(RectangleF bounds)
+		{
+			return CreateShapeNode(bounds.X, bounds.Y, bounds.Width, bounds.Height);
 		}
 
 		public TableNode CreateTableNode(float x, float y, float width, float height)

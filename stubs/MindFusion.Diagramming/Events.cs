@@ -107,6 +107,34 @@ namespace MindFusion.Diagramming
 
 	public delegate void LinkEventHandler(object sender, LinkEventArgs e);
 
+	/// <summary>Asks whether the user may go on with what is done to the node.</summary>
+	public class NodeValidationEventArgs : NodeEventArgs
+	{
+		internal NodeValidationEventArgs(DiagramNode node)
+			: base(node)
+		{
+		}
+
+		/// <summary>Set by a handler to refuse.</summary>
+		public bool Cancel { get; set; }
+	}
+
+	public delegate void NodeValidationEventHandler(object sender, NodeValidationEventArgs e);
+
+	/// <summary>Asks whether the user may go on with what is done to the link.</summary>
+	public class LinkValidationEventArgs : LinkEventArgs
+	{
+		internal LinkValidationEventArgs(DiagramLink link)
+			: base(link)
+		{
+		}
+
+		/// <summary>Set by a handler to refuse.</summary>
+		public bool Cancel { get; set; }
+	}
+
+	public delegate void LinkValidationEventHandler(object sender, LinkValidationEventArgs e);
+
 	public class ShapeEventArgs : EventArgs
 	{
 		internal ShapeEventArgs(Shape shape)

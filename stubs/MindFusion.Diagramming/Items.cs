@@ -22,6 +22,9 @@ namespace MindFusion.Diagramming
 	{
 		public bool Locked { get; set; }
 
+		/// <summary>Any object of the caller's; saved with the diagram when it is serializable.</summary>
+		public object Tag { get; set; }
+
 		internal Diagram Parent { get; set; }
 
 		internal void Repaint()
@@ -124,6 +127,24 @@ namespace MindFusion.Diagramming
 			if (options.Interior && Brush != null)
 				canvas.FillPath(Brush, path);
 			canvas.DrawPath(Pen.Color, path);
+		}
+
+		public DiagramLinkCollection OutgoingLinks
+		{
+			get { return Links(link => link.Origin == this); }
+		}
+
+		public DiagramLinkCollection IncomingLinks
+		{
+			get { return Links(link => link.Destination == this); }
+		}
+
+		private DiagramLinkCollection Links(System.Predicate<DiagramLink> match)
+		{
+			DiagramLinkCollection result = new DiagramLinkCollection();
+			foreach (DiagramLink link in links.FindAll(match))
+				result.Add(link);
+			return result;
 		}
 
 		/// <summary>The links that start or end at this node.</summary>
@@ -238,7 +259,32 @@ namespace MindFusion.Diagramming
 		/// <summary>A transparent node draws only its text: no fill, outline or shadow.</summary>
 		public bool Transparent { get; set; }
 
-		public MindFusion.Drawing.ImageAlign ImageAlign { get; set; }
+		/// <summary>Drawn over the fill, fitted into the bounds unless ImageAlign says otherwise.</summary>
+		public Image Image
+		{
+			get { return image; }
+			set { image = value; Repaint(); }
+		}
+
+		public MindFusion.Drawing.ImageAlign ImageAlign { get; set; } = MindFusion.Drawing.ImageAlign.Fit;
+
+		/// <summary>The colour of the outline, kept in Pen.</summary>
+		public Color FrameColor
+		{
+			get { return Pen.Color; }
+			set { Pen = new MindFusion.Drawing.Pen(value); Repaint(); }
+		}
+
+		/// <summary>The colour of the fill, kept in Brush as a solid brush.</summary>
+		public Color FillColor
+		{
+			get
+			{
+				MindFusion.Drawing.SolidBrush brush = Brush as MindFusion.Drawing.SolidBrush;
+				return brush != null ? brush.Color : Color.Empty;
+			}
+			set { Brush = new MindFusion.Drawing.SolidBrush(value); Repaint(); }
+		}
 
 		internal override void Draw(Canvas canvas, RenderOptions options)
 		{
@@ -250,6 +296,8 @@ namespace MindFusion.Diagramming
 					if (decorations != null)
 						canvas.DrawPath(Pen.Color, decorations);
 			}
+			if (image != null)
+				Diagram.DrawImage(canvas, image, Bounds, ImageAlign);
 			if (!string.IsNullOrEmpty(text))
 				canvas.DrawText(text, EnableStyledText, Font, TextColor, PolygonalTextLayout ? InnerRect() : Shape.GetTextRect(Bounds), TextFormat);
 		}
@@ -272,5 +320,6 @@ namespace MindFusion.Diagramming
 
 		private Shape shape;
 		private string text = "";
+		private Image image;
 	}
 }

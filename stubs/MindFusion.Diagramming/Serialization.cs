@@ -4,7 +4,9 @@ using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Globalization;
+using System.IO;
 using System.Linq;
+using System.Runtime.Serialization.Formatters.Binary;
 using System.Windows.Forms;
 using System.Xml;
 
@@ -58,8 +60,7 @@ namespace MindFusion.Diagramming
 		/// <summary>Replaces the items with those of the document.</summary>
 		internal void LoadXml(XmlDocument document)
 		{
-			foreach (DiagramItem item in items.ToArray())
-				Remove(item);
+			ClearAll();
 			XmlElement root = document.DocumentElement;
 			Bounds = Xml.ParseRect(root.GetAttribute("Bounds"));
 			List<DiagramItem> loaded = new List<DiagramItem>();
@@ -121,6 +122,28 @@ namespace MindFusion.Diagramming
 			float[] v = ParseFloats(value);
 			return new RectangleF(v[0], v[1], v[2], v[3]);
 		}
+
+		/// <summary>The pen's colour in the pen's string form.</summary>
+		public static string Format(MindFusion.Drawing.Pen pen)
+		{
+			return "#" + pen.Color.ToArgb().ToString("X8");
+		}
+
+		/// <summary>A serializable object as base64 text.</summary>
+		public static string Serialize(object value)
+		{
+			using (MemoryStream stream = new MemoryStream())
+			{
+				new BinaryFormatter().Serialize(stream, value);
+				return Convert.ToBase64String(stream.ToArray());
+			}
+		}
+
+		public static object Deserialize(string value)
+		{
+			using (MemoryStream stream = new MemoryStream(Convert.FromBase64String(value)))
+				return new BinaryFormatter().Deserialize(stream);
+		}
 	}
 
 	public abstract partial class DiagramItem
@@ -128,11 +151,15 @@ namespace MindFusion.Diagramming
 		internal virtual void Save(XmlElement element)
 		{
 			element.SetAttribute("Locked", Locked.ToString());
+			if (Tag != null && Tag.GetType().IsSerializable)
+				element.SetAttribute("Tag", Xml.Serialize(Tag));
 		}
 
 		internal virtual void Load(XmlElement element)
 		{
 			Locked = bool.Parse(element.GetAttribute("Locked"));
+			if (element.HasAttribute("Tag"))
+				Tag = Xml.Deserialize(element.GetAttribute("Tag"));
 		}
 	}
 
@@ -144,6 +171,7 @@ namespace MindFusion.Diagramming
 			element.SetAttribute("Bounds", Xml.Format(Bounds));
 			element.SetAttribute("EnabledHandles", EnabledHandles.ToString());
 			element.SetAttribute("AnchorPattern", (AnchorPattern == AnchorPattern.TopInBottomOut).ToString());
+			element.SetAttribute("Pen", Xml.Format(Pen));
 			if (Brush != null && Brush.Format() != null)
 				element.SetAttribute("Brush", Brush.Format());
 			if (Font != null)
@@ -159,6 +187,7 @@ namespace MindFusion.Diagramming
 			EnabledHandles = (AdjustmentHandles)Enum.Parse(typeof(AdjustmentHandles), element.GetAttribute("EnabledHandles"));
 			if (bool.Parse(element.GetAttribute("AnchorPattern")))
 				AnchorPattern = AnchorPattern.TopInBottomOut;
+			Pen = new MindFusion.Drawing.Pen(element.GetAttribute("Pen"));
 			if (element.HasAttribute("Brush"))
 				Brush = MindFusion.Drawing.Brush.Parse(element.GetAttribute("Brush"));
 			if (element.HasAttribute("Font"))
@@ -267,6 +296,7 @@ namespace MindFusion.Diagramming
 			element.SetAttribute("Destination", items.IndexOf(Destination).ToString());
 			element.SetAttribute("Style", Style.ToString());
 			element.SetAttribute("HeadShape", HeadShape.ToString());
+			element.SetAttribute("Pen", Xml.Format(Pen));
 			if (Brush != null && Brush.Format() != null)
 				element.SetAttribute("Brush", Brush.Format());
 			element.SetAttribute("Points", string.Join(",", ControlPoints.Select(p => Xml.Format(p.X) + "," + Xml.Format(p.Y))));
@@ -277,6 +307,7 @@ namespace MindFusion.Diagramming
 			base.Load(element);
 			Style = (LinkStyle)Enum.Parse(typeof(LinkStyle), element.GetAttribute("Style"));
 			HeadShape = (ArrowHead)Enum.Parse(typeof(ArrowHead), element.GetAttribute("HeadShape"));
+			Pen = new MindFusion.Drawing.Pen(element.GetAttribute("Pen"));
 			if (element.HasAttribute("Brush"))
 				Brush = MindFusion.Drawing.Brush.Parse(element.GetAttribute("Brush"));
 			float[] v = Xml.ParseFloats(element.GetAttribute("Points"));
