@@ -113,7 +113,7 @@ static class Ui
 		}
 	}
 
-	/// <summary>Runs the action; the first modal window that opens meanwhile is handed to
+	/// <summary>Runs the action; the newest modal window that opens meanwhile is handed to
 	/// answer, which must close it. It is answered once it has been up for a second: Mono's
 	/// file dialogs hang when answered while they still list their folder.</summary>
 	public static Form AnswerDialog(Action action, Action<Form> answer)
@@ -123,7 +123,7 @@ static class Ui
 		Timer timer = new Timer { Interval = 100 };
 		timer.Tick += (s, e) =>
 		{
-			Form open = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Modal && f.Visible);
+			Form open = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Modal && f.Visible);
 			ticks = open != null && open == dialog ? ticks + 1 : 0;
 			dialog = open;
 			if (ticks == 10)
