@@ -6,9 +6,6 @@ namespace FCDemoNET
 {
 	public partial class ClassInfoForm : System.Windows.Forms.Form
 	{
-		// Fields
-		public TableNode EditedClass = null;
-
         // Event handlers
 		private void _okButton_Click(object sender, System.EventArgs e)
 		{

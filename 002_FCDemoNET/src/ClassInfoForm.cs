@@ -10,7 +10,7 @@ namespace FCDemoNET
 	/// <summary>
 	/// Summary description for ClassInfoForm.
 	/// </summary>
-	public class ClassInfoForm : System.Windows.Forms.Form
+	public partial class ClassInfoForm : System.Windows.Forms.Form
 	{
 		private System.Windows.Forms.Label _nameLabel;
 		private System.Windows.Forms.TextBox _nameEdit;
@@ -39,13 +39,17 @@ namespace FCDemoNET
 		private System.Windows.Forms.Button _upPropertyBtn;
 		private System.Windows.Forms.Button _downPropertyBtn;
 		private System.Windows.Forms.TextBox _propertyEdit;
+		private System.Windows.Forms.TextBox _nameField;
+		private System.Windows.Forms.ListView _propsList;
+		private System.Windows.Forms.ListView _methodsList;
 
 		/// <summary>
-		/// Write-only; assigning loads the node into the dialog. The value must not be null, and
-		/// the lists are only appended to, so assign it once per form instance.
+		/// Assigning loads the node into the dialog. The value must not be null, and the lists
+		/// are only appended to, so assign it once per form instance.
 		/// </summary>
 		public TableNode EditedClass
 		{
+			get { return _editedClass; }
 			set
 			{
 				_editedClass = value;

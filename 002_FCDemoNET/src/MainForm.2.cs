@@ -54,6 +54,16 @@ public partial class MainForm : System.Windows.Forms.Form
         return true;
     }
 
+    /// <summary>
+    /// Hands clicks in each newly loaded description page to OnDescriptionClick.
+    /// </summary>
+    void OnDescriptionDocumentComplete(object sender, AxSHDocVw.DWebBrowserEvents2_DocumentCompleteEvent e)
+    {
+        HTMLDocumentEvents2_Event events = _description.Document as HTMLDocumentEvents2_Event;
+        if (events != null)
+            events.onclick += new HTMLDocumentEvents2_onclickEventHandler(OnDescriptionClick);
+    }
+
     private void OnSplitterMoved(object sender, SplitterEventArgs e)
     {
         // Caps the splitter at 87 pixels, so the second vertical splitter cannot be dragged past

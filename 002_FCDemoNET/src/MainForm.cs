@@ -21,6 +21,24 @@ namespace FCDemoNET
 		ProgressForm _progress = new ProgressForm();
 		bool _shadowEffects = true;
 		bool _embossEffects = true;
+		bool _changingStep = false;
+		bool _initialized = false;
+		string _appPath;
+		RectangleF _rcA4;
+		OverviewForm _overview;
+		SortedList _sampleCodeAssemblies;
+		SortedList hostRefMap;
+		DiagramLinkCollection _tracePath;
+		int _tracePathStep;
+		int _animSteps;
+		int yIndent;
+		int maxXIndent;
+		Bitmap _shadow;
+		Bitmap _tImage;
+		Bitmap _sImage;
+		Pen _pen;
+		Pen _shadowPen;
+		Image _controlContents;
 
 		public MainForm()
 		{
@@ -34,9 +52,9 @@ namespace FCDemoNET
 
 			_appPath = Application.ExecutablePath;
 			_appPath = System.IO.Path.GetDirectoryName(_appPath);
-			// The trailing backslash lets file names be appended directly, as with
+			// The trailing separator lets file names be appended directly, as with
 			// ControlContents.wmf below.
-			_appPath += "\\";
+			_appPath += System.IO.Path.DirectorySeparatorChar;
 
 			_tracePath = null;
 

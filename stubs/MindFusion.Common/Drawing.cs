@@ -8,7 +8,8 @@ namespace MindFusion.Drawing
 {
 	public abstract class Brush
 	{
-		internal abstract System.Drawing.Brush CreateGdiBrush(RectangleF bounds);
+		/// <summary>The GDI+ brush that paints this brush over the bounds.</summary>
+		public abstract System.Drawing.Brush CreateGdiBrush(RectangleF bounds);
 
 		/// <summary>The string form that the brush's constructor reads, or null for a brush
 		/// that has none.</summary>
@@ -43,7 +44,7 @@ namespace MindFusion.Drawing
 		/// <summary>Splits the line into parallel strokes, as GDI+ pens do.</summary>
 		public float[] CompoundArray { get; set; }
 
-		internal override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)
+		public override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)
 		{
 			return new System.Drawing.SolidBrush(Color);
 		}
@@ -75,11 +76,23 @@ namespace MindFusion.Drawing
 		private Color color1, color2;
 		private float angle;
 
-		internal override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)
+		/// <summary>The start and end colours.</summary>
+		public Color[] LinearColors
+		{
+			get { return new Color[] { color1, color2 }; }
+		}
+
+		/// <summary>Colours at positions along the gradient, replacing the two of LinearColors.</summary>
+		public ColorBlend InterpolationColors { get; set; }
+
+		public override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)
 		{
 			if (bounds.Width <= 0 || bounds.Height <= 0)
 				return new System.Drawing.SolidBrush(color1);
-			return new System.Drawing.Drawing2D.LinearGradientBrush(bounds, color1, color2, angle);
+			System.Drawing.Drawing2D.LinearGradientBrush brush = new System.Drawing.Drawing2D.LinearGradientBrush(bounds, color1, color2, angle);
+			if (InterpolationColors != null)
+				brush.InterpolationColors = InterpolationColors;
+			return brush;
 		}
 
 		internal override string Format()
@@ -101,9 +114,41 @@ namespace MindFusion.Drawing
 		private HatchStyle style;
 		private Color foreColor, backColor;
 
-		internal override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)
+		public Color BackgroundColor
+		{
+			get { return backColor; }
+		}
+
+		public override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)
 		{
 			return new System.Drawing.Drawing2D.HatchBrush(style, foreColor, backColor);
+		}
+	}
+
+	/// <summary>Fades from the centre colour in the middle of the filled area to the
+	/// surround colour at its edge.</summary>
+	public class PathGradientBrush : Brush
+	{
+		public PathGradientBrush(Color centerColor, Color surroundColor)
+		{
+			CenterColor = centerColor;
+			this.surroundColor = surroundColor;
+		}
+
+		public Color CenterColor { get; set; }
+
+		private Color surroundColor;
+
+		public override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)
+		{
+			using (GraphicsPath path = new GraphicsPath())
+			{
+				path.AddEllipse(bounds);
+				System.Drawing.Drawing2D.PathGradientBrush brush = new System.Drawing.Drawing2D.PathGradientBrush(path);
+				brush.CenterColor = CenterColor;
+				brush.SurroundColors = new Color[] { surroundColor };
+				return brush;
+			}
 		}
 	}
 
@@ -118,7 +163,7 @@ namespace MindFusion.Drawing
 
 		private Image image;
 
-		internal override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)
+		public override System.Drawing.Brush CreateGdiBrush(RectangleF bounds)
 		{
 			System.Drawing.TextureBrush brush = new System.Drawing.TextureBrush(image);
 			brush.TranslateTransform(bounds.X, bounds.Y);
@@ -155,6 +200,11 @@ namespace MindFusion.Drawing
 
 		/// <summary>Splits the line into parallel strokes, as GDI+ pens do.</summary>
 		public float[] CompoundArray { get; set; }
+
+		public object Clone()
+		{
+			return MemberwiseClone();
+		}
 	}
 
 	public enum ImageAlign

@@ -71,7 +71,8 @@ namespace MindFusion.Diagramming.WinForms
 			OnDiagramChanged(this, EventArgs.Empty);
 		}
 
-		private PointF ClientToDoc(Point point)
+		/// <summary>The diagram point at a client pixel.</summary>
+		public PointF ClientToDoc(Point point)
 		{
 			float scale = PixelsPerUnit;
 			return new PointF(

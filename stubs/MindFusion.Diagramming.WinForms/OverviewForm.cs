@@ -27,6 +27,12 @@ namespace MindFusion.Diagramming.WinForms
 			Invalidate();
 		}
 
+		/// <summary>Redraws the overview after the view's diagram was replaced or reloaded.</summary>
+		public void UpdateDocument()
+		{
+			Invalidate();
+		}
+
 		/// <summary>Pixels per diagram unit, fitting the diagram into the window.</summary>
 		private float Zoom
 		{

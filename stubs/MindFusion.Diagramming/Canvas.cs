@@ -15,6 +15,12 @@ namespace MindFusion.Diagramming
 		public abstract void FillPath(MindFusion.Drawing.Brush brush, GraphicsPath path);
 		public abstract void FillPath(Color color, GraphicsPath path);
 		public abstract void DrawPath(Color color, GraphicsPath path);
+
+		/// <summary>Draws with the pen's colour; a canvas that can also draws its width and strokes.</summary>
+		public virtual void DrawPath(MindFusion.Drawing.Pen pen, GraphicsPath path)
+		{
+			DrawPath(pen.Color, path);
+		}
 		public abstract void DrawText(TextRun run);
 		public abstract void DrawImage(Image image, RectangleF bounds);
 
@@ -96,6 +102,16 @@ namespace MindFusion.Diagramming
 		{
 			using (System.Drawing.Pen pen = new System.Drawing.Pen(color, 0))
 				graphics.DrawPath(pen, path);
+		}
+
+		public override void DrawPath(MindFusion.Drawing.Pen pen, GraphicsPath path)
+		{
+			using (System.Drawing.Pen p = new System.Drawing.Pen(pen.Color, pen.Width))
+			{
+				if (pen.CompoundArray != null && pen.Width > 0)
+					p.CompoundArray = pen.CompoundArray;
+				graphics.DrawPath(p, path);
+			}
 		}
 
 		public override void DrawText(TextRun run)

@@ -30,6 +30,15 @@ namespace MindFusion.Diagramming
 			base.InsertItem(Count, item);
 		}
 
+		/// <summary>Moves the item to the index, keeping the rest in order.</summary>
+		internal void Move(T item, int index)
+		{
+			base.RemoveItem(IndexOf(item));
+			base.InsertItem(System.Math.Max(0, System.Math.Min(index, Count)), item);
+			if (owner != null)
+				owner.Repaint();
+		}
+
 		internal void RemoveItem(T item)
 		{
 			int index = IndexOf(item);

@@ -7,19 +7,37 @@ namespace MindFusion.Diagramming
 {
 	public partial class ControlNode : DiagramNode
 	{
-		internal ControlNode(Diagram diagram, Control control)
+		public ControlNode(Diagram diagram)
 		{
 			Font = diagram.Font;
+		}
+
+		internal ControlNode(Diagram diagram, Control control)
+			: this(diagram)
+		{
 			this.control = control;
 		}
 
 		public Control Control
 		{
 			get { return control; }
+			set { control = value; Repaint(); }
 		}
 
+		/// <summary>Draws the control's image where the view's PaintControl handler does not
+		/// paint it; views show the live control over the node.</summary>
 		internal override void Draw(Canvas canvas, RenderOptions options)
 		{
+			if (control != null && (Parent.PaintControl == null || !Parent.PaintControl(canvas, this)))
+			{
+				Size size = control.Size;
+				if (size.Width > 0 && size.Height > 0)
+					using (Bitmap image = new Bitmap(size.Width, size.Height))
+					{
+						control.DrawToBitmap(image, new Rectangle(Point.Empty, size));
+						canvas.DrawImage(image, Bounds);
+					}
+			}
 			canvas.DrawRectangle(Pen.Color, Bounds);
 		}
 

@@ -17,6 +17,14 @@ namespace MindFusion.Diagramming
 		public bool Shadows = true;
 	}
 
+	/// <summary>Draws the shadow and emboss effects of nodes for a diagram that turns them on,
+	/// on a Graphics in diagram units.</summary>
+	public interface IEffectsProvider
+	{
+		void DrawShadow(Graphics graphics, GraphicsPath outline, Color color);
+		void DrawEmboss(Graphics graphics, GraphicsPath outline);
+	}
+
 	public partial class Diagram
 	{
 		public Diagram()
@@ -63,6 +71,45 @@ namespace MindFusion.Diagramming
 		public int TableRowCount { get; set; } = 4;
 		public float TableRowHeight { get; set; } = 6;
 		public TableConnectionStyle TableConnectionStyle { get; set; }
+
+		/// <summary>What DrawNode handlers draw for the shape nodes created from now on.</summary>
+		public CustomDraw ShapeCustomDraw { get; set; }
+
+		/// <summary>Draws the shadows and emboss of nodes where EnableShadowEffects and
+		/// EnableEmbossEffects turn them on; without one, shadows are flat.</summary>
+		public IEffectsProvider EffectsProvider { get; set; }
+		public bool EnableShadowEffects { get; set; }
+		public bool EnableEmbossEffects { get; set; }
+
+		/// <summary>The stand-in is a trial version and says so.</summary>
+		public bool IsTrialVersion
+		{
+			get { return true; }
+		}
+
+		/// <summary>The pen of the links created from now on.</summary>
+		public MindFusion.Drawing.Pen LinkPen { get; set; } = new MindFusion.Drawing.Pen(Color.Black);
+
+		/// <summary>The unit the diagram's coordinates are in; saved with the diagram. The
+		/// stand-in draws in millimetres whatever it says.</summary>
+		public GraphicsUnit MeasureUnit { get; set; } = GraphicsUnit.Millimeter;
+
+		/// <summary>Settings the stand-in keeps without acting on them.</summary>
+		public bool NodesExpandable { get; set; }
+		public RestrictToBounds RestrictItemsToBounds { get; set; }
+		public HitTestPriority HitTestPriority { get; set; }
+
+		/// <summary>Whether the bounds grow when the user moves or draws items past them.</summary>
+		public AutoResize AutoResize { get; set; }
+
+		/// <summary>Whether links are routed around nodes as they are drawn.</summary>
+		public bool RouteLinks { get; set; }
+
+		public void RouteAllLinks()
+		{
+			foreach (DiagramLink link in links)
+				link.Route();
+		}
 
 		/// <summary>Set by every change to the diagram, cleared by saving or loading it.</summary>
 		public bool Dirty { get; set; }
@@ -111,6 +158,11 @@ namespace MindFusion.Diagramming
 
 		/// <summary>Sets the bounds to those of all nodes, widened by the margin; unless
 		/// allowShrink is set, the bounds only grow.</summary>
+		public void ResizeToFitItems(float margin)
+		{
+			ResizeToFitItems(margin, true);
+		}
+
 		public void ResizeToFitItems(float margin, bool allowShrink)
 		{
 			if (nodes.Count == 0)
@@ -131,15 +183,25 @@ namespace MindFusion.Diagramming
 			if (item is DiagramLink)
 				links.AddItem((DiagramLink)item);
 			Invalidate();
+			UndoManager.Record(new Commands.ItemCmd(this, item, false));
 		}
 
 		/// <summary>Takes the item out of the diagram, a node with its links.</summary>
 		internal void Remove(DiagramItem item)
 		{
+			Commands.CompositeCmd step = item is DiagramNode ? UndoManager.StartComposite("Remove") : null;
 			DiagramNode node = item as DiagramNode;
 			if (node != null)
 				foreach (DiagramLink link in node.links.ToArray())
 					Remove(link);
+			if (item.subordinateGroup != null)
+				groups.Remove(item.subordinateGroup);
+			if (node != null)
+				foreach (Group group in groups)
+					group.Detach(node);
+			if (item == activeItem)
+				activeItem = null;
+			item.selected = false;
 			DiagramLink l = item as DiagramLink;
 			if (l != null)
 			{
@@ -152,6 +214,9 @@ namespace MindFusion.Diagramming
 			items.RemoveItem(item);
 			item.Parent = null;
 			Invalidate();
+			UndoManager.Record(new Commands.ItemCmd(this, item, true));
+			if (step != null)
+				step.Execute();
 			if (l != null && LinkDeleted != null)
 				LinkDeleted(this, new LinkEventArgs(l));
 		}
@@ -219,8 +284,12 @@ namespace MindFusion.Diagramming
 		/// <summary>Takes every item out of the diagram.</summary>
 		public void ClearAll()
 		{
-			foreach (DiagramItem item in items.ToArray())
-				Remove(item);
+			UndoManager.Replay(() =>
+			{
+				foreach (DiagramItem item in items.ToArray())
+					Remove(item);
+			});
+			UndoManager.History.Clear();
 		}
 
 		internal void RaiseNodeClicked(DiagramNode node, System.Windows.Forms.MouseButtons button, PointF position)
@@ -230,7 +299,7 @@ namespace MindFusion.Diagramming
 			TableNode table = node as TableNode;
 			int row = 0, column = 0;
 			if (CellClicked != null && table != null && table.CellFromPoint(position, ref row, ref column))
-				CellClicked(this, new CellEventArgs(table[column, row]));
+				CellClicked(this, new CellEventArgs(table, column, row, button, position));
 		}
 		public event NodeEventHandler NodeModified;
 		public event LinkEventHandler LinkCreated;
@@ -276,8 +345,7 @@ namespace MindFusion.Diagramming
 		/// stretched or fitted.</summary>
 		internal static void DrawImage(Canvas canvas, Image image, RectangleF bounds, ImageAlign align)
 		{
-			SizeF size = new SizeF(image.Width * 25.4f / (image.HorizontalResolution > 0 ? image.HorizontalResolution : 96),
-				image.Height * 25.4f / (image.VerticalResolution > 0 ? image.VerticalResolution : 96));
+			SizeF size = ImageSize(image);
 			switch (align)
 			{
 				case ImageAlign.Tile:
@@ -304,11 +372,18 @@ namespace MindFusion.Diagramming
 			}
 		}
 
+		/// <summary>The image's size in millimetres, at 96 pixels per inch where it names no resolution.</summary>
+		internal static SizeF ImageSize(Image image)
+		{
+			return new SizeF(image.Width * 25.4f / (image.HorizontalResolution > 0 ? image.HorizontalResolution : 96),
+				image.Height * 25.4f / (image.VerticalResolution > 0 ? image.VerticalResolution : 96));
+		}
+
 		/// <summary>The topmost node at the point.</summary>
 		internal DiagramNode GetNodeAt(PointF point)
 		{
 			for (int i = items.Count - 1; i >= 0; i--)
-				if (items[i] is DiagramNode && items[i].HitTest(point))
+				if (items[i] is DiagramNode && items[i].Visible && items[i].HitTest(point))
 					return (DiagramNode)items[i];
 			return null;
 		}
@@ -320,21 +395,127 @@ namespace MindFusion.Diagramming
 			if (node != null)
 				return node;
 			for (int i = links.Count - 1; i >= 0; i--)
-				if (links[i].HitTest(point))
+				if (links[i].Visible && links[i].HitTest(point))
 					return links[i];
 			return null;
 		}
 
-		/// <summary>Makes the item the only one selected; null clears the selection. A node
-		/// that was not selected before is activated.</summary>
+		/// <summary>Makes the item the only one selected; null clears the selection. The
+		/// item becomes the active one.</summary>
 		internal void Select(DiagramItem item)
 		{
-			bool activated = item is DiagramNode && !item.Selected;
 			foreach (DiagramItem i in items)
 				i.selected = i == item;
+			ActiveItem = item;
 			Repaint();
-			if (activated && NodeActivated != null)
-				NodeActivated(this, new NodeEventArgs((DiagramNode)item));
+			if (SelectionChanged != null)
+				SelectionChanged(this, EventArgs.Empty);
+		}
+
+		/// <summary>Adds the item to the selection, or takes it out when it is selected,
+		/// making it the active item.</summary>
+		internal void ToggleSelect(DiagramItem item)
+		{
+			item.selected = !item.selected;
+			ActiveItem = item.selected ? item : null;
+			Repaint();
+			if (SelectionChanged != null)
+				SelectionChanged(this, EventArgs.Empty);
+		}
+
+		/// <summary>The item the user works on, the last one selected; setting it raises the
+		/// Activated and Deactivated events.</summary>
+		public DiagramItem ActiveItem
+		{
+			get { return activeItem; }
+			set
+			{
+				if (activeItem == value)
+					return;
+				DiagramItem old = activeItem;
+				activeItem = value;
+				if (old is DiagramNode && NodeDeactivated != null)
+					NodeDeactivated(this, new NodeEventArgs((DiagramNode)old));
+				if (old is DiagramLink && LinkDeactivated != null)
+					LinkDeactivated(this, new LinkEventArgs((DiagramLink)old));
+				if (value is DiagramNode && NodeActivated != null)
+					NodeActivated(this, new NodeEventArgs((DiagramNode)value));
+				if (value is DiagramLink && LinkActivated != null)
+					LinkActivated(this, new LinkEventArgs((DiagramLink)value));
+			}
+		}
+
+		private DiagramItem activeItem;
+
+		public event NodeEventHandler NodeDeactivated;
+		public event LinkEventHandler LinkActivated;
+		public event LinkEventHandler LinkDeactivated;
+		public event EventHandler SelectionChanged;
+		public event NodeEventHandler NodeDoubleClicked;
+
+		/// <summary>Raised for a click on no item.</summary>
+		public event DiagramEventHandler Clicked;
+
+		/// <summary>Raised before the user's link is made; a handler may refuse it.</summary>
+		public event LinkValidationEventHandler LinkCreating;
+
+		/// <summary>Raised before the user edits a cell's text; a handler may refuse.</summary>
+		public event CellValidationEventHandler CellTextEditing;
+
+		/// <summary>Raised while nodes and links whose CustomDraw asks for it are drawn.</summary>
+		public event DrawNodeEventHandler DrawNode;
+		public event DrawLinkEventHandler DrawLink;
+
+		/// <summary>Raised when the user collapses or expands a node's tree.</summary>
+		public event NodeEventHandler TreeCollapsed;
+		public event NodeEventHandler TreeExpanded;
+
+		internal void RaiseClicked(System.Windows.Forms.MouseButtons button, PointF position)
+		{
+			if (Clicked != null)
+				Clicked(this, new DiagramEventArgs(button, position));
+		}
+
+		internal void RaiseNodeDoubleClicked(DiagramNode node, System.Windows.Forms.MouseButtons button, PointF position)
+		{
+			if (NodeDoubleClicked != null)
+				NodeDoubleClicked(this, new NodeEventArgs(node, button, position));
+		}
+
+		internal bool ConfirmLinkCreating(DiagramLink link)
+		{
+			LinkValidationEventArgs e = new LinkValidationEventArgs(link);
+			if (LinkCreating != null)
+				LinkCreating(this, e);
+			return !e.Cancel;
+		}
+
+		internal bool ConfirmCellTextEditing(TableNode table, int column, int row)
+		{
+			CellValidationEventArgs e = new CellValidationEventArgs(table, column, row);
+			if (CellTextEditing != null)
+				CellTextEditing(this, e);
+			return !e.Cancel;
+		}
+
+		internal void RaiseTreeCollapsed(DiagramNode node, bool expanded)
+		{
+			NodeEventHandler handler = expanded ? TreeExpanded : TreeCollapsed;
+			if (handler != null)
+				handler(this, new NodeEventArgs(node));
+		}
+
+		/// <summary>Lets the DrawNode handlers draw the node.</summary>
+		internal void RaiseDrawNode(Canvas canvas, DiagramNode node, bool shadow)
+		{
+			if (DrawNode != null)
+				canvas.DrawCustom(node.Bounds, g => DrawNode(this, new DrawNodeEventArgs(g, node, node.Bounds, shadow)));
+		}
+
+		internal void RaiseDrawLink(Canvas canvas, DiagramLink link, bool shadow)
+		{
+			if (DrawLink != null)
+				canvas.DrawCustom(link.GetBounds(), g => DrawLink(this, new DrawLinkEventArgs(g, link, shadow)));
 		}
 
 		internal event EventHandler Changed;
@@ -371,7 +552,8 @@ namespace MindFusion.Diagramming
 			if (DrawBackground != null)
 				canvas.DrawCustom(bounds, g => DrawBackground(this, new DiagramEventArgs(g)));
 			foreach (DiagramItem item in items)
-				item.Draw(canvas, options);
+				if (item.Visible)
+					item.Draw(canvas, options);
 		}
 
 		private const float GridSize = 4;
@@ -421,10 +603,39 @@ namespace MindFusion.Diagramming
 			}
 		}
 
+		public DiagramNodeCollection Nodes
+		{
+			get
+			{
+				DiagramNodeCollection selected = new DiagramNodeCollection();
+				foreach (DiagramNode node in diagram.Nodes)
+					if (node.Selected)
+						selected.Add(node);
+				return selected;
+			}
+		}
+
+		public DiagramLinkCollection Links
+		{
+			get
+			{
+				DiagramLinkCollection selected = new DiagramLinkCollection();
+				foreach (DiagramLink link in diagram.Links)
+					if (link.Selected)
+						selected.Add(link);
+				return selected;
+			}
+		}
+
+		public void Clear()
+		{
+			diagram.Select(null);
+		}
+
 		private Diagram diagram;
 	}
 
-	public class Factory
+	public partial class Factory
 	{
 		internal Factory(Diagram diagram)
 		{
@@ -434,6 +645,11 @@ namespace MindFusion.Diagramming
 		public ShapeNode CreateShapeNode(float x, float y, float width, float height)
 		{
 			return Add(new ShapeNode(diagram), x, y, width, height);
+		}
+
+		public ShapeNode CreateShapeNode(PointF location, SizeF size)
+		{
+			return CreateShapeNode(location.X, location.Y, size.Width, size.Height);
 		}
 
 		public ShapeNode CreateShapeNode(RectangleF bounds)

@@ -10,7 +10,9 @@ namespace MindFusion.Diagramming
 		DrawAndEdit,
 		DrawLinks,
 		DrawControls,
-		Design
+		Design,
+		DrawTables,
+		DrawContainers
 	}
 
 	public enum RenderTarget
@@ -31,6 +33,16 @@ namespace MindFusion.Diagramming
 		{
 			this.graphics = graphics;
 		}
+
+		internal DiagramEventArgs(System.Windows.Forms.MouseButtons button, PointF position)
+		{
+			MouseButton = button;
+			MousePosition = position;
+		}
+
+		/// <summary>The button of a click on the diagram, and where it was in diagram units.</summary>
+		public System.Windows.Forms.MouseButtons MouseButton { get; private set; }
+		public PointF MousePosition { get; private set; }
 
 		/// <summary>Draws in diagram units.</summary>
 		public Graphics Graphics
@@ -73,17 +85,114 @@ namespace MindFusion.Diagramming
 
 	public class CellEventArgs : EventArgs
 	{
-		internal CellEventArgs(Cell cell)
+		internal CellEventArgs(TableNode table, int column, int row)
 		{
-			this.cell = cell;
+			Table = table;
+			Column = column;
+			Row = row;
 		}
 
-		public Cell Cell
+		internal CellEventArgs(TableNode table, int column, int row, System.Windows.Forms.MouseButtons button, PointF position)
+			: this(table, column, row)
 		{
-			get { return cell; }
+			MouseButton = button;
+			MousePosition = position;
 		}
 
-		private Cell cell;
+		public TableNode Table { get; private set; }
+		public int Column { get; private set; }
+		public int Row { get; private set; }
+		public System.Windows.Forms.MouseButtons MouseButton { get; private set; }
+		public PointF MousePosition { get; private set; }
+	}
+
+	/// <summary>Asks whether the user may edit the cell's text.</summary>
+	public class CellValidationEventArgs : CellEventArgs
+	{
+		internal CellValidationEventArgs(TableNode table, int column, int row)
+			: base(table, column, row)
+		{
+		}
+
+		public bool Cancel { get; set; }
+	}
+
+	public delegate void CellValidationEventHandler(object sender, CellValidationEventArgs e);
+
+	/// <summary>Lets a handler draw a node: over what the diagram drew (CustomDraw.Additional),
+	/// instead of it (Full), or its shadow (ShadowOnly, with Shadow set).</summary>
+	public class DrawNodeEventArgs : EventArgs
+	{
+		internal DrawNodeEventArgs(Graphics graphics, DiagramNode node, RectangleF bounds, bool shadow)
+		{
+			Graphics = graphics;
+			Node = node;
+			Bounds = bounds;
+			Shadow = shadow;
+		}
+
+		/// <summary>Draws in diagram units.</summary>
+		public Graphics Graphics { get; private set; }
+		public DiagramNode Node { get; private set; }
+		public RectangleF Bounds { get; private set; }
+		public bool Shadow { get; private set; }
+	}
+
+	public delegate void DrawNodeEventHandler(object sender, DrawNodeEventArgs e);
+
+	public class DrawLinkEventArgs : EventArgs
+	{
+		internal DrawLinkEventArgs(Graphics graphics, DiagramLink link, bool shadow)
+		{
+			Graphics = graphics;
+			Link = link;
+			Shadow = shadow;
+			Points = new System.Collections.Generic.List<PointF>(link.ControlPoints);
+		}
+
+		public Graphics Graphics { get; private set; }
+		public DiagramLink Link { get; private set; }
+		public bool Shadow { get; private set; }
+		public System.Collections.Generic.List<PointF> Points { get; private set; }
+	}
+
+	public delegate void DrawLinkEventHandler(object sender, DrawLinkEventArgs e);
+
+	/// <summary>What is drawn by DrawNode and DrawLink handlers.</summary>
+	public enum CustomDraw
+	{
+		None,
+		Additional,
+		Full,
+		ShadowOnly
+	}
+
+	/// <summary>Lets a handler write an item's tag into the XML element that stands for it,
+	/// and read it back.</summary>
+	public class SerializeTagEventArgs : EventArgs
+	{
+		internal SerializeTagEventArgs(object item, System.Xml.XmlElement representation)
+		{
+			Object = item;
+			Representation = representation;
+			Context = new XmlPersistContext(representation.OwnerDocument);
+		}
+
+		public object Object { get; private set; }
+		public System.Xml.XmlElement Representation { get; private set; }
+		public XmlPersistContext Context { get; private set; }
+	}
+
+	public delegate void SerializeTagEventHandler(object sender, SerializeTagEventArgs e);
+
+	public class XmlPersistContext
+	{
+		internal XmlPersistContext(System.Xml.XmlDocument document)
+		{
+			XmlDocument = document;
+		}
+
+		public System.Xml.XmlDocument XmlDocument { get; private set; }
 	}
 
 	public delegate void CellEventHandler(object sender, CellEventArgs e);
@@ -155,7 +264,8 @@ namespace MindFusion.Diagramming
 	public enum HandlesStyle
 	{
 		Round,
-		Edges
+		Edges,
+		InvisibleMove
 	}
 
 	/// <summary>The handles by which the user may change a node.</summary>
@@ -172,7 +282,9 @@ namespace MindFusion.Diagramming
 		ResizeBottomLeft = 64,
 		ResizeMiddleLeft = 128,
 		Move = 256,
-		All = 511
+		All = 511,
+		Rotate = 512,
+		Expander = 1024
 	}
 
 	public enum DirectionConstraint
@@ -192,7 +304,8 @@ namespace MindFusion.Diagramming
 	public enum LinkStyle
 	{
 		Polyline,
-		Cascading
+		Cascading,
+		Bezier
 	}
 
 	/// <summary>The shape drawn at a link's destination.</summary>
@@ -201,7 +314,8 @@ namespace MindFusion.Diagramming
 		Arrow,
 		LineEnds,
 		Diamond,
-		None
+		None,
+		PointerArrow
 	}
 
 	public enum ColumnStyle
@@ -214,7 +328,8 @@ namespace MindFusion.Diagramming
 	public enum CellFrameStyle
 	{
 		Simple,
-		None
+		None,
+		Solid
 	}
 
 	/// <summary>Whether nodes cast shadows.</summary>
@@ -245,6 +360,45 @@ namespace MindFusion.Diagramming
 	{
 		/// <summary>Links come in at the top and go out at the bottom.</summary>
 		public static readonly AnchorPattern TopInBottomOut = new AnchorPattern();
+
+		private AnchorPattern()
+		{
+		}
+
+		/// <summary>Links end at the given points of the node or row.</summary>
+		public AnchorPattern(AnchorPoint[] points)
+		{
+			Points = points;
+		}
+
+		public AnchorPoint[] Points { get; private set; }
+	}
+
+	/// <summary>A point where links may end, in percent of the node's or row's width and
+	/// height, with the mark drawn there.</summary>
+	public class AnchorPoint
+	{
+		public AnchorPoint(float x, float y, bool allowIncoming, bool allowOutgoing, Color color, int markStyle)
+		{
+			X = x;
+			Y = y;
+			AllowIncoming = allowIncoming;
+			AllowOutgoing = allowOutgoing;
+			Color = color;
+			MarkStyle = markStyle;
+		}
+
+		public float X { get; private set; }
+		public float Y { get; private set; }
+		public bool AllowIncoming { get; private set; }
+		public bool AllowOutgoing { get; private set; }
+		public Color Color { get; private set; }
+		public int MarkStyle { get; private set; }
+
+		public AnchorPoint Clone()
+		{
+			return (AnchorPoint)MemberwiseClone();
+		}
 	}
 
 	public enum MouseButtonActions
@@ -268,7 +422,36 @@ namespace MindFusion.Diagramming
 
 	public enum ModificationStart
 	{
-		SelectedOnly
+		SelectedOnly,
+		AutoHandles
+	}
+
+	public enum TableStyle
+	{
+		Rectangle,
+		RoundedRectangle
+	}
+
+	/// <summary>Whether items may leave the diagram's bounds.</summary>
+	public enum RestrictToBounds
+	{
+		None,
+		InsideOnly
+	}
+
+	/// <summary>Which items the mouse hits first where nodes and links overlap.</summary>
+	public enum HitTestPriority
+	{
+		ZOrder,
+		NodesBeforeLinks
+	}
+
+	/// <summary>In which directions the diagram's bounds grow to hold its items.</summary>
+	public enum AutoResize
+	{
+		None,
+		RightAndDown,
+		AllDirections
 	}
 
 	/// <summary>The directions in which Route starts and ends links.</summary>

@@ -170,8 +170,8 @@ namespace MindFusion.Diagramming.Export
 			string href;
 			if (fileName != null)
 			{
-				href = Path.GetFileNameWithoutExtension(fileName) + "_" + ++images + ".png";
-				image.Save(Path.Combine(Path.GetDirectoryName(Path.GetFullPath(fileName)), href), ImageFormat.Png);
+				href = System.IO.Path.GetFileNameWithoutExtension(fileName) + "_" + ++images + ".png";
+				image.Save(System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(fileName)), href), ImageFormat.Png);
 			}
 			else
 			{

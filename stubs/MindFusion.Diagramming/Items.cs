@@ -1,6 +1,7 @@
 // Stand-in for the diagramming library's items: the base item, nodes with bounds that
 // carry their attached nodes along, and shape nodes that draw a Shape with text.
 using System.Collections.Generic;
+using System.Linq;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 
@@ -26,6 +27,34 @@ namespace MindFusion.Diagramming
 		public object Tag { get; set; }
 
 		internal Diagram Parent { get; set; }
+
+		/// <summary>The group whose main item this is, if any.</summary>
+		public Group SubordinateGroup
+		{
+			get { return subordinateGroup; }
+		}
+
+		internal Group subordinateGroup;
+
+		/// <summary>Hidden items are neither drawn nor hit by the mouse.</summary>
+		public bool Visible
+		{
+			get { return visible; }
+			set { visible = value; Repaint(); }
+		}
+
+		private bool visible = true;
+
+		/// <summary>The item's place in the drawing order, 0 at the bottom.</summary>
+		public int ZIndex
+		{
+			get { return Parent == null ? 0 : Parent.Items.IndexOf(this); }
+			set
+			{
+				if (Parent != null)
+					Parent.Items.Move(this, value);
+			}
+		}
 
 		internal void Repaint()
 		{
@@ -70,19 +99,18 @@ namespace MindFusion.Diagramming
 			}
 		}
 
-		/// <summary>The group of nodes attached to this one, if any.</summary>
-		public Group SubordinateGroup
-		{
-			get { return subordinateGroup; }
-		}
-
 		/// <summary>Attaches this node to the given point of another node, which
 		/// carries it along when it moves.</summary>
 		public void AttachTo(DiagramNode node, AttachToNode attachTo)
 		{
-			if (node.subordinateGroup == null)
-				node.subordinateGroup = new Group(node);
-			node.subordinateGroup.Attach(this, attachTo);
+			Group group = node.SubordinateGroup ?? node.Parent.Factory.CreateGroup(node);
+			group.Attach(this, attachTo);
+		}
+
+		/// <summary>The group this node is attached to, if any.</summary>
+		public Group MasterGroup
+		{
+			get { return Parent == null ? null : Parent.Groups.FirstOrDefault(g => g.AttachedNodes.Contains(this)); }
 		}
 
 		public MindFusion.Drawing.Brush Brush { get; set; }
@@ -104,6 +132,12 @@ namespace MindFusion.Diagramming
 			get { return constraints; }
 		}
 
+		/// <summary>How far the shadow falls from the node.</summary>
+		internal virtual SizeF ShadowOffset
+		{
+			get { return new SizeF(Parent.ShadowOffsetX, Parent.ShadowOffsetY); }
+		}
+
 		/// <summary>The colour of the node's shadow; Color.Empty takes the diagram's.</summary>
 		public Color ShadowColor { get; set; }
 
@@ -116,17 +150,23 @@ namespace MindFusion.Diagramming
 		internal void DrawFrame(Canvas canvas, RenderOptions options, GraphicsPath path)
 		{
 			Color shadow = ShadowColor.IsEmpty ? Parent.ShadowColor : ShadowColor;
+			IEffectsProvider effects = Parent.EffectsProvider;
 			if (options.Shadows && shadow.A > 0 && Parent.ShadowsStyle != ShadowsStyle.None)
 			{
 				using (GraphicsPath offset = (GraphicsPath)path.Clone())
 				{
-					offset.Transform(new Matrix(1, 0, 0, 1, Parent.ShadowOffsetX, Parent.ShadowOffsetY));
-					canvas.FillPath(shadow, offset);
+					offset.Transform(new Matrix(1, 0, 0, 1, ShadowOffset.Width, ShadowOffset.Height));
+					if (Parent.EnableShadowEffects && effects != null)
+						canvas.DrawCustom(offset.GetBounds(), g => effects.DrawShadow(g, offset, shadow));
+					else
+						canvas.FillPath(shadow, offset);
 				}
 			}
 			if (options.Interior && Brush != null)
 				canvas.FillPath(Brush, path);
-			canvas.DrawPath(Pen.Color, path);
+			if (options.Interior && Parent.EnableEmbossEffects && effects != null)
+				canvas.DrawCustom(path.GetBounds(), g => effects.DrawEmboss(g, path));
+			canvas.DrawPath(Pen, path);
 		}
 
 		public DiagramLinkCollection OutgoingLinks
@@ -151,7 +191,6 @@ namespace MindFusion.Diagramming
 		internal List<DiagramLink> links = new List<DiagramLink>();
 
 		private RectangleF bounds;
-		private Group subordinateGroup;
 		private NodeConstraints constraints = new NodeConstraints();
 	}
 
@@ -159,68 +198,6 @@ namespace MindFusion.Diagramming
 	{
 		/// <summary>The only direction in which the user may move the node.</summary>
 		public DirectionConstraint MoveDirection { get; set; }
-	}
-
-	/// <summary>Nodes attached to a main node, each kept at its offset from a point of
-	/// the main node's bounds.</summary>
-	public partial class Group
-	{
-		internal Group(DiagramNode mainItem)
-		{
-			this.mainItem = mainItem;
-		}
-
-		internal void Attach(DiagramNode node, AttachToNode attachTo)
-		{
-			PointF point = AnchorPoint(mainItem.Bounds, attachTo);
-			attachments.Add(new Attachment
-			{
-				Node = node,
-				AttachTo = attachTo,
-				Offset = new SizeF(node.Bounds.X - point.X, node.Bounds.Y - point.Y)
-			});
-		}
-
-		internal void Update()
-		{
-			foreach (Attachment a in attachments)
-			{
-				PointF point = AnchorPoint(mainItem.Bounds, a.AttachTo);
-				RectangleF r = a.Node.Bounds;
-				a.Node.Bounds = new RectangleF(point + a.Offset, r.Size);
-			}
-		}
-
-		private static PointF AnchorPoint(RectangleF r, AttachToNode attachTo)
-		{
-			switch (attachTo)
-			{
-				case AttachToNode.TopLeft: return new PointF(r.Left, r.Top);
-				case AttachToNode.TopCenter: return new PointF(r.Left + r.Width / 2, r.Top);
-				case AttachToNode.TopRight: return new PointF(r.Right, r.Top);
-				case AttachToNode.MiddleRight: return new PointF(r.Right, r.Top + r.Height / 2);
-				case AttachToNode.BottomRight: return new PointF(r.Right, r.Bottom);
-				case AttachToNode.BottomCenter: return new PointF(r.Left + r.Width / 2, r.Bottom);
-				case AttachToNode.BottomLeft: return new PointF(r.Left, r.Bottom);
-				default: return new PointF(r.Left, r.Top + r.Height / 2);
-			}
-		}
-
-		/// <summary>Lets the node go its own way again.</summary>
-		public void Detach(DiagramNode node)
-		{
-			attachments.RemoveAll(a => a.Node == node);
-		}
-
-		private class Attachment
-		{
-			public DiagramNode Node;
-			public AttachToNode AttachTo;
-			public SizeF Offset;
-		}
-
-		private DiagramNode mainItem;
-		private List<Attachment> attachments = new List<Attachment>();
 	}
 
 	public partial class ShapeNode : DiagramNode
@@ -231,6 +208,38 @@ namespace MindFusion.Diagramming
 			Brush = diagram.ShapeBrush;
 			Pen = new MindFusion.Drawing.Pen(diagram.ShapePen.Color);
 			Font = diagram.Font;
+			CustomDraw = diagram.ShapeCustomDraw;
+			ShadowOffsetX = diagram.ShadowOffsetX;
+			ShadowOffsetY = diagram.ShadowOffsetY;
+		}
+
+		/// <summary>What the diagram's DrawNode handlers draw for this node.</summary>
+		public CustomDraw CustomDraw { get; set; }
+
+		public float ShadowOffsetX { get; set; }
+		public float ShadowOffsetY { get; set; }
+
+		internal override SizeF ShadowOffset
+		{
+			get { return new SizeF(ShadowOffsetX, ShadowOffsetY); }
+		}
+
+		/// <summary>Shown by the view when the mouse rests on the node.</summary>
+		public string ToolTip { get; set; } = "";
+
+		/// <summary>Whether the image and the text turn with the node's rotation; the
+		/// stand-in draws nodes unrotated.</summary>
+		public bool RotateImage { get; set; }
+		public bool RotateText { get; set; }
+
+		/// <summary>Sizes the node to its image at the image's size in millimetres, keeping
+		/// its top left corner.</summary>
+		public void ResizeToFitImage()
+		{
+			if (image == null)
+				return;
+			SizeF size = Diagram.ImageSize(image);
+			Bounds = new RectangleF(Bounds.Location, size);
 		}
 
 		public Shape Shape
@@ -288,6 +297,13 @@ namespace MindFusion.Diagramming
 
 		internal override void Draw(Canvas canvas, RenderOptions options)
 		{
+			if (CustomDraw == CustomDraw.Full)
+			{
+				Parent.RaiseDrawNode(canvas, this, false);
+				return;
+			}
+			if (CustomDraw == CustomDraw.ShadowOnly && options.Shadows)
+				Parent.RaiseDrawNode(canvas, this, true);
 			if (!Transparent)
 			{
 				using (GraphicsPath path = Shape.CreatePath(Bounds))
@@ -300,6 +316,8 @@ namespace MindFusion.Diagramming
 				Diagram.DrawImage(canvas, image, Bounds, ImageAlign);
 			if (!string.IsNullOrEmpty(text))
 				canvas.DrawText(text, EnableStyledText, Font, TextColor, PolygonalTextLayout ? InnerRect() : Shape.GetTextRect(Bounds), TextFormat);
+			if (CustomDraw == CustomDraw.Additional)
+				Parent.RaiseDrawNode(canvas, this, false);
 		}
 
 		/// <summary>The largest rectangle centred in the bounds whose corners lie inside

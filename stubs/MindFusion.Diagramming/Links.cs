@@ -20,6 +20,8 @@ namespace MindFusion.Diagramming
 			origin.links.Add(this);
 			destination.links.Add(this);
 			HeadShape = diagram.LinkHeadShape;
+			Pen = (MindFusion.Drawing.Pen)diagram.LinkPen.Clone();
+			HeadPen = (MindFusion.Drawing.Pen)diagram.LinkPen.Clone();
 			Brush = diagram.LinkBrush;
 			Style = diagram.LinkStyle;
 			cascadeOrientation = diagram.LinkCascadeOrientation;
@@ -56,7 +58,48 @@ namespace MindFusion.Diagramming
 			Repaint();
 		}
 
-		public MindFusion.Drawing.Pen Pen { get; set; } = new MindFusion.Drawing.Pen(Color.Black);
+		/// <summary>Gives the link the style and number of segments between its ends; a
+		/// cascade starts across the orientation, its middle segment at the compact factor
+		/// of the way from the origin.</summary>
+		internal void Reshape(LinkStyle style, int segments, bool horizontal, float compact = 0.5f)
+		{
+			Style = style;
+			points.RemoveRange(1, points.Count - 2);
+			UpdateEnds();
+			PointF start = points[0], end = points[1];
+			if (style == LinkStyle.Polyline || segments < 2)
+			{
+				if (segments > 1)
+					SegmentCount = (short)segments;
+				return;
+			}
+			points.Clear();
+			points.Add(start);
+			if (style == LinkStyle.Bezier || segments >= 3)
+			{
+				float middle = horizontal ? start.X + (end.X - start.X) * compact : start.Y + (end.Y - start.Y) * compact;
+				points.Add(horizontal ? new PointF(middle, start.Y) : new PointF(start.X, middle));
+				points.Add(horizontal ? new PointF(middle, end.Y) : new PointF(end.X, middle));
+			}
+			else
+				points.Add(horizontal ? new PointF(end.X, start.Y) : new PointF(start.X, end.Y));
+			points.Add(end);
+			Repaint();
+		}
+
+		public MindFusion.Drawing.Pen Pen { get; set; }
+
+		/// <summary>Outlines the arrowhead.</summary>
+		public MindFusion.Drawing.Pen HeadPen { get; set; }
+
+		/// <summary>Drawn at the middle of the link.</summary>
+		public string Text { get; set; } = "";
+
+		/// <summary>What the diagram's DrawLink handlers draw for this link.</summary>
+		public CustomDraw CustomDraw { get; set; }
+
+		/// <summary>The rows of table ends the link starts and ends at; -1 for the table as a whole.</summary>
+		internal int OriginIndex = -1, DestinationIndex = -1;
 
 		public DiagramNode Origin
 		{
@@ -119,6 +162,8 @@ namespace MindFusion.Diagramming
 				points.Add(startHorizontal ? new PointF(end.X, start.Y) : new PointF(start.X, end.Y));
 			points.Add(end);
 			Repaint();
+			if (subordinateGroup != null)
+				subordinateGroup.Update();
 		}
 
 		/// <summary>Redraws the link along its control points as they were set.</summary>
@@ -141,6 +186,8 @@ namespace MindFusion.Diagramming
 			if (Style == LinkStyle.Cascading && last >= 2 && Parent != null && Parent.DynamicLinks)
 				Cascade(last);
 			Repaint();
+			if (subordinateGroup != null)
+				subordinateGroup.Update();
 		}
 
 		private static PointF Center(RectangleF r)
@@ -187,11 +234,30 @@ namespace MindFusion.Diagramming
 
 		internal override void Draw(Canvas canvas, RenderOptions options)
 		{
+			if (CustomDraw == CustomDraw.Full)
+			{
+				Parent.RaiseDrawLink(canvas, this, false);
+				return;
+			}
 			using (GraphicsPath path = new GraphicsPath())
 			{
 				path.AddLines(points.ToArray());
-				canvas.DrawPath(Pen.Color, path);
+				canvas.DrawPath(Pen, path);
 			}
+			if (!string.IsNullOrEmpty(Text))
+			{
+				int middle = (points.Count - 1) / 2;
+				PointF a = points[middle], b = points[middle + 1];
+				PointF center = new PointF((a.X + b.X) / 2, (a.Y + b.Y) / 2);
+				canvas.DrawText(Text, false, Parent.Font, Color.Black, new RectangleF(center.X - 20, center.Y - 5, 40, 5));
+			}
+			DrawHead(canvas);
+			if (CustomDraw == CustomDraw.Additional)
+				Parent.RaiseDrawLink(canvas, this, false);
+		}
+
+		private void DrawHead(Canvas canvas)
+		{
 			PointF end = points[points.Count - 1], from = points[points.Count - 2];
 			float dx = end.X - from.X, dy = end.Y - from.Y;
 			float length = (float)Math.Sqrt(dx * dx + dy * dy);
@@ -207,18 +273,20 @@ namespace MindFusion.Diagramming
 				{
 					head.AddLine(left, end);
 					head.AddLine(end, right);
-					canvas.DrawPath(Pen.Color, head);
+					canvas.DrawPath(HeadPen, head);
 					return;
 				}
-				if (HeadShape == ArrowHead.Diamond)
+				if (HeadShape == ArrowHead.PointerArrow)
+					head.AddPolygon(new PointF[] { end, left, new PointF(end.X - dx / 2, end.Y - dy / 2), right });
+				else if (HeadShape == ArrowHead.Diamond)
 					head.AddPolygon(new PointF[] { end, left, new PointF(end.X - 2 * dx, end.Y - 2 * dy), right });
 				else
 					head.AddPolygon(new PointF[] { end, left, right });
 				if (HeadShape == ArrowHead.Diamond && Brush != null)
 					canvas.FillPath(Brush, head);
 				else
-					canvas.FillPath(Pen.Color, head);
-				canvas.DrawPath(Pen.Color, head);
+					canvas.FillPath(HeadPen.Color, head);
+				canvas.DrawPath(HeadPen, head);
 			}
 		}
 

@@ -44,25 +44,60 @@ namespace MindFusion.Diagramming
 
 		internal XmlDocument CreateXml()
 		{
+			return CopyXml(items.ToList());
+		}
+
+		/// <summary>A document of the given items only, links naming nodes by their index in
+		/// the list.</summary>
+		internal XmlDocument CopyXml(List<DiagramItem> list)
+		{
+			savedItems = list;
 			XmlDocument document = new XmlDocument();
 			XmlElement root = document.CreateElement("Diagram");
 			document.AppendChild(root);
 			root.SetAttribute("Bounds", Xml.Format(bounds));
-			foreach (DiagramItem item in items)
+			root.SetAttribute("MeasureUnit", MeasureUnit.ToString());
+			foreach (DiagramItem item in list)
 			{
 				XmlElement element = document.CreateElement(item.GetType().Name);
 				item.Save(element);
 				root.AppendChild(element);
+				if (SerializeTag != null)
+					SerializeTag(this, new SerializeTagEventArgs(item, (XmlElement)element.AppendChild(document.CreateElement("Tag"))));
 			}
+			savedItems = null;
 			return document;
 		}
+
+		/// <summary>The items being saved, which links and groups name by index.</summary>
+		internal List<DiagramItem> savedItems;
 
 		/// <summary>Replaces the items with those of the document.</summary>
 		internal void LoadXml(XmlDocument document)
 		{
+			UndoManager.Replay(() => ReadXml(document));
+			UndoManager.History.Clear();
+		}
+
+		private void ReadXml(XmlDocument document)
+		{
 			ClearAll();
 			XmlElement root = document.DocumentElement;
 			Bounds = Xml.ParseRect(root.GetAttribute("Bounds"));
+			if (root.HasAttribute("MeasureUnit"))
+				MeasureUnit = (GraphicsUnit)Enum.Parse(typeof(GraphicsUnit), root.GetAttribute("MeasureUnit"));
+			ReadItems(root, 0, 0);
+			Dirty = false;
+		}
+
+		/// <summary>Adds the items of a copied document, moved by the offset.</summary>
+		internal List<DiagramItem> PasteXml(XmlDocument document, float dx, float dy)
+		{
+			return ReadItems(document.DocumentElement, dx, dy);
+		}
+
+		private List<DiagramItem> ReadItems(XmlElement root, float dx, float dy)
+		{
 			List<DiagramItem> loaded = new List<DiagramItem>();
 			foreach (XmlElement element in root.ChildNodes.OfType<XmlElement>())
 			{
@@ -82,16 +117,40 @@ namespace MindFusion.Diagramming
 					default: throw new XmlException("Unknown item " + element.Name);
 				}
 				item.Load(element);
+				DiagramNode node = item as DiagramNode;
+				if (node != null)
+					node.Bounds = new RectangleF(node.Bounds.X + dx, node.Bounds.Y + dy, node.Bounds.Width, node.Bounds.Height);
+				DiagramLink link = item as DiagramLink;
+				if (link != null)
+					for (int i = 0; i < link.ControlPoints.Count; i++)
+						link.ControlPoints[i] = new PointF(link.ControlPoints[i].X + dx, link.ControlPoints[i].Y + dy);
 				Add(item);
 				loaded.Add(item);
+				XmlElement tag = element["Tag"];
+				if (tag != null && DeserializeTag != null)
+					DeserializeTag(this, new SerializeTagEventArgs(item, tag));
 			}
-			// Attachments name nodes that may come after their main node.
-			foreach (XmlElement attach in root.SelectNodes("*/Attach"))
-				((DiagramNode)loaded[int.Parse(attach.GetAttribute("Node"))]).AttachTo(
-					(DiagramNode)loaded[IndexOf(root, (XmlElement)attach.ParentNode)],
-					(AttachToNode)Enum.Parse(typeof(AttachToNode), attach.GetAttribute("To")));
-			Dirty = false;
+			if (LoadControl != null)
+				foreach (XmlElement element in root.SelectNodes("ControlNode[@ControlData]"))
+					LoadControl((ControlNode)loaded[IndexOf(root, element)], Convert.FromBase64String(element.GetAttribute("ControlData")));
+			// Groups name nodes that may come after their main item.
+			foreach (XmlElement group in root.SelectNodes("*/Group"))
+				Factory.CreateGroup(loaded[IndexOf(root, (XmlElement)group.ParentNode)]).Load(group, loaded);
+			return loaded;
 		}
+
+		/// <summary>Raised for each item saved or loaded, to write its tag into the item's Tag
+		/// element or to read it back.</summary>
+		public event SerializeTagEventHandler SerializeTag;
+		public event SerializeTagEventHandler DeserializeTag;
+
+		/// <summary>Set by a view while it saves or loads: the state of a hosted control as
+		/// bytes, and back.</summary>
+		internal Func<ControlNode, byte[]> SaveControl;
+		internal Action<ControlNode, byte[]> LoadControl;
+
+		/// <summary>Set by a view: paints a control node, answering whether it did.</summary>
+		internal Func<Canvas, ControlNode, bool> PaintControl;
 
 		private static int IndexOf(XmlElement root, XmlElement child)
 		{
@@ -151,13 +210,17 @@ namespace MindFusion.Diagramming
 		internal virtual void Save(XmlElement element)
 		{
 			element.SetAttribute("Locked", Locked.ToString());
+			element.SetAttribute("Visible", Visible.ToString());
 			if (Tag != null && Tag.GetType().IsSerializable)
 				element.SetAttribute("Tag", Xml.Serialize(Tag));
+			if (subordinateGroup != null)
+				subordinateGroup.Save(element);
 		}
 
 		internal virtual void Load(XmlElement element)
 		{
 			Locked = bool.Parse(element.GetAttribute("Locked"));
+			Visible = element.GetAttribute("Visible") != "False";
 			if (element.HasAttribute("Tag"))
 				Tag = Xml.Deserialize(element.GetAttribute("Tag"));
 		}
@@ -176,8 +239,6 @@ namespace MindFusion.Diagramming
 				element.SetAttribute("Brush", Brush.Format());
 			if (Font != null)
 				element.SetAttribute("Font", new FontConverter().ConvertToInvariantString(Font));
-			if (subordinateGroup != null)
-				subordinateGroup.Save(element);
 		}
 
 		internal override void Load(XmlElement element)
@@ -195,34 +256,32 @@ namespace MindFusion.Diagramming
 		}
 	}
 
-	public partial class Group
-	{
-		/// <summary>Writes an Attach element per attached node, naming it by its index.</summary>
-		internal void Save(XmlElement element)
-		{
-			foreach (Attachment a in attachments)
-			{
-				XmlElement attach = element.OwnerDocument.CreateElement("Attach");
-				attach.SetAttribute("Node", a.Node.Parent.Items.IndexOf(a.Node).ToString());
-				attach.SetAttribute("To", a.AttachTo.ToString());
-				element.AppendChild(attach);
-			}
-		}
-	}
-
 	public partial class TableNode
 	{
 		internal override void Save(XmlElement element)
 		{
 			base.Save(element);
 			element.SetAttribute("Caption", Caption);
-			element.SetAttribute("Columns", Columns.Count.ToString());
+			element.SetAttribute("CaptionHeight", Xml.Format(CaptionHeight));
 			element.SetAttribute("RowHeight", Xml.Format(RowHeight));
-			for (int r = 0; r < RowCount; r++)
+			element.SetAttribute("Style", Style.ToString());
+			foreach (Column column in Columns)
+			{
+				XmlElement c = element.OwnerDocument.CreateElement("Column");
+				c.SetAttribute("Style", column.ColumnStyle.ToString());
+				c.SetAttribute("Width", Xml.Format(column.Width));
+				element.AppendChild(c);
+			}
+			foreach (Row r in Rows)
 			{
 				XmlElement row = element.OwnerDocument.CreateElement("Row");
-				for (int c = 0; c < Columns.Count; c++)
-					row.AppendChild(element.OwnerDocument.CreateElement("Cell")).InnerText = this[c, r].Text;
+				row.SetAttribute("Header", r.Header.ToString());
+				foreach (TableCell cell in r.Cells)
+				{
+					XmlElement c = (XmlElement)row.AppendChild(element.OwnerDocument.CreateElement("Cell"));
+					c.InnerText = cell.Text;
+					c.SetAttribute("Span", cell.ColumnSpan + "," + cell.RowSpan);
+				}
 				element.AppendChild(row);
 			}
 		}
@@ -231,18 +290,29 @@ namespace MindFusion.Diagramming
 		{
 			base.Load(element);
 			Caption = element.GetAttribute("Caption");
+			CaptionHeight = Xml.ParseFloats(element.GetAttribute("CaptionHeight"))[0];
 			RowHeight = Xml.ParseFloats(element.GetAttribute("RowHeight"))[0];
-			Columns.Clear();
-			for (int c = int.Parse(element.GetAttribute("Columns")); c > 0; c--)
-				Columns.Add(new Column());
-			while (RowCount > 0)
-				DeleteRow(0);
+			Style = (TableStyle)Enum.Parse(typeof(TableStyle), element.GetAttribute("Style"));
+			XmlNodeList columns = element.SelectNodes("Column");
+			RedimTable(columns.Count, 0);
+			for (int c = 0; c < columns.Count; c++)
+			{
+				XmlElement column = (XmlElement)columns[c];
+				Columns[c].ColumnStyle = (ColumnStyle)Enum.Parse(typeof(ColumnStyle), column.GetAttribute("Style"));
+				Columns[c].Width = Xml.ParseFloats(column.GetAttribute("Width"))[0];
+			}
 			foreach (XmlElement row in element.SelectNodes("Row"))
 			{
-				InsertRow(RowCount);
+				int r = AddRow();
+				Rows[r].Header = bool.Parse(row.GetAttribute("Header"));
 				int c = 0;
 				foreach (XmlElement cell in row.SelectNodes("Cell"))
-					this[c++, RowCount - 1].Text = cell.InnerText;
+				{
+					float[] span = Xml.ParseFloats(cell.GetAttribute("Span"));
+					this[c, r].Text = cell.InnerText;
+					this[c, r].ColumnSpan = (int)span[0];
+					this[c++, r].RowSpan = (int)span[1];
+				}
 			}
 		}
 	}
@@ -256,6 +326,7 @@ namespace MindFusion.Diagramming
 			element.SetAttribute("Text", Text);
 			element.SetAttribute("Transparent", Transparent.ToString());
 			element.SetAttribute("TextAlignment", TextFormat.Alignment + "," + TextFormat.LineAlignment);
+			element.SetAttribute("CustomDraw", CustomDraw.ToString());
 		}
 
 		internal override void Load(XmlElement element)
@@ -267,6 +338,8 @@ namespace MindFusion.Diagramming
 			string[] alignment = element.GetAttribute("TextAlignment").Split(',');
 			TextFormat.Alignment = (StringAlignment)Enum.Parse(typeof(StringAlignment), alignment[0]);
 			TextFormat.LineAlignment = (StringAlignment)Enum.Parse(typeof(StringAlignment), alignment[1]);
+			if (element.HasAttribute("CustomDraw"))
+				CustomDraw = (CustomDraw)Enum.Parse(typeof(CustomDraw), element.GetAttribute("CustomDraw"));
 		}
 	}
 
@@ -277,6 +350,8 @@ namespace MindFusion.Diagramming
 			base.Save(element);
 			element.SetAttribute("ControlType", Control.GetType().AssemblyQualifiedName);
 			element.SetAttribute("Text", Control.Text);
+			if (Parent.SaveControl != null)
+				element.SetAttribute("ControlData", Convert.ToBase64String(Parent.SaveControl(this)));
 		}
 
 		internal override void Load(XmlElement element)
@@ -291,11 +366,12 @@ namespace MindFusion.Diagramming
 		internal override void Save(XmlElement element)
 		{
 			base.Save(element);
-			DiagramItemCollection items = Parent.Items;
+			List<DiagramItem> items = Parent.savedItems;
 			element.SetAttribute("Origin", items.IndexOf(Origin).ToString());
 			element.SetAttribute("Destination", items.IndexOf(Destination).ToString());
 			element.SetAttribute("Style", Style.ToString());
 			element.SetAttribute("HeadShape", HeadShape.ToString());
+			element.SetAttribute("Text", Text);
 			element.SetAttribute("Pen", Xml.Format(Pen));
 			if (Brush != null && Brush.Format() != null)
 				element.SetAttribute("Brush", Brush.Format());
@@ -307,6 +383,7 @@ namespace MindFusion.Diagramming
 			base.Load(element);
 			Style = (LinkStyle)Enum.Parse(typeof(LinkStyle), element.GetAttribute("Style"));
 			HeadShape = (ArrowHead)Enum.Parse(typeof(ArrowHead), element.GetAttribute("HeadShape"));
+			Text = element.GetAttribute("Text");
 			Pen = new MindFusion.Drawing.Pen(element.GetAttribute("Pen"));
 			if (element.HasAttribute("Brush"))
 				Brush = MindFusion.Drawing.Brush.Parse(element.GetAttribute("Brush"));

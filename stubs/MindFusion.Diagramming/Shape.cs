@@ -75,6 +75,13 @@ namespace MindFusion.Diagramming
 			this.fillMode = fillMode;
 		}
 
+		/// <summary>A closed polygon through the given points, x and y in turn, in percent of
+		/// the bounds.</summary>
+		public Shape(byte[] outline)
+			: this("", Polygon(System.Array.ConvertAll(outline, b => (float)b)))
+		{
+		}
+
 		/// <summary>A closed polygon through the given 0..100 points.</summary>
 		private Shape(string id, params float[] points)
 			: this(id, Polygon(points))

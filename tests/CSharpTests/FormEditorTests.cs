@@ -7,6 +7,7 @@ using FormEditor;
 using MindFusion.Diagramming;
 using MindFusion.Diagramming.WinForms;
 using Xunit;
+using Path = System.IO.Path;
 
 public class FormEditorTests : IDisposable
 {

@@ -10,6 +10,7 @@ using MindFusion.Diagramming;
 using MindFusion.Diagramming.WinForms;
 using PdfExporter;
 using Xunit;
+using Path = System.IO.Path;
 
 public class PdfExporterTests : IDisposable
 {

@@ -8,6 +8,7 @@ using MindFusion.Diagramming;
 using MindFusion.Diagramming.WinForms;
 using SWDesigner;
 using Xunit;
+using Path = System.IO.Path;
 
 public class SWDesignerTests : IDisposable
 {
