@@ -204,20 +204,25 @@ namespace MindFusion.Diagramming.WinForms
 		}
 
 		/// <summary>Prints the diagram on the default printer, A4 with half-inch margins as
-		/// the preview shows it; where no printer is installed, the pages go to a preview
-		/// controller and nowhere else.</summary>
+		/// the preview shows it. Where no printer is installed (Mono then refuses to print at
+		/// all) the page is drawn the same way into an image, which goes nowhere.</summary>
 		public void Print()
 		{
+			RectangleF margins = new RectangleF(12.7f, 12.7f, 184.6f, 271.6f);
+			if (PrinterSettings.InstalledPrinters.Count == 0)
+			{
+				using (Bitmap page = new Bitmap(827, 1169))
+				using (Graphics g = Graphics.FromImage(page))
+					PrintPage(g, margins);
+				return;
+			}
 			using (PrintDocument document = new PrintDocument())
 			{
 				document.DocumentName = printOptions.DocumentName;
-				if (PrinterSettings.InstalledPrinters.Count == 0)
-					document.PrintController = new PreviewPrintController();
 				document.PrintPage += (sender, e) =>
 				{
 					e.Graphics.PageUnit = GraphicsUnit.Pixel;
-					PrintPage(e.Graphics, new RectangleF(12.7f, 12.7f, 184.6f, 271.6f));
-					e.HasMorePages = false;
+					PrintPage(e.Graphics, margins);
 				};
 				document.Print();
 			}

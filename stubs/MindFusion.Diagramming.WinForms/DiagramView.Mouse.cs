@@ -161,6 +161,8 @@ namespace MindFusion.Diagramming.WinForms
 				dragNode = selected;
 				drag = Drag.Modify;
 			}
+			else if (dragNode != null && (ModifierKeys & (Keys.Control | Keys.Shift)) != 0)
+				drag = Drag.None;
 			else if (dragNode != null && DrawsLinks)
 				drag = Drag.Link;
 			else if (dragNode != null)
@@ -172,6 +174,38 @@ namespace MindFusion.Diagramming.WinForms
 			}
 			else
 				drag = Drag.Create;
+			if (drag == Drag.Modify)
+				boundsBefore = diagram.Nodes.ToDictionary(n => n, n => n.Bounds);
+			else if (drag == Drag.None && dragNode != null)
+				ClickItem(dragNode, e.Button);
+		}
+
+		/// <summary>Selects the item, or with Ctrl or Shift adds it to the selection or takes it
+		/// out; a click on no item clears the selection and raises Clicked.</summary>
+		private void ClickItem(DiagramItem item, MouseButtons button)
+		{
+			if (item != null && (ModifierKeys & (Keys.Control | Keys.Shift)) != 0)
+				diagram.ToggleSelect(item);
+			else
+				diagram.Select(item);
+			if (item is DiagramNode)
+				diagram.RaiseNodeClicked((DiagramNode)item, button, dragPoint);
+			else if (item == null)
+				diagram.RaiseClicked(button, dragPoint);
+		}
+
+		/// <summary>Records the nodes the drag moved or resized, as one step to undo.</summary>
+		private void RecordModify()
+		{
+			Dictionary<DiagramNode, RectangleF> before = new Dictionary<DiagramNode, RectangleF>(), after = new Dictionary<DiagramNode, RectangleF>();
+			foreach (KeyValuePair<DiagramNode, RectangleF> pair in boundsBefore)
+				if (pair.Key.Parent != null && pair.Key.Bounds != pair.Value)
+				{
+					before[pair.Key] = pair.Value;
+					after[pair.Key] = pair.Key.Bounds;
+				}
+			if (before.Count > 0)
+				diagram.UndoManager.Record(new Commands.ModifyCmd(before, after));
 		}
 
 		protected override void OnMouseMove(MouseEventArgs e)
@@ -215,12 +249,19 @@ namespace MindFusion.Diagramming.WinForms
 			dragPoint = ClientToDoc(e.Location);
 			bool moved = Math.Abs(e.X - dragPixel.X) + Math.Abs(e.Y - dragPixel.Y) > 4;
 			if (done == Drag.Modify && moved)
+			{
+				RecordModify();
 				diagram.RaiseNodeModified(dragNode);
+			}
 			else if (done == Drag.Create && moved && CreatesNodes)
 			{
 				RectangleF r = DragRect();
 				if (Behavior == Behavior.DrawControls)
 					CreateNode(diagram.Factory.CreateControlNode(r, (Control)Activator.CreateInstance(DefaultControlType)));
+				else if (Behavior == Behavior.DrawTables)
+					CreateNode(diagram.Factory.CreateTableNode(r.X, r.Y, r.Width, r.Height));
+				else if (Behavior == Behavior.DrawContainers)
+					CreateNode(diagram.Factory.CreateContainerNode(r.X, r.Y, r.Width, r.Height));
 				else
 					CreateNode(diagram.Factory.CreateShapeNode(r.X, r.Y, r.Width, r.Height));
 			}
@@ -228,20 +269,35 @@ namespace MindFusion.Diagramming.WinForms
 			{
 				DiagramNode target = diagram.GetNodeAt(dragPoint);
 				if (target != null && diagram.CanLink(dragNode, target))
-				{
-					DiagramLink link = diagram.Factory.CreateDiagramLink(dragNode, target);
-					if (diagram.SelectAfterCreate)
-						diagram.Select(link);
-					diagram.RaiseLinkCreated(link);
-				}
+					CreateLink(dragNode, target);
 			}
 			else if (!moved)
-			{
-				diagram.Select(diagram.GetItemAt(dragPoint));
-				if (dragNode != null)
-					diagram.RaiseNodeClicked(dragNode, MouseButtons.Left, dragPoint);
-			}
+				ClickItem(diagram.GetItemAt(dragPoint), MouseButtons.Left);
+			if (diagram.AutoResize != AutoResize.None)
+				diagram.ResizeToFitItems(5, false);
 			Invalidate();
+		}
+
+		/// <summary>Makes the link the user drew unless a LinkCreating handler refuses it; a
+		/// link that starts or ends on a table row is that row's.</summary>
+		private void CreateLink(DiagramNode origin, DiagramNode target)
+		{
+			DiagramLink link = null;
+			diagram.UndoManager.Replay(() => link = diagram.Factory.CreateDiagramLink(origin, target));
+			int row = 0, column = 0;
+			if (origin is TableNode && ((TableNode)origin).CellFromPoint(dragStart, ref row, ref column))
+				link.OriginIndex = row;
+			if (target is TableNode && ((TableNode)target).CellFromPoint(dragPoint, ref row, ref column))
+				link.DestinationIndex = row;
+			if (!diagram.ConfirmLinkCreating(link))
+			{
+				diagram.UndoManager.Replay(() => diagram.Remove(link));
+				return;
+			}
+			diagram.UndoManager.Record(new Commands.ItemCmd(diagram, link, false));
+			if (diagram.SelectAfterCreate)
+				diagram.Select(link);
+			diagram.RaiseLinkCreated(link);
 		}
 
 		/// <summary>Selects a node the user created, if the diagram says so, and tells of it.</summary>
@@ -315,9 +371,15 @@ namespace MindFusion.Diagramming.WinForms
 		protected override void OnMouseDoubleClick(MouseEventArgs e)
 		{
 			base.OnMouseDoubleClick(e);
-			if (diagram != null && AllowInplaceEdit)
+			if (diagram == null)
+				return;
+			PointF point = ClientToDoc(e.Location);
+			DiagramNode clicked = diagram.GetNodeAt(point);
+			if (clicked != null)
+				diagram.RaiseNodeDoubleClicked(clicked, e.Button, point);
+			if (AllowInplaceEdit)
 			{
-				ShapeNode node = diagram.GetNodeAt(ClientToDoc(e.Location)) as ShapeNode;
+				ShapeNode node = clicked as ShapeNode;
 				if (node != null && !node.Locked)
 					BeginEdit(node);
 			}
@@ -327,9 +389,13 @@ namespace MindFusion.Diagramming.WinForms
 		{
 			base.OnKeyDown(e);
 			if (e.KeyCode == Keys.Delete && DelKeyAction == DelKeyAction.DeleteSelectedItems && diagram != null)
+			{
+				Commands.CompositeCmd delete = diagram.UndoManager.StartComposite("Delete");
 				foreach (DiagramItem item in diagram.Items.ToArray())
 					if (item.Selected && item.Parent != null && diagram.ConfirmDelete(item))
 						diagram.Items.Remove(item);
+				delete.Execute();
+			}
 		}
 
 		/// <summary>Shows a text box over the node for editing its text; Enter or leaving the
@@ -397,6 +463,7 @@ namespace MindFusion.Diagramming.WinForms
 		private Point dragPixel;
 		private DiagramNode dragNode;
 		private int dragHandle;
+		private Dictionary<DiagramNode, RectangleF> boundsBefore;
 		private TextBox editBox;
 		private ShapeNode editNode;
 		private List<Control> hosted = new List<Control>();

@@ -78,8 +78,20 @@ namespace MindFusion.Diagramming
 		/// <summary>Draws the shadows and emboss of nodes where EnableShadowEffects and
 		/// EnableEmbossEffects turn them on; without one, shadows are flat.</summary>
 		public IEffectsProvider EffectsProvider { get; set; }
-		public bool EnableShadowEffects { get; set; }
-		public bool EnableEmbossEffects { get; set; }
+
+		public bool EnableShadowEffects
+		{
+			get { return shadowEffects; }
+			set { shadowEffects = value; Repaint(); }
+		}
+
+		public bool EnableEmbossEffects
+		{
+			get { return embossEffects; }
+			set { embossEffects = value; Repaint(); }
+		}
+
+		private bool shadowEffects, embossEffects;
 
 		/// <summary>The stand-in is a trial version and says so.</summary>
 		public bool IsTrialVersion
@@ -235,7 +247,13 @@ namespace MindFusion.Diagramming
 			return true;
 		}
 
-		public bool ShowGrid { get; set; }
+		public bool ShowGrid
+		{
+			get { return showGrid; }
+			set { showGrid = value; Repaint(); }
+		}
+
+		private bool showGrid;
 
 		/// <summary>The shape of the shape nodes created from now on.</summary>
 		public Shape DefaultShape { get; set; } = Shape.FromId("Rectangle");
