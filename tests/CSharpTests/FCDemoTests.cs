@@ -173,6 +173,28 @@ public class FCDemoTests : IDisposable
 	}
 
 	[Fact]
+	public void FlowchartSamplesShowTheirDiagrams()
+	{
+		foreach (string sample in new[] { "Lane diagram", "Hierarchy chart", "Classification chart", "Flowchart" })
+		{
+			Choose(sample);
+			Assert.NotEqual(0, diagram.Links.Count);
+			Assert.StartsWith(sample + ":", Description);
+		}
+		Assert.Equal(CustomDraw.Full, Shape("Start").CustomDraw);
+	}
+
+	[Fact]
+	public void DialogueAndChemistrySamplesTurnOnStyledTextAndChemistryKeepsItsUnit()
+	{
+		Choose("Dialogue chart");
+		Assert.All(diagram.Nodes.OfType<ShapeNode>(), n => Assert.True(n.EnableStyledText));
+		Choose("Chemistry synthesis tree");
+		Assert.All(diagram.Nodes.OfType<ShapeNode>(), n => Assert.True(n.EnableStyledText));
+		Assert.Equal(GraphicsUnit.Point, diagram.MeasureUnit);
+	}
+
+	[Fact]
 	public void ToolbarZoomsDrawsInEachModeAndPushesWhatIsOn()
 	{
 		Press("_toolBarZoomIn");
