@@ -47,19 +47,7 @@ namespace FCDemoNET
 
 		private void OnPictureBtn(object sender, System.EventArgs e)
 		{
-			OpenFileDialog dlg = new OpenFileDialog();
-			dlg.Filter = "Image files|*.bmp;*.gif;*.jpg;*.jpeg;*.png|All files|*.*";
-			if (dlg.ShowDialog(this) != DialogResult.OK)
-				return;
-
-			try
-			{
-				_picture.Image = Image.FromFile(dlg.FileName);
-			}
-			catch (System.Exception)
-			{
-				MessageBox.Show(this, "Failed to load image.");
-			}
+			_picture.Image = PictureControl.ChooseImage(this) ?? _picture.Image;
 		}
 
 		/// <summary>

@@ -57,19 +57,7 @@ namespace FCDemoNET
 
 		private void OnPictureClick(object sender, System.EventArgs e)
 		{
-			OpenFileDialog dlg = new OpenFileDialog();
-			dlg.Filter = "Image files|*.bmp;*.gif;*.jpg;*.jpeg;*.png|All files|*.*";
-			if (dlg.ShowDialog(this) != DialogResult.OK)
-				return;
-
-			try
-			{
-				Image = Image.FromFile(dlg.FileName);
-			}
-			catch (System.Exception)
-			{
-				MessageBox.Show(this, "Failed to load image.");
-			}
+			Image = PictureControl.ChooseImage(this) ?? Image;
 		}
 
 		private void OnAddPageBtn(object sender, System.EventArgs e)

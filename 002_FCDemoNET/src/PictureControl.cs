@@ -45,6 +45,28 @@ namespace FCDemoNET
 			set { _imageAlignment = value; Invalidate(); }
 		}
 
+		/// <summary>
+		/// Lets the user pick an image file; null when the dialog is cancelled or the file is no
+		/// image, which is told to the user.
+		/// </summary>
+		public static Image ChooseImage(IWin32Window owner)
+		{
+			OpenFileDialog dlg = new OpenFileDialog();
+			dlg.Filter = "Image files|*.bmp;*.gif;*.jpg;*.jpeg;*.png|All files|*.*";
+			if (dlg.ShowDialog(owner) != DialogResult.OK)
+				return null;
+
+			try
+			{
+				return Image.FromFile(dlg.FileName);
+			}
+			catch (System.Exception)
+			{
+				MessageBox.Show(owner, "Failed to load image.");
+				return null;
+			}
+		}
+
 		protected override void OnPaint(PaintEventArgs e)
 		{
 			base.OnPaint(e);
