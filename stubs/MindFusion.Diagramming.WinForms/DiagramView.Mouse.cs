@@ -151,6 +151,9 @@ namespace MindFusion.Diagramming.WinForms
 			dragStart = dragPoint = point;
 			dragPixel = e.Location;
 			dragNode = diagram.GetNodeAt(point);
+			// A locked node is ground to draw new items on; a click still reaches it.
+			if (dragNode != null && dragNode.Locked && CreatesNodes)
+				dragNode = null;
 			DiagramNode selected = null;
 			foreach (DiagramNode node in diagram.Nodes)
 				if (node.Selected)
@@ -251,6 +254,7 @@ namespace MindFusion.Diagramming.WinForms
 			if (done == Drag.Modify && moved)
 			{
 				RecordModify();
+				Drop(dragNode);
 				diagram.RaiseNodeModified(dragNode);
 			}
 			else if (done == Drag.Create && moved && CreatesNodes)
@@ -307,6 +311,14 @@ namespace MindFusion.Diagramming.WinForms
 			if (diagram.SelectAfterCreate)
 				diagram.Select(node);
 			diagram.RaiseNodeCreated(node);
+			Drop(node);
+		}
+
+		/// <summary>Tells the containers where the user placed the node.</summary>
+		private void Drop(DiagramNode node)
+		{
+			foreach (ContainerNode container in diagram.Nodes.OfType<ContainerNode>().ToList())
+				container.Drop(node);
 		}
 
 		/// <summary>Places the controls of the diagram's control nodes over their nodes, adding
@@ -321,21 +333,25 @@ namespace MindFusion.Diagramming.WinForms
 					if (controlNode == null)
 						continue;
 					Control control = controlNode.Control;
+					if (control == null)
+						continue;
 					current.Add(control);
 					control.Bounds = DocToClient(node.Bounds);
 					if (!hosted.Contains(control))
 					{
 						hosted.Add(control);
-						Controls.Add(control);
 						control.MouseDown += OnControlMouseDown;
 						control.MouseMove += OnControlMouseMove;
 						control.MouseUp += OnControlMouseUp;
 					}
+					if (control.Parent != this)
+						Controls.Add(control);
 				}
 			foreach (Control control in hosted.Except(current).ToList())
 			{
 				hosted.Remove(control);
-				Controls.Remove(control);
+				if (control.Parent == this)
+					Controls.Remove(control);
 				control.MouseDown -= OnControlMouseDown;
 				control.MouseMove -= OnControlMouseMove;
 				control.MouseUp -= OnControlMouseUp;
@@ -380,8 +396,12 @@ namespace MindFusion.Diagramming.WinForms
 			if (AllowInplaceEdit)
 			{
 				ShapeNode node = clicked as ShapeNode;
+				TableNode table = clicked as TableNode;
+				int row = 0, column = 0;
 				if (node != null && !node.Locked)
 					BeginEdit(node);
+				else if (table != null && table.CellFromPoint(point, ref row, ref column) && diagram.ConfirmCellTextEditing(table, column, row))
+					BeginEdit(table[column, row].Text, table.CellBounds(column, row), text => table[column, row].Text = text);
 			}
 		}
 
@@ -402,9 +422,15 @@ namespace MindFusion.Diagramming.WinForms
 		/// box keeps the text, Escape drops it.</summary>
 		public void BeginEdit(ShapeNode node)
 		{
+			BeginEdit(node.Text, node.Bounds, text => node.Text = text);
+		}
+
+		/// <summary>Edits the text over the bounds; apply takes the accepted text.</summary>
+		private void BeginEdit(string text, RectangleF bounds, Action<string> apply)
+		{
 			EndEdit(false);
-			editNode = node;
-			editBox = new TextBox { Text = node.Text, Bounds = DocToClient(node.Bounds) };
+			editApply = apply;
+			editBox = new TextBox { Text = text, Bounds = DocToClient(bounds) };
 			if (InplaceEditFont != null)
 				editBox.Font = InplaceEditFont;
 			editBox.KeyDown += (sender, e) =>
@@ -429,7 +455,7 @@ namespace MindFusion.Diagramming.WinForms
 				return;
 			editBox = null;
 			if (accept)
-				editNode.Text = box.Text;
+				editApply(box.Text);
 			Controls.Remove(box);
 			box.Dispose();
 			Focus();
@@ -465,7 +491,7 @@ namespace MindFusion.Diagramming.WinForms
 		private int dragHandle;
 		private Dictionary<DiagramNode, RectangleF> boundsBefore;
 		private TextBox editBox;
-		private ShapeNode editNode;
+		private Action<string> editApply;
 		private List<Control> hosted = new List<Control>();
 	}
 }

@@ -62,11 +62,18 @@ namespace MindFusion.Diagramming
 				Parent.Invalidate();
 		}
 
-		/// <summary>Selected items show handles in the view.</summary>
+		/// <summary>Selected items show handles in the view; one selected here becomes the
+		/// active item.</summary>
 		public bool Selected
 		{
 			get { return selected; }
-			set { selected = value; Repaint(); }
+			set
+			{
+				selected = value;
+				if (value && Parent != null)
+					Parent.ActiveItem = this;
+				Repaint();
+			}
 		}
 
 		internal bool selected;

@@ -106,6 +106,7 @@ namespace MindFusion.Diagramming
 				{
 					case "ShapeNode": item = new ShapeNode(this); break;
 					case "TableNode": item = new TableNode(this); break;
+					case "ContainerNode": item = new ContainerNode(this); break;
 					case "ControlNode":
 						Control control = (Control)Activator.CreateInstance(Type.GetType(element.GetAttribute("ControlType"), true));
 						item = new ControlNode(this, control);
@@ -327,6 +328,8 @@ namespace MindFusion.Diagramming
 			element.SetAttribute("Transparent", Transparent.ToString());
 			element.SetAttribute("TextAlignment", TextFormat.Alignment + "," + TextFormat.LineAlignment);
 			element.SetAttribute("CustomDraw", CustomDraw.ToString());
+			if (Image != null)
+				element.SetAttribute("Image", Xml.Serialize(Image));
 		}
 
 		internal override void Load(XmlElement element)
@@ -340,6 +343,8 @@ namespace MindFusion.Diagramming
 			TextFormat.LineAlignment = (StringAlignment)Enum.Parse(typeof(StringAlignment), alignment[1]);
 			if (element.HasAttribute("CustomDraw"))
 				CustomDraw = (CustomDraw)Enum.Parse(typeof(CustomDraw), element.GetAttribute("CustomDraw"));
+			if (element.HasAttribute("Image"))
+				Image = (Image)Xml.Deserialize(element.GetAttribute("Image"));
 		}
 	}
 
@@ -369,6 +374,7 @@ namespace MindFusion.Diagramming
 			List<DiagramItem> items = Parent.savedItems;
 			element.SetAttribute("Origin", items.IndexOf(Origin).ToString());
 			element.SetAttribute("Destination", items.IndexOf(Destination).ToString());
+			element.SetAttribute("Rows", OriginIndex + "," + DestinationIndex);
 			element.SetAttribute("Style", Style.ToString());
 			element.SetAttribute("HeadShape", HeadShape.ToString());
 			element.SetAttribute("Text", Text);
@@ -387,6 +393,12 @@ namespace MindFusion.Diagramming
 			Pen = new MindFusion.Drawing.Pen(element.GetAttribute("Pen"));
 			if (element.HasAttribute("Brush"))
 				Brush = MindFusion.Drawing.Brush.Parse(element.GetAttribute("Brush"));
+			if (element.HasAttribute("Rows"))
+			{
+				float[] rows = Xml.ParseFloats(element.GetAttribute("Rows"));
+				OriginIndex = (int)rows[0];
+				DestinationIndex = (int)rows[1];
+			}
 			float[] v = Xml.ParseFloats(element.GetAttribute("Points"));
 			ControlPoints.Clear();
 			for (int i = 0; i + 1 < v.Length; i += 2)

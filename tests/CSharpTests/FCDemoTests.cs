@@ -11,7 +11,7 @@ using Xunit;
 using Path = System.IO.Path;
 
 /// <summary>The demo's frame: its start, sample tree, toolbar, menus and property grids.</summary>
-public class FCDemoTests : IDisposable
+public partial class FCDemoTests : IDisposable
 {
 	readonly MainForm form;
 	readonly Diagram diagram;

@@ -113,23 +113,29 @@ static class Ui
 		}
 	}
 
-	/// <summary>Runs the action; the newest modal window that opens meanwhile is handed to
-	/// answer, which must close it. It is answered once it has been up for a second: Mono's
-	/// file dialogs hang when answered while they still list their folder.</summary>
-	public static Form AnswerDialog(Action action, Action<Form> answer)
+	/// <summary>Runs the action; each modal window that opens meanwhile is handed in turn to
+	/// the next answer, which must close it; the last one answered is returned. A window is
+	/// answered once it has been up for a second: Mono's file dialogs hang when answered while
+	/// they still list their folder.</summary>
+	public static Form AnswerDialog(Action action, params Action<Form>[] answers)
 	{
 		Form dialog = null;
-		int ticks = 0;
+		int ticks = 0, answered = 0;
+		System.Collections.Generic.List<Form> done = new System.Collections.Generic.List<Form>();
 		Timer timer = new Timer { Interval = 100 };
 		timer.Tick += (s, e) =>
 		{
-			Form open = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Modal && f.Visible);
+			Form open = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Modal && f.Visible && !done.Contains(f));
 			ticks = open != null && open == dialog ? ticks + 1 : 0;
-			dialog = open;
+			if (open != null)
+				dialog = open;
 			if (ticks == 10)
 			{
-				timer.Stop();
-				answer(dialog);
+				ticks = 0;
+				done.Add(dialog);
+				if (++answered == answers.Length)
+					timer.Stop();
+				answers[answered - 1](dialog);
 			}
 		};
 		timer.Start();
