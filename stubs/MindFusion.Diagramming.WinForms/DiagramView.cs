@@ -10,11 +10,13 @@ namespace MindFusion.Diagramming.WinForms
 {
 	public partial class DiagramView : ScrollableControl
 	{
+		/// <summary>The view starts with a diagram of its own until it is given another.</summary>
 		public DiagramView()
 		{
 			DoubleBuffered = true;
 			AutoScroll = true;
 			ResizeRedraw = true;
+			Diagram = new Diagram();
 		}
 
 		public Diagram Diagram
@@ -23,10 +25,16 @@ namespace MindFusion.Diagramming.WinForms
 			set
 			{
 				if (diagram != null)
+				{
 					diagram.Changed -= OnDiagramChanged;
+					diagram.PaintControl = null;
+				}
 				diagram = value;
 				if (diagram != null)
+				{
 					diagram.Changed += OnDiagramChanged;
+					diagram.PaintControl = OnPaintControl;
+				}
 				OnDiagramChanged(this, EventArgs.Empty);
 			}
 		}
