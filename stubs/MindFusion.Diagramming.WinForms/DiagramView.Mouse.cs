@@ -69,7 +69,21 @@ namespace MindFusion.Diagramming.WinForms
 					Math.Abs(pixel.X - p.X) <= HandleSize / 2 + 1 && Math.Abs(pixel.Y - p.Y) <= HandleSize / 2 + 1)
 					return i;
 			}
+			Point turn = RotationHandle(node);
+			if (turn != Point.Empty && Math.Abs(pixel.X - turn.X) <= HandleSize / 2 + 1 && Math.Abs(pixel.Y - turn.Y) <= HandleSize / 2 + 1)
+				return RotateHandle;
 			return !MovesByCenter && r.Contains(pixel) && (node.EnabledHandles & AdjustmentHandles.Move) != 0 ? 8 : -1;
+		}
+
+		private const int RotateHandle = 9;
+
+		/// <summary>The pixel of the handle above a shape node that may be turned, else Point.Empty.</summary>
+		private Point RotationHandle(DiagramNode node)
+		{
+			if (!(node is ShapeNode) || (node.EnabledHandles & AdjustmentHandles.Rotate) == 0)
+				return Point.Empty;
+			Rectangle r = DocToClient(node.Bounds);
+			return new Point(r.X + r.Width / 2, r.Y - 3 * HandleSize);
 		}
 
 		private void DrawInteraction(Graphics g, float scale)
@@ -90,6 +104,12 @@ namespace MindFusion.Diagramming.WinForms
 					}
 					RectangleF r = node.Bounds;
 					g.DrawRectangle(pen, r.X, r.Y, r.Width, r.Height);
+					Point turn = RotationHandle(node);
+					if (turn != Point.Empty)
+					{
+						PointF at = ClientToDoc(turn);
+						g.DrawEllipse(pen, at.X - size / 2, at.Y - size / 2, size, size);
+					}
 					for (int i = 0; i <= Handles.Length; i++)
 					{
 						PointF p = i < Handles.Length ? Handles[i] : new PointF(0.5f, 0.5f);
@@ -145,9 +165,17 @@ namespace MindFusion.Diagramming.WinForms
 				DiagramNode clicked = diagram.GetNodeAt(point);
 				if (clicked != null)
 					diagram.RaiseNodeClicked(clicked, e.Button, point);
+				else if (diagram.GetItemAt(point) == null)
+					diagram.RaiseClicked(e.Button, point);
 				return;
 			}
 			EndEdit(true);
+			DiagramNode expandable = diagram.Nodes.LastOrDefault(n => diagram.Expander(n) != null && diagram.Expander(n).Value.Contains(point));
+			if (expandable != null)
+			{
+				diagram.ToggleExpanded(expandable);
+				return;
+			}
 			dragStart = dragPoint = point;
 			dragPixel = e.Location;
 			dragNode = diagram.GetNodeAt(point);
@@ -217,7 +245,12 @@ namespace MindFusion.Diagramming.WinForms
 			if (drag == Drag.None)
 				return;
 			PointF point = ClientToDoc(e.Location);
-			if (drag == Drag.Modify)
+			if (drag == Drag.Modify && dragHandle == RotateHandle)
+			{
+				RectangleF b = dragNode.Bounds;
+				((ShapeNode)dragNode).Rotate((float)(Math.Atan2(point.Y - b.Y - b.Height / 2, point.X - b.X - b.Width / 2) * 180 / Math.PI + 90));
+			}
+			else if (drag == Drag.Modify)
 				dragNode.Bounds = Modify(dragNode, point.X - dragPoint.X, point.Y - dragPoint.Y);
 			dragPoint = point;
 			Invalidate();

@@ -2,6 +2,7 @@
 // defaults new items take, fits its bounds to them and draws them in diagram units
 // (millimetres) or into an image; the Factory creates items into it.
 using System;
+using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Linq;
@@ -516,11 +517,63 @@ namespace MindFusion.Diagramming
 			return !e.Cancel;
 		}
 
-		internal void RaiseTreeCollapsed(DiagramNode node, bool expanded)
+		/// <summary>Where NodesExpandable shows the button of a node that has outgoing links; null
+		/// for other nodes.</summary>
+		internal RectangleF? Expander(DiagramNode node)
 		{
-			NodeEventHandler handler = expanded ? TreeExpanded : TreeCollapsed;
+			if (!NodesExpandable || !node.Visible || node.OutgoingLinks.Count == 0)
+				return null;
+			RectangleF r = node.Bounds;
+			return new RectangleF(r.Right - ExpanderSize, r.Bottom - ExpanderSize, ExpanderSize, ExpanderSize);
+		}
+
+		private const float ExpanderSize = 3;
+
+		/// <summary>Hides what the node leads to, or shows it again down to the nodes that stay
+		/// collapsed, and raises TreeCollapsed or TreeExpanded.</summary>
+		internal void ToggleExpanded(DiagramNode node)
+		{
+			node.expanded = !node.expanded;
+			Show(node, node.expanded, new HashSet<DiagramNode> { node });
+			Invalidate();
+			NodeEventHandler handler = node.expanded ? TreeExpanded : TreeCollapsed;
 			if (handler != null)
 				handler(this, new NodeEventArgs(node));
+		}
+
+		private static void Show(DiagramNode node, bool show, HashSet<DiagramNode> seen)
+		{
+			foreach (DiagramLink link in node.OutgoingLinks)
+			{
+				link.Visible = show;
+				if (seen.Add(link.Destination))
+				{
+					link.Destination.Visible = show;
+					Show(link.Destination, show && link.Destination.expanded, seen);
+				}
+			}
+		}
+
+		/// <summary>Draws the buttons of expandable nodes: a minus, and a plus when collapsed.</summary>
+		private void DrawExpanders(Canvas canvas)
+		{
+			foreach (DiagramNode node in nodes)
+			{
+				RectangleF? button = Expander(node);
+				if (button == null)
+					continue;
+				RectangleF r = button.Value;
+				canvas.FillRectangle(Color.White, r);
+				canvas.DrawRectangle(Color.Black, r);
+				using (GraphicsPath sign = new GraphicsPath())
+				{
+					sign.AddLine(r.X + 0.6f, r.Y + r.Height / 2, r.Right - 0.6f, r.Y + r.Height / 2);
+					sign.StartFigure();
+					if (!node.expanded)
+						sign.AddLine(r.X + r.Width / 2, r.Y + 0.6f, r.X + r.Width / 2, r.Bottom - 0.6f);
+					canvas.DrawPath(Color.Black, sign);
+				}
+			}
 		}
 
 		/// <summary>Lets the DrawNode handlers draw the node.</summary>
@@ -572,6 +625,7 @@ namespace MindFusion.Diagramming
 			foreach (DiagramItem item in items)
 				if (item.Visible)
 					item.Draw(canvas, options);
+			DrawExpanders(canvas);
 		}
 
 		private const float GridSize = 4;

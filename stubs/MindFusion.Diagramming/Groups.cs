@@ -4,6 +4,7 @@
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Drawing;
+using System.Drawing.Drawing2D;
 using System.Linq;
 using System.Xml;
 
@@ -72,14 +73,22 @@ namespace MindFusion.Diagramming
 			attachments.Add(a);
 		}
 
-		/// <summary>Moves the attached nodes after the main item.</summary>
+		/// <summary>Moves the attached nodes after the main item, turning them about its centre
+		/// when it is turned.</summary>
 		internal void Update()
 		{
+			ShapeNode turned = mainItem as ShapeNode;
 			foreach (Attachment a in attachments)
 			{
-				PointF point = a.Point(mainItem);
-				RectangleF r = a.Node.Bounds;
-				a.Node.Bounds = new RectangleF(point + a.Offset, r.Size);
+				RectangleF r = new RectangleF(a.Point(mainItem) + a.Offset, a.Node.Bounds.Size);
+				if (turned != null && turned.Angle != 0)
+					using (GraphicsPath center = new GraphicsPath())
+					{
+						center.AddLine(r.X + r.Width / 2, r.Y + r.Height / 2, r.X + r.Width / 2, r.Y + r.Height / 2);
+						PointF c = turned.Turned(center).PathPoints[0];
+						r.Location = new PointF(c.X - r.Width / 2, c.Y - r.Height / 2);
+					}
+				a.Node.Bounds = r;
 			}
 		}
 

@@ -197,6 +197,8 @@ namespace MindFusion.Diagramming
 		/// <summary>The links that start or end at this node.</summary>
 		internal List<DiagramLink> links = new List<DiagramLink>();
 
+		/// <summary>Whether what the node leads to is shown, as its expander button says.</summary>
+		internal bool expanded = true;
 		private RectangleF bounds;
 		private NodeConstraints constraints = new NodeConstraints();
 	}
@@ -235,9 +237,33 @@ namespace MindFusion.Diagramming
 		public string ToolTip { get; set; } = "";
 
 		/// <summary>Whether the image and the text turn with the node's rotation; the
-		/// stand-in draws nodes unrotated.</summary>
+		/// stand-in turns the outline only.</summary>
 		public bool RotateImage { get; set; }
 		public bool RotateText { get; set; }
+
+		/// <summary>The angle in degrees the user turned the node by with its rotation handle.</summary>
+		internal float Angle { get; private set; }
+
+		/// <summary>Turns the node about its centre; what is attached to it turns along.</summary>
+		internal void Rotate(float angle)
+		{
+			Angle = angle;
+			if (subordinateGroup != null)
+				subordinateGroup.Update();
+			Repaint();
+		}
+
+		/// <summary>The path turned by the node's angle about its centre.</summary>
+		internal GraphicsPath Turned(GraphicsPath path)
+		{
+			if (Angle != 0)
+				using (Matrix turn = new Matrix())
+				{
+					turn.RotateAt(Angle, new PointF(Bounds.X + Bounds.Width / 2, Bounds.Y + Bounds.Height / 2));
+					path.Transform(turn);
+				}
+			return path;
+		}
 
 		/// <summary>Sizes the node to its image at the image's size in millimetres, keeping
 		/// its top left corner.</summary>
@@ -306,6 +332,8 @@ namespace MindFusion.Diagramming
 		{
 			if (CustomDraw == CustomDraw.Full)
 			{
+				if (options.Shadows && Parent.ShadowsStyle != ShadowsStyle.None)
+					Parent.RaiseDrawNode(canvas, this, true);
 				Parent.RaiseDrawNode(canvas, this, false);
 				return;
 			}
@@ -313,11 +341,11 @@ namespace MindFusion.Diagramming
 				Parent.RaiseDrawNode(canvas, this, true);
 			if (!Transparent)
 			{
-				using (GraphicsPath path = Shape.CreatePath(Bounds))
+				using (GraphicsPath path = Turned(Shape.CreatePath(Bounds)))
 					DrawFrame(canvas, options, path);
 				using (GraphicsPath decorations = Shape.CreateDecorationPath(Bounds))
 					if (decorations != null)
-						canvas.DrawPath(Pen.Color, decorations);
+						canvas.DrawPath(Pen.Color, Turned(decorations));
 			}
 			if (image != null)
 				Diagram.DrawImage(canvas, image, Bounds, ImageAlign);

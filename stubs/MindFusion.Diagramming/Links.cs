@@ -136,7 +136,8 @@ namespace MindFusion.Diagramming
 
 		/// <summary>Routes the link between its end points in horizontal and vertical
 		/// segments, leaving and entering in the directions of the diagram's
-		/// RoutingOptions (Auto takes the longer distance).</summary>
+		/// RoutingOptions (Auto takes the longer distance); where that way crosses other
+		/// nodes, it goes round them.</summary>
 		public void Route()
 		{
 			PointF start = points[0], end = points[points.Count - 1];
@@ -144,23 +145,26 @@ namespace MindFusion.Diagramming
 			bool wide = Math.Abs(end.X - start.X) >= Math.Abs(end.Y - start.Y);
 			bool startHorizontal = options.StartOrientation == Orientation.Auto ? wide : options.StartOrientation == Orientation.Horizontal;
 			bool endHorizontal = options.EndOrientation == Orientation.Auto ? wide : options.EndOrientation == Orientation.Horizontal;
-			points.Clear();
-			points.Add(start);
+			List<PointF> way = new List<PointF> { start };
 			if (startHorizontal && endHorizontal)
 			{
 				float x = (start.X + end.X) / 2;
-				points.Add(new PointF(x, start.Y));
-				points.Add(new PointF(x, end.Y));
+				way.Add(new PointF(x, start.Y));
+				way.Add(new PointF(x, end.Y));
 			}
 			else if (!startHorizontal && !endHorizontal)
 			{
 				float y = (start.Y + end.Y) / 2;
-				points.Add(new PointF(start.X, y));
-				points.Add(new PointF(end.X, y));
+				way.Add(new PointF(start.X, y));
+				way.Add(new PointF(end.X, y));
 			}
 			else
-				points.Add(startHorizontal ? new PointF(end.X, start.Y) : new PointF(start.X, end.Y));
-			points.Add(end);
+				way.Add(startHorizontal ? new PointF(end.X, start.Y) : new PointF(start.X, end.Y));
+			way.Add(end);
+			if (Router.Crosses(this, way))
+				way = Router.Find(this, start, end) ?? way;
+			points.Clear();
+			points.AddRange(way);
 			Repaint();
 			if (subordinateGroup != null)
 				subordinateGroup.Update();

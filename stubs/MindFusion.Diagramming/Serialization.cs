@@ -57,6 +57,9 @@ namespace MindFusion.Diagramming
 			document.AppendChild(root);
 			root.SetAttribute("Bounds", Xml.Format(bounds));
 			root.SetAttribute("MeasureUnit", MeasureUnit.ToString());
+			root.SetAttribute("NodesExpandable", NodesExpandable.ToString());
+			if (BackBrush != null && BackBrush.Format() != null)
+				root.SetAttribute("BackBrush", BackBrush.Format());
 			foreach (DiagramItem item in list)
 			{
 				XmlElement element = document.CreateElement(item.GetType().Name);
@@ -86,6 +89,8 @@ namespace MindFusion.Diagramming
 			Bounds = Xml.ParseRect(root.GetAttribute("Bounds"));
 			if (root.HasAttribute("MeasureUnit"))
 				MeasureUnit = (GraphicsUnit)Enum.Parse(typeof(GraphicsUnit), root.GetAttribute("MeasureUnit"));
+			NodesExpandable = root.GetAttribute("NodesExpandable") == "True";
+			BackBrush = root.HasAttribute("BackBrush") ? MindFusion.Drawing.Brush.Parse(root.GetAttribute("BackBrush")) : new MindFusion.Drawing.SolidBrush(Color.White);
 			ReadItems(root, 0, 0);
 			Dirty = false;
 		}
@@ -375,6 +380,7 @@ namespace MindFusion.Diagramming
 			element.SetAttribute("Origin", items.IndexOf(Origin).ToString());
 			element.SetAttribute("Destination", items.IndexOf(Destination).ToString());
 			element.SetAttribute("Rows", OriginIndex + "," + DestinationIndex);
+			element.SetAttribute("CustomDraw", CustomDraw.ToString());
 			element.SetAttribute("Style", Style.ToString());
 			element.SetAttribute("HeadShape", HeadShape.ToString());
 			element.SetAttribute("Text", Text);
@@ -393,6 +399,8 @@ namespace MindFusion.Diagramming
 			Pen = new MindFusion.Drawing.Pen(element.GetAttribute("Pen"));
 			if (element.HasAttribute("Brush"))
 				Brush = MindFusion.Drawing.Brush.Parse(element.GetAttribute("Brush"));
+			if (element.HasAttribute("CustomDraw"))
+				CustomDraw = (CustomDraw)Enum.Parse(typeof(CustomDraw), element.GetAttribute("CustomDraw"));
 			if (element.HasAttribute("Rows"))
 			{
 				float[] rows = Xml.ParseFloats(element.GetAttribute("Rows"));

@@ -20,7 +20,7 @@ public partial class FCDemoTests : IDisposable
 	/// <summary>The program reads its pages and samples beside its exe, which here is the test
 	/// host's: they are put there for the test, as the build puts them beside FCDemo.exe.</summary>
 	static readonly string[] dataFiles = Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
-		.Where(f => new[] { ".fns", ".htm", ".wmf" }.Contains(Path.GetExtension(f))).ToArray();
+		.Where(f => new[] { ".fns", ".htm", ".wmf" }.Contains(Path.GetExtension(f)) || Path.GetFileName(f) == "People.xml").ToArray();
 
 	static string Beside(string file)
 	{
