@@ -245,6 +245,8 @@ namespace MindFusion.Diagramming
 				element.SetAttribute("Brush", Brush.Format());
 			if (Font != null)
 				element.SetAttribute("Font", new FontConverter().ConvertToInvariantString(Font));
+			if (!ShadowColor.IsEmpty)
+				element.SetAttribute("ShadowColor", ShadowColor.ToArgb().ToString("X8"));
 		}
 
 		internal override void Load(XmlElement element)
@@ -259,6 +261,8 @@ namespace MindFusion.Diagramming
 				Brush = MindFusion.Drawing.Brush.Parse(element.GetAttribute("Brush"));
 			if (element.HasAttribute("Font"))
 				Font = (Font)new FontConverter().ConvertFromInvariantString(element.GetAttribute("Font"));
+			if (element.HasAttribute("ShadowColor"))
+				ShadowColor = Color.FromArgb(int.Parse(element.GetAttribute("ShadowColor"), NumberStyles.HexNumber));
 		}
 	}
 
