@@ -123,9 +123,14 @@ namespace MindFusion.Diagramming.Layout
 			return result;
 		}
 
+		/// <summary>Moves the nodes and the bends of the links between them.</summary>
 		internal static void Offset(IEnumerable<DiagramNode> nodes, float dx, float dy)
 		{
-			foreach (DiagramNode node in nodes)
+			List<DiagramNode> moved = nodes.ToList();
+			foreach (DiagramLink link in Links(moved))
+				for (int i = 1; i < link.ControlPoints.Count - 1; i++)
+					link.ControlPoints[i] = new PointF(link.ControlPoints[i].X + dx, link.ControlPoints[i].Y + dy);
+			foreach (DiagramNode node in moved)
 			{
 				RectangleF r = node.Bounds;
 				node.Bounds = new RectangleF(r.X + dx, r.Y + dy, r.Width, r.Height);

@@ -245,7 +245,10 @@ namespace MindFusion.Diagramming
 			}
 			using (GraphicsPath path = new GraphicsPath())
 			{
-				path.AddLines(points.ToArray());
+				if (Style == LinkStyle.Bezier && points.Count % 3 == 1)
+					path.AddBeziers(points.ToArray());
+				else
+					path.AddLines(points.ToArray());
 				canvas.DrawPath(Pen, path);
 			}
 			if (!string.IsNullOrEmpty(Text))
