@@ -451,14 +451,16 @@ namespace FCDemoNET
         {
             SaveFileDialog dialog = new SaveFileDialog();
             dialog.Filter = "SVG Files|*.svg|All files|*.*||";
-            dialog.ShowDialog(this);
+            if (dialog.ShowDialog(this) == DialogResult.OK)
+                new SvgExporter().Export(_diagram, dialog.FileName);
         }
 
         private void _menuItemExportPDF_Click(object sender, System.EventArgs e)
         {
             SaveFileDialog dialog = new SaveFileDialog();
             dialog.Filter = "PDF Files|*.pdf|All files|*.*||";
-            dialog.ShowDialog(this);
+            if (dialog.ShowDialog(this) == DialogResult.OK)
+                new PdfExporter().Export(_diagram, dialog.FileName);
         }
 
         /// <summary>
@@ -845,14 +847,15 @@ namespace FCDemoNET
                 pars.TreatWarningsAsErrors = false;
 
                 // Referenced by file name, so the MindFusion assemblies must be findable by the
-                // compiler, for example beside the running executable.
-                pars.ReferencedAssemblies.Add("system.dll");
-                pars.ReferencedAssemblies.Add("system.xml.dll");
-                pars.ReferencedAssemblies.Add("system.drawing.dll");
-                pars.ReferencedAssemblies.Add("system.windows.forms.dll");
-                pars.ReferencedAssemblies.Add("mindfusion.common.dll");
-                pars.ReferencedAssemblies.Add("mindfusion.diagramming.dll");
-                pars.ReferencedAssemblies.Add("mindfusion.diagramming.winforms.dll");
+                // compiler, for example beside the running executable. The names keep the files'
+                // case, which a case-sensitive file system needs.
+                pars.ReferencedAssemblies.Add("System.dll");
+                pars.ReferencedAssemblies.Add("System.Xml.dll");
+                pars.ReferencedAssemblies.Add("System.Drawing.dll");
+                pars.ReferencedAssemblies.Add("System.Windows.Forms.dll");
+                pars.ReferencedAssemblies.Add("MindFusion.Common.dll");
+                pars.ReferencedAssemblies.Add("MindFusion.Diagramming.dll");
+                pars.ReferencedAssemblies.Add("MindFusion.Diagramming.WinForms.dll");
 
                 ICodeCompiler comp = provider.CreateCompiler();
                 CompilerResults res = comp.CompileAssemblyFromSource(pars, source);

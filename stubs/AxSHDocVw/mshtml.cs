@@ -2,6 +2,7 @@
 // the members the samples call.
 using System;
 using System.Collections;
+using System.Linq;
 using System.Xml;
 
 namespace mshtml
@@ -120,9 +121,19 @@ namespace mshtml
 			get { return ((XmlElement)node).GetAttribute("id"); }
 		}
 
+		/// <summary>The text of the element, a br element being a line break.</summary>
 		public string innerText
 		{
-			get { return node.InnerText; }
+			get { return Text(node); }
+		}
+
+		private static string Text(XmlNode node)
+		{
+			if (node.LocalName == "br")
+				return "\r\n";
+			if (!node.HasChildNodes)
+				return node.Value;
+			return string.Concat(node.ChildNodes.Cast<XmlNode>().Select(Text));
 		}
 	}
 
