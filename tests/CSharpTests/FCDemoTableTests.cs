@@ -1,5 +1,4 @@
 using System;
-using System.Collections;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
@@ -21,11 +20,6 @@ public partial class FCDemoTests
 	{
 		Point p = Ui.Px(at.X, at.Y);
 		Ui.Call(view, "OnMouseDoubleClick", new MouseEventArgs(MouseButtons.Left, 2, p.X, p.Y, 0));
-	}
-
-	static PointF Mid(RectangleF r)
-	{
-		return new PointF(r.X + r.Width / 2, r.Y + r.Height / 2);
 	}
 
 	/// <summary>The pixel in the middle of the row, at x millimetres into the table.</summary>
