@@ -4,20 +4,26 @@ using System.Drawing.Drawing2D;
 namespace FCDemoNET
 {
 	/// <summary>
-	/// Draws the diagram's shadow effect as a soft shadow that fades towards its edge, and the
+	/// Draws the diagram's shadow effect as a soft shadow that fades out past its edge, and the
 	/// emboss effect as light falling on the top-left of a node and shade on its bottom-right.
 	/// </summary>
 	public class EffectsProvider : MindFusion.Diagramming.IEffectsProvider
 	{
 		public void DrawShadow(Graphics graphics, GraphicsPath outline, Color color)
 		{
-			using (PathGradientBrush brush = new PathGradientBrush(outline))
+			// Full within the outline, fading out across a rim around it.
+			RectangleF bounds = outline.GetBounds();
+			float rim = System.Math.Min(bounds.Width, bounds.Height) / 8;
+			for (int i = 4; i > 0; i--)
 			{
-				brush.CenterColor = color;
-				brush.SurroundColors = new Color[] { Color.FromArgb(0, color) };
-				brush.FocusScales = new PointF(0.7f, 0.7f);
-				graphics.FillPath(brush, outline);
+				using (Pen pen = new Pen(Color.FromArgb(color.A / 5, color), rim * i / 2))
+				{
+					pen.LineJoin = LineJoin.Round;
+					graphics.DrawPath(pen, outline);
+				}
 			}
+			using (SolidBrush brush = new SolidBrush(color))
+				graphics.FillPath(brush, outline);
 		}
 
 		public void DrawEmboss(Graphics graphics, GraphicsPath outline)

@@ -406,8 +406,7 @@ namespace FCDemoNET
             if (_importFileDialog.ShowDialog(this) == DialogResult.OK)
             {
                 _diagram.ClearAll();
-                // The handler is added again on every import, so after N imports DeserializeTag
-                // runs N times for each tag.
+                _diagram.DeserializeTag -= new SerializeTagEventHandler(DeserializeTag);
                 _diagram.DeserializeTag += new SerializeTagEventHandler(DeserializeTag);
                 _diagramView.LoadFromXml(_importFileDialog.FileName);
             }
@@ -429,7 +428,7 @@ namespace FCDemoNET
         {
             if (_exportFileDialog.ShowDialog(this) == DialogResult.OK)
             {
-                // As with import, each export adds another SerializeTag subscription.
+                _diagram.SerializeTag -= new SerializeTagEventHandler(SerializeTag);
                 _diagram.SerializeTag += new SerializeTagEventHandler(SerializeTag);
                 _diagramView.SaveToXml(_exportFileDialog.FileName);
             }

@@ -61,7 +61,8 @@ namespace FCDemoNET
 			}
 
 			ShapeNode shape = node as ShapeNode;
-			_textLabel.Text = shape != null ? shape.Text : "";
+			_textLabel.Text = shape == null ? "" : shape.EnableStyledText ?
+				System.Text.RegularExpressions.Regex.Replace(shape.Text, "<[^>]*>", "") : shape.Text;
 			foreach (DiagramLink link in node.OutgoingLinks)
 			{
 				Button choice = new Button();

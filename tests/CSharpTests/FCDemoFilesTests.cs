@@ -19,11 +19,12 @@ public partial class FCDemoTests
 		diagram.Links[0].Tag = 1.5f;
 		Shape("In stock?").Tag = DateTime.Today;
 		string file = Ui.TempFile(".xml");
+		Ui.AnswerDialog(() => Menu("_menuItemExportXML"), d => Ui.ChooseFile(d, Ui.TempFile(".xml")));
 		Ui.AnswerDialog(() => Menu("_menuItemExportXML"), d => Ui.ChooseFile(d, file));
-		Assert.Contains("System.Int32;42", File.ReadAllText(file));
+		Assert.Contains(">System.Int32;42<", File.ReadAllText(file));
 
-		Menu("_menuItemClear");
-		Ui.AnswerDialog(() => Menu("_menuItemImportXML"), d => Ui.ChooseFile(d, file));
+		for (int i = 0; i < 2; i++)
+			Ui.AnswerDialog(() => Menu("_menuItemImportXML"), d => Ui.ChooseFile(d, file));
 		Assert.Equal(6, diagram.Nodes.Count);
 		Assert.Equal("first", Shape("Start").Tag);
 		Assert.Equal(42, Shape("Read the order").Tag);

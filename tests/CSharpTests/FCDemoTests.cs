@@ -181,7 +181,7 @@ public partial class FCDemoTests : IDisposable
 			Assert.NotEqual(0, diagram.Links.Count);
 			Assert.StartsWith(sample + ":", Description);
 		}
-		Assert.Equal(CustomDraw.Full, Shape("Start").CustomDraw);
+		Assert.Equal(CustomDraw.Full, Shape("Read the order").CustomDraw);
 	}
 
 	[Fact]
@@ -189,14 +189,36 @@ public partial class FCDemoTests : IDisposable
 	{
 		Choose("Dialogue chart");
 		Assert.All(diagram.Nodes.OfType<ShapeNode>(), n => Assert.True(n.EnableStyledText));
+		string tour = null;
+		Ui.AnswerDialog(() => Ui.Field<Button>(form, "_takeATourBtn").PerformClick(), d =>
+		{
+			tour = Ui.Field<Label>(d, "_textLabel").Text;
+			d.Close();
+		});
+		Assert.StartsWith("Welcome\nStart", tour);
 		Choose("Chemistry synthesis tree");
 		Assert.All(diagram.Nodes.OfType<ShapeNode>(), n => Assert.True(n.EnableStyledText));
 		Assert.Equal(GraphicsUnit.Point, diagram.MeasureUnit);
 	}
 
+	/// <summary>The red of the view's pixel the given millimetres right of the node's middle.</summary>
+	int Red(DiagramNode node, float right)
+	{
+		using (Bitmap picture = new Bitmap(view.Width, view.Height))
+		{
+			view.DrawToBitmap(picture, new Rectangle(Point.Empty, view.Size));
+			Point at = Ui.Px(node.Bounds.Right + right, node.Bounds.Y + node.Bounds.Height / 2);
+			return picture.GetPixel(at.X, at.Y).R;
+		}
+	}
+
 	[Fact]
 	public void ToolbarZoomsDrawsInEachModeAndPushesWhatIsOn()
 	{
+		Assert.True(Red(Shape("Read the order"), 0.5f) < 200 && Red(Shape("Read the order"), 1.5f) < 240);
+		Press("_toolBarShadows");
+		Assert.False(diagram.EnableShadowEffects || Pushed("_toolBarShadows"));
+		Assert.True(Red(Shape("Read the order"), 0.5f) < 200 && Red(Shape("Read the order"), 1.5f) == 255);
 		Press("_toolBarZoomIn");
 		Assert.Equal(125, view.ZoomFactor);
 		Press("_toolBarZoomOut");
@@ -218,8 +240,6 @@ public partial class FCDemoTests : IDisposable
 
 		Press("_toolBarGrid");
 		Assert.True(diagram.ShowGrid && Pushed("_toolBarGrid"));
-		Press("_toolBarShadows");
-		Assert.False(diagram.EnableShadowEffects || Pushed("_toolBarShadows"));
 		Press("_toolBarEmboss");
 		Assert.False(diagram.EnableEmbossEffects || Pushed("_toolBarEmboss"));
 		Press("_toolBarEmboss");
