@@ -579,8 +579,17 @@ namespace MindFusion.Diagramming
 		/// <summary>Lets the DrawNode handlers draw the node.</summary>
 		internal void RaiseDrawNode(Canvas canvas, DiagramNode node, bool shadow)
 		{
-			if (DrawNode != null)
-				canvas.DrawCustom(node.Bounds, g => DrawNode(this, new DrawNodeEventArgs(g, node, node.Bounds, shadow)));
+			if (DrawNode == null)
+				return;
+			// The shadow pass draws at the node's bounds on a Graphics moved by the shadow offset.
+			SizeF offset = shadow ? node.ShadowOffset : SizeF.Empty;
+			RectangleF area = node.Bounds;
+			area.Offset(offset.Width, offset.Height);
+			canvas.DrawCustom(area, g =>
+			{
+				g.TranslateTransform(offset.Width, offset.Height);
+				DrawNode(this, new DrawNodeEventArgs(g, node, node.Bounds, shadow));
+			});
 		}
 
 		internal void RaiseDrawLink(Canvas canvas, DiagramLink link, bool shadow)

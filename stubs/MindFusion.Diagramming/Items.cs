@@ -90,7 +90,13 @@ namespace MindFusion.Diagramming
 
 	public abstract partial class DiagramNode : DiagramItem
 	{
-		public MindFusion.Drawing.Pen Pen { get; set; } = new MindFusion.Drawing.Pen(Color.Black);
+		public MindFusion.Drawing.Pen Pen
+		{
+			get { return pen; }
+			set { pen = value; Repaint(); }
+		}
+
+		private MindFusion.Drawing.Pen pen = new MindFusion.Drawing.Pen(Color.Black);
 
 		public RectangleF Bounds
 		{

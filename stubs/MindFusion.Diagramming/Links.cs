@@ -35,7 +35,13 @@ namespace MindFusion.Diagramming
 		public ArrowHead HeadShape { get; set; }
 
 		/// <summary>Fills the arrowhead.</summary>
-		public MindFusion.Drawing.Brush Brush { get; set; }
+		public MindFusion.Drawing.Brush Brush
+		{
+			get { return brush; }
+			set { brush = value; Repaint(); }
+		}
+
+		private MindFusion.Drawing.Brush brush;
 
 		/// <summary>Lays the link out in alternating horizontal and vertical segments, the
 		/// first along the cascade orientation; three segments bend at the middle.</summary>
@@ -87,7 +93,13 @@ namespace MindFusion.Diagramming
 			Repaint();
 		}
 
-		public MindFusion.Drawing.Pen Pen { get; set; }
+		public MindFusion.Drawing.Pen Pen
+		{
+			get { return pen; }
+			set { pen = value; Repaint(); }
+		}
+
+		private MindFusion.Drawing.Pen pen;
 
 		/// <summary>Outlines the arrowhead.</summary>
 		public MindFusion.Drawing.Pen HeadPen { get; set; }

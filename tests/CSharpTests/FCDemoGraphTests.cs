@@ -149,8 +149,11 @@ public partial class FCDemoTests
 		Assert.Equal(8, diagram.Links.Count(l => l.Pen.Width == 0.5f));
 
 		Select("4");
+		int repaints = 0;
+		view.Invalidated += (s, e) => repaints++;
 		Button("OnFindCycleBtn");
 		Assert.Equal(3, diagram.Links.Count(l => l.Pen.Color == Color.Red));
+		Assert.NotEqual(0, repaints);
 		Select("1");
 		Assert.Equal("Cycle not found!", GetMessage(Ui.AnswerDialog(() => Button("OnFindCycleBtn"), d => d.Close())));
 		Assert.Equal("Found a total of 2 different cycles.", GetMessage(Ui.AnswerDialog(() => Button("OnFindAllCyclesBtn"), d => d.Close())));
@@ -228,6 +231,8 @@ public partial class FCDemoTests
 		Render(drawn);
 		Assert.Equal(new[] { "Additional", "Full", "Full shadow", "ShadowOnly shadow" },
 			drawn.Select(e => ((ShapeNode)e.Node).CustomDraw + (e.Shadow ? " shadow" : "")).Distinct().OrderBy(s => s));
+		ShapeNode rings = diagram.Nodes.Cast<ShapeNode>().First(n => n.CustomDraw == CustomDraw.Full && n.Shape == Shapes.Ellipse);
+		Assert.True(Red(rings, 1.5f) < 128);
 	}
 
 	[Fact]

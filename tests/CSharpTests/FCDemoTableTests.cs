@@ -231,7 +231,7 @@ public partial class FCDemoTests
 		Form failed = Ui.AnswerDialog(() => Ui.Click(view, MouseButtons.Left, RowPx(table, 5, 0)), d => Ui.ChooseFile(d, notImage), d => d.Close());
 		Assert.Equal("Failed to load image.", GetMessage(failed));
 		Assert.Null(table[0, 0].Image);
-		Ui.AnswerDialog(() => Ui.Click(view, MouseButtons.Left, RowPx(table, 5, 0)), d => Ui.ChooseFile(d, image));
+		Ui.AnswerDialog(() => Ui.Click(view, MouseButtons.Left, RowPx(table, 5, 2)), d => Ui.ChooseFile(d, image));
 		Assert.Equal(new Size(4, 4), table[0, 0].Image.Size);
 
 		Form message = Ui.AnswerDialog(() => Ui.Click(view, MouseButtons.Left, RowPx(table, table.Bounds.Width - 5, 1)), d => d.Close());
@@ -239,7 +239,7 @@ public partial class FCDemoTests
 
 		DoubleClick(new PointF(table.Bounds.X + 5, table.Bounds.Y + table.CaptionHeight + 2));
 		Assert.DoesNotContain(view.Controls.Cast<Control>(), c => c is TextBox);
-		DoubleClick(new PointF(table.Bounds.X + 5, table.Bounds.Y + table.CaptionHeight + table.RowHeight * 3.5f));
+		DoubleClick(new PointF(table.Bounds.Right - 2, table.Bounds.Y + table.CaptionHeight + table.RowHeight * 3.5f));
 		view.Controls.OfType<TextBox>().Single().Text = "Notes";
 		view.EndEdit(true);
 		Assert.Equal("Notes", table[0, 3].Text);
