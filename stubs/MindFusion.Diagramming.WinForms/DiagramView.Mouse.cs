@@ -242,6 +242,13 @@ namespace MindFusion.Diagramming.WinForms
 		protected override void OnMouseMove(MouseEventArgs e)
 		{
 			base.OnMouseMove(e);
+			if (ShowToolTips && diagram != null)
+			{
+				ShapeNode over = diagram.GetNodeAt(ClientToDoc(e.Location)) as ShapeNode;
+				string tip = over != null ? over.ToolTip : "";
+				if (toolTip.GetToolTip(this) != tip)
+					toolTip.SetToolTip(this, tip);
+			}
 			if (drag == Drag.None)
 				return;
 			PointF point = ClientToDoc(e.Location);
@@ -370,6 +377,7 @@ namespace MindFusion.Diagramming.WinForms
 						continue;
 					current.Add(control);
 					control.Bounds = DocToClient(node.Bounds);
+					control.Visible = node.Visible;
 					if (!hosted.Contains(control))
 					{
 						hosted.Add(control);
@@ -526,5 +534,6 @@ namespace MindFusion.Diagramming.WinForms
 		private TextBox editBox;
 		private Action<string> editApply;
 		private List<Control> hosted = new List<Control>();
+		private ToolTip toolTip = new ToolTip();
 	}
 }

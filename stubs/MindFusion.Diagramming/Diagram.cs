@@ -303,12 +303,15 @@ namespace MindFusion.Diagramming
 		/// <summary>Takes every item out of the diagram.</summary>
 		public void ClearAll()
 		{
+			bool selected = activeItem != null || items.Any(i => i.selected);
 			UndoManager.Replay(() =>
 			{
 				foreach (DiagramItem item in items.ToArray())
 					Remove(item);
 			});
 			UndoManager.History.Clear();
+			if (selected && SelectionChanged != null)
+				SelectionChanged(this, EventArgs.Empty);
 		}
 
 		internal void RaiseNodeClicked(DiagramNode node, System.Windows.Forms.MouseButtons button, PointF position)

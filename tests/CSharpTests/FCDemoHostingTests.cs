@@ -64,10 +64,11 @@ public partial class FCDemoTests
 		Ui.Call(form, "OnCreateRecordBtn", form, EventArgs.Empty);
 		ControlNode album = (ControlNode)diagram.Nodes.Last();
 		Assert.Equal("Album1", album.Tag);
-		Assert.False(album.Visible);
+		Assert.False(album.Visible || album.Control.Visible);
 		PhotoAlbumRecord created = (PhotoAlbumRecord)((ControlNode)album.MasterGroup.MainItem).Control;
 		Assert.Same(album, created.Host);
 		album.Visible = true;
+		Assert.True(album.Control.Visible);
 		album.Bounds = new RectangleF(40, 60, 40, 30);
 
 		Ui.Drag(view, Center(diagram.FindNode("Main")), Center(album));

@@ -117,6 +117,10 @@ public partial class FCDemoTests
 		Assert.All(distances, d => Assert.Equal(distances[0], d, 2));
 		Assert.All(diagram.Links, l => Assert.Equal(LinkStyle.Bezier, l.Style));
 		Assert.NotEqual(100, view.ZoomFactor);
+		ShapeNode leaf = (ShapeNode)diagram.Nodes[6];
+		Ui.Call(view, "OnMouseMove", new MouseEventArgs(MouseButtons.None, 0, view.DocToClient(Mid(leaf)).X, view.DocToClient(Mid(leaf)).Y, 0));
+		Assert.Equal(leaf.ToolTip, Ui.Field<ToolTip>(view, "toolTip").GetToolTip(view));
+		Assert.NotEmpty(leaf.ToolTip);
 	}
 
 	[Fact]

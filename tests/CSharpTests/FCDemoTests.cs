@@ -404,5 +404,8 @@ public partial class FCDemoTests : IDisposable
 		Assert.Equal(2, grid.SelectedObjects.Length);
 		Ui.Click(view, MouseButtons.Left, Ui.Px(5, 60));
 		Assert.Same(diagram, grid.SelectedObject);
+		Ui.Click(view, MouseButtons.Left, Center(node));
+		Menu("_menuItemClear");
+		Assert.Same(diagram, grid.SelectedObject);
 	}
 }
