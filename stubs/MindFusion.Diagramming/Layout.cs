@@ -138,30 +138,43 @@ namespace MindFusion.Diagramming.Layout
 		}
 
 		/// <summary>Places the arranged graphs from the diagram's top-left corner, inside the
-		/// margins: side by side, one below the other, or in rows about as wide as high.</summary>
+		/// margins: side by side, one below the other, or in the rows of the smallest area.</summary>
 		internal void PlaceComponents(Diagram diagram, List<List<DiagramNode>> components)
 		{
-			float x = diagram.Bounds.X + Margins.Width, y = diagram.Bounds.Y + Margins.Height;
-			float rowWidth = (float)Math.Sqrt(components.Sum(c => { RectangleF b = BoundsOf(c); return b.Width * b.Height; })) * 1.5f;
-			float left = x, rowHeight = 0;
-			foreach (List<DiagramNode> component in components)
-			{
-				RectangleF b = BoundsOf(component);
-				if (MultipleGraphsPlacement == MultipleGraphsPlacement.MinimalArea && x > left && x + b.Width - left > rowWidth)
+			PointF origin = new PointF(diagram.Bounds.X + Margins.Width, diagram.Bounds.Y + Margins.Height);
+			List<RectangleF> bounds = components.Select(c => BoundsOf(c)).ToList();
+			float rowWidth = MultipleGraphsPlacement == MultipleGraphsPlacement.Vertical ? 0 : float.MaxValue;
+			if (MultipleGraphsPlacement == MultipleGraphsPlacement.MinimalArea)
+				rowWidth = Enumerable.Range(1, bounds.Count).Select(k => bounds.Take(k).Sum(b => b.Width) + Margins.Width * (k - 1)).OrderBy(w =>
 				{
-					x = left;
+					List<PointF> p = Place(bounds, origin, w);
+					return Enumerable.Range(0, p.Count).Max(i => p[i].X + bounds[i].Width - origin.X) *
+						Enumerable.Range(0, p.Count).Max(i => p[i].Y + bounds[i].Height - origin.Y);
+				}).FirstOrDefault();
+			List<PointF> places = Place(bounds, origin, rowWidth);
+			for (int i = 0; i < components.Count; i++)
+				Offset(components[i], places[i].X - bounds[i].X, places[i].Y - bounds[i].Y);
+		}
+
+		/// <summary>Where each graph's top-left corner goes in rows no wider than the width;
+		/// a graph that does not fit starts a new row.</summary>
+		private List<PointF> Place(List<RectangleF> bounds, PointF origin, float rowWidth)
+		{
+			List<PointF> places = new List<PointF>();
+			float x = origin.X, y = origin.Y, rowHeight = 0;
+			foreach (RectangleF b in bounds)
+			{
+				if (x > origin.X && x + b.Width - origin.X > rowWidth + 0.01f)
+				{
+					x = origin.X;
 					y += rowHeight + Margins.Height;
 					rowHeight = 0;
 				}
-				Offset(component, x - b.X, y - b.Y);
-				if (MultipleGraphsPlacement == MultipleGraphsPlacement.Vertical)
-					y += b.Height + Margins.Height;
-				else
-				{
-					x += b.Width + Margins.Width;
-					rowHeight = Math.Max(rowHeight, b.Height);
-				}
+				places.Add(new PointF(x, y));
+				x += b.Width + Margins.Width;
+				rowHeight = Math.Max(rowHeight, b.Height);
 			}
+			return places;
 		}
 
 		internal void Report(int current, int total)
@@ -540,8 +553,47 @@ namespace MindFusion.Diagramming.Layout
 				foreach (DiagramLink link in Links(component))
 					link.Reshape(LinkType == LayeredLayoutLinkType.Cascading ? LinkStyle.Cascading : LinkStyle.Polyline,
 						LinkType == LayeredLayoutLinkType.Cascading ? 3 : 1, !vertical, LinksCompactFactor);
+				if (SplitLayers)
+					foreach (DiagramLink link in Links(component))
+						Split(link, layer, layers, vertical);
 			}
 			PlaceComponents(diagram, components);
+		}
+
+		/// <summary>Bends a link that spans several layers once in each layer it crosses, at
+		/// the gap between nodes nearest its straight way.</summary>
+		private void Split(DiagramLink link, Dictionary<DiagramNode, int> layer, List<List<DiagramNode>> layers, bool vertical)
+		{
+			int from = layer[link.Origin], to = layer[link.Destination], step = Math.Sign(to - from);
+			if (Math.Abs(to - from) < 2)
+				return;
+			PointF a = CenterOf(link.Origin), b = CenterOf(link.Destination);
+			List<PointF> points = new List<PointF> { a };
+			for (int i = from + step; i != to; i += step)
+			{
+				float t = (float)(i - from) / (to - from);
+				float across = vertical ? a.X + (b.X - a.X) * t : a.Y + (b.Y - a.Y) * t;
+				foreach (DiagramNode node in layers[i])
+				{
+					float low = (vertical ? node.Bounds.Left : node.Bounds.Top) - NodeDistance / 2;
+					float high = (vertical ? node.Bounds.Right : node.Bounds.Bottom) + NodeDistance / 2;
+					if (across > low && across < high)
+						across = across - low < high - across ? low : high;
+				}
+				PointF middle = CenterOf(layers[i][0]);
+				points.Add(vertical ? new PointF(across, middle.Y) : new PointF(middle.X, across));
+			}
+			points.Add(b);
+			if (link.Style == LinkStyle.Cascading)
+				for (int i = points.Count - 1; i > 0; i--)
+				{
+					PointF p = points[i - 1], q = points[i];
+					float m = vertical ? (p.Y + q.Y) / 2 : (p.X + q.X) / 2;
+					points.InsertRange(i, vertical ? new[] { new PointF(p.X, m), new PointF(q.X, m) } : new[] { new PointF(m, p.Y), new PointF(m, q.Y) });
+				}
+			link.ControlPoints.Clear();
+			link.ControlPoints.AddRange(points);
+			link.UpdateEnds();
 		}
 
 		private float RowExtent(List<DiagramNode> row, bool vertical)

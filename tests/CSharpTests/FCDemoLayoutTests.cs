@@ -28,6 +28,14 @@ public partial class FCDemoTests
 			}
 	}
 
+	void AssertNoLinkCrossesANode()
+	{
+		foreach (DiagramLink link in diagram.Links)
+			foreach (DiagramNode node in diagram.Nodes.Where(n => n != link.Origin && n != link.Destination))
+				for (int i = 1; i < link.ControlPoints.Count; i++)
+					Assert.False(Crosses(link.ControlPoints[i - 1], link.ControlPoints[i], node.Bounds), "a link crosses a node");
+	}
+
 	void SetText(string box, string text)
 	{
 		Ui.Field<TextBox>(form, box).Text = text;
@@ -61,7 +69,7 @@ public partial class FCDemoTests
 		Ui.Field<CheckBox>(form, "_minAreaCheck").Checked = false;
 		Button("OnLayoutBtn");
 		Assert.True(Shape("8").Bounds.Top > Shape("7").Bounds.Bottom, "the second tree below the first");
-		Assert.True(minimal <= area());
+		Assert.True(minimal < area());
 
 		Ui.Field<ComboBox>(form, "_directionCombo").SelectedIndex = 2;
 		Ui.Field<CheckBox>(form, "_keepRootCheck").Checked = true;
@@ -149,6 +157,7 @@ public partial class FCDemoTests
 		foreach (DiagramLink link in diagram.Links)
 			Assert.True(link.Destination.Bounds.Top >= link.Origin.Bounds.Bottom + 8 - 0.01f);
 		AssertNoOverlaps();
+		AssertNoLinkCrossesANode();
 		Assert.True(diagram.Links.Select(l => l.Pen.Color).Distinct().Count() > 1);
 
 		Ui.Field<RadioButton>(form, "_verticalRadio").Checked = false;
@@ -159,6 +168,7 @@ public partial class FCDemoTests
 			Assert.True(link.Destination.Bounds.Left > link.Origin.Bounds.Right);
 			Assert.Equal(LinkStyle.Cascading, link.Style);
 		}
+		AssertNoLinkCrossesANode();
 		AssertProgressShown();
 	}
 

@@ -181,7 +181,7 @@ public partial class FCDemoTests : IDisposable
 			Assert.NotEqual(0, diagram.Links.Count);
 			Assert.StartsWith(sample + ":", Description);
 		}
-		Assert.Equal(CustomDraw.Full, Shape("Read the order").CustomDraw);
+		Assert.Equal(CustomDraw.Full, Shape("Start").CustomDraw);
 	}
 
 	[Fact]
