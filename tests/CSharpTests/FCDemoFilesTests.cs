@@ -78,7 +78,7 @@ public partial class FCDemoTests
 	}
 
 	[Fact]
-	public void ShowCompilesTheCSharpSnippetIntoAFormWithItsDiagramOnceAndReusesIt()
+	public void ShowCompilesTheCSharpAndVisualBasicSnippetsIntoAFormWithItsDiagramOnceAndReusesIt()
 	{
 		Choose("Database relationship diagram");
 		Func<Form, Diagram> shown = d => d.Controls.OfType<DiagramView>().Single().Diagram;
@@ -92,5 +92,14 @@ public partial class FCDemoTests
 		Form second = Ui.AnswerDialog(() => Button("OnShowBtn"), d => d.Close());
 		Assert.Same(first.GetType().Assembly, second.GetType().Assembly);
 		Assert.Single(Ui.Field<SortedList>(form, "_sampleCodeAssemblies").Keys);
+
+		Ui.Field<ComboBox>(form, "_languageCombo").SelectedIndex = 1;
+		string caption = null;
+		Ui.AnswerDialog(() => Button("OnShowBtn"), d =>
+		{
+			caption = shown(d).Nodes.OfType<TableNode>().Single().Caption;
+			d.Close();
+		});
+		Assert.Equal("Customers", caption);
 	}
 }
