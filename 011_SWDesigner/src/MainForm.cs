@@ -302,7 +302,10 @@ namespace SWDesigner
 			CreateProjectDialog dlg = new CreateProjectDialog();
 			if(dlg.ShowDialog(this) == DialogResult.OK)
 			{
-				CloseProject();
+				if(!CloseProject())
+				{
+					return;
+				}
 
 				_project = new Project();
 				// The folder is <exe folder>\Projects\<title without invalid path characters>\
@@ -319,7 +322,10 @@ namespace SWDesigner
 
 			if(_dlgOpen.ShowDialog(this) == DialogResult.OK)
 			{
-				CloseProject();
+				if(!CloseProject())
+				{
+					return;
+				}
 
 				_project = new Project();
 				// Load receives the folder holding the chosen file, with a trailing separator, not

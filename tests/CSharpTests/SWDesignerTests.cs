@@ -166,9 +166,13 @@ public class SWDesignerTests : IDisposable
 		Assert.Equal(new[] { "second", "<item>" }, new[] { table[0, 0].Text, table[0, 1].Text });
 		menu(row1 - table.RowHeight, "Down");
 		Assert.Equal("second", table[0, 1].Text);
+		// Saved, then moved again: the move is a change that Close asks about.
+		Ui.Field<MenuItem>(form, "_menuSave").PerformClick();
+		menu(row1, "Up");
+		Assert.NotNull(Ui.AnswerDialog(Ui.Field<MenuItem>(form, "_menuClose").PerformClick, d => Press(d, "Cancel")));
 		menu(row1, "Delete");
 		Assert.Equal(1, table.RowCount);
-		Assert.Equal("<item>", table[0, 0].Text);
+		Assert.Equal("second", table[0, 0].Text);
 	}
 
 	[Fact]
@@ -251,5 +255,10 @@ public class SWDesignerTests : IDisposable
 		Menu("_menuExit", d => Press(d, "Cancel"));
 		Assert.False(form.IsDisposed);
 		Assert.Single(Root.Nodes);
+
+		// Cancel on New keeps the modified project.
+		object project = Ui.Field<object>(form, "_project");
+		Ui.AnswerDialog(Ui.Field<MenuItem>(form, "_menuNew").PerformClick, Type("Another"), d => Press(d, "Cancel"));
+		Assert.Same(project, Ui.Field<object>(form, "_project"));
 	}
 }
