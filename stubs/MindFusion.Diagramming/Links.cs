@@ -174,7 +174,8 @@ namespace MindFusion.Diagramming
 				way.Add(startHorizontal ? new PointF(end.X, start.Y) : new PointF(start.X, end.Y));
 			way.Add(end);
 			if (Router.Crosses(this, way))
-				way = Router.Find(this, start, end) ?? way;
+				way = Router.Find(this, start, end, options.StartOrientation == Orientation.Auto ? (bool?)null : startHorizontal,
+					options.EndOrientation == Orientation.Auto ? (bool?)null : endHorizontal) ?? way;
 			points.Clear();
 			points.AddRange(way);
 			Repaint();

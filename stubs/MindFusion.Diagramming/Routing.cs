@@ -30,8 +30,9 @@ namespace MindFusion.Diagramming
 		}
 
 		/// <summary>The points of an orthogonal way from start to end around the other nodes,
-		/// or null when there is none.</summary>
-		public static List<PointF> Find(DiagramLink link, PointF start, PointF end)
+		/// or null when there is none; its first and last segments horizontal or vertical as
+		/// given (null leaves them free).</summary>
+		public static List<PointF> Find(DiagramLink link, PointF start, PointF end, bool? startHorizontal, bool? endHorizontal)
 		{
 			RectangleF area = RectangleF.Union(link.Parent.Bounds, RectangleF.FromLTRB(
 				Math.Min(start.X, end.X) - Step, Math.Min(start.Y, end.Y) - Step, Math.Max(start.X, end.X) + Step, Math.Max(start.Y, end.Y) + Step));
@@ -58,6 +59,8 @@ namespace MindFusion.Diagramming
 			SortedSet<Tuple<int, int>> open = new SortedSet<Tuple<int, int>>();
 			for (int d = 0; d < 4; d++)
 			{
+				if (startHorizontal != null && (d % 2 == 0) != startHorizontal)
+					continue;
 				int state = (fromRow * columns + fromColumn) * 4 + d;
 				cost[state] = 0;
 				previous[state] = -1;
@@ -71,7 +74,7 @@ namespace MindFusion.Diagramming
 				int state = first.Item2, cell = state / 4, direction = state % 4;
 				if (first.Item1 > cost[state])
 					continue;
-				if (cell == toRow * columns + toColumn)
+				if (cell == toRow * columns + toColumn && (endHorizontal == null || (direction % 2 == 0) == endHorizontal))
 				{
 					reached = state;
 					break;
@@ -79,7 +82,8 @@ namespace MindFusion.Diagramming
 				for (int d = 0; d < 4; d++)
 				{
 					int c = cell % columns + dx[d], w = cell / columns + dy[d];
-					if (c < 0 || w < 0 || c >= columns || w >= rows || blocked[c, w] || d == (direction + 2) % 4)
+					if (c < 0 || w < 0 || c >= columns || w >= rows || blocked[c, w] || d == (direction + 2) % 4
+						|| previous[state] < 0 && d != direction)
 						continue;
 					int next = (w * columns + c) * 4 + d, step = first.Item1 + 1 + (d == direction ? 0 : BendCost);
 					if (step < cost[next])

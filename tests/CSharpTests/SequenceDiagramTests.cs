@@ -124,6 +124,19 @@ public class SequenceDiagramTests : IDisposable
 		Ui.Drag(view, Ui.Px(66, 70), Ui.Px(66, 120));
 		Assert.Equal(LinkStyle.Cascading, link.Style);
 		Assert.Equal(new[] { new PointF(28, 60), new PointF(44, 60), new PointF(44, 120), new PointF(60, 120) }, Round(link));
+
+		// From a third lifeline back to the first, round b: it still leaves and enters sideways.
+		Ui.Drop(view, ListShape("Object"), Ui.Px(150, 120));
+		Ui.Key(view.Controls.OfType<TextBox>().Single(), Keys.Enter);
+		DropMessage(110, 150);
+		DropMessage(22, 100);
+		Ui.Drag(view, Ui.Px(110, 150), Ui.Px(22, 100));
+		PointF[] way = Round(diagram.Links.Last());
+		Assert.Equal(way[0].Y, way[1].Y);
+		Assert.Equal(way[way.Length - 2].Y, way[way.Length - 1].Y);
+		for (int i = 1; i < way.Length; i++)
+			Assert.False(Math.Max(way[i - 1].X, way[i].X) > 60 && Math.Min(way[i - 1].X, way[i].X) < 72
+				&& Math.Max(way[i - 1].Y, way[i].Y) > 108 && Math.Min(way[i - 1].Y, way[i].Y) < 132, "the way crosses b");
 	}
 
 	[Fact]
