@@ -162,7 +162,7 @@ namespace MindFusion.Diagramming.WinForms
 			g.TranslateTransform(AutoScrollPosition.X, AutoScrollPosition.Y);
 			g.ScaleTransform(scale, scale);
 			g.TranslateTransform(-diagram.Bounds.X, -diagram.Bounds.Y);
-			diagram.Draw(new GdiCanvas(g), new RenderOptions());
+			diagram.Draw(new GdiCanvas(g), new RenderOptions { ControlImages = false });
 
 			DrawInteraction(g, scale);
 		}

@@ -24,11 +24,11 @@ namespace MindFusion.Diagramming
 			set { control = value; Repaint(); }
 		}
 
-		/// <summary>Draws the control's image where the view's PaintControl handler does not
-		/// paint it; views show the live control over the node.</summary>
+		/// <summary>In pictures of the diagram, draws the control's image where the view's
+		/// PaintControl handler does not paint it; on screen, views show the live control.</summary>
 		internal override void Draw(Canvas canvas, RenderOptions options)
 		{
-			if (control != null && (Parent.PaintControl == null || !Parent.PaintControl(canvas, this)))
+			if (options.ControlImages && control != null && (Parent.PaintControl == null || !Parent.PaintControl(canvas, this)))
 			{
 				Size size = control.Size;
 				if (size.Width > 0 && size.Height > 0)

@@ -16,6 +16,10 @@ namespace MindFusion.Diagramming
 		public bool Background = true;
 		public bool Interior = true;
 		public bool Shadows = true;
+
+		/// <summary>Whether control nodes draw a picture of their control; a view shows the
+		/// live control instead.</summary>
+		public bool ControlImages = true;
 	}
 
 	/// <summary>Draws the shadow and emboss effects of nodes for a diagram that turns them on,

@@ -364,6 +364,13 @@ namespace MindFusion.Diagramming
 			base.Save(element);
 			element.SetAttribute("ControlType", Control.GetType().AssemblyQualifiedName);
 			element.SetAttribute("Text", Control.Text);
+			// The control's switches and choices that a designer would write, such as Multiline.
+			XmlElement state = element.OwnerDocument.CreateElement("Control");
+			foreach (System.ComponentModel.PropertyDescriptor property in System.ComponentModel.TypeDescriptor.GetProperties(Control))
+				if (!property.IsReadOnly && property.IsBrowsable && (property.PropertyType == typeof(bool) || property.PropertyType.IsEnum)
+					&& property.ShouldSerializeValue(Control))
+					state.SetAttribute(property.Name, property.Converter.ConvertToInvariantString(property.GetValue(Control)));
+			element.AppendChild(state);
 			if (Parent.SaveControl != null)
 				element.SetAttribute("ControlData", Convert.ToBase64String(Parent.SaveControl(this)));
 		}
@@ -372,6 +379,12 @@ namespace MindFusion.Diagramming
 		{
 			base.Load(element);
 			Control.Text = element.GetAttribute("Text");
+			if (element["Control"] != null)
+				foreach (XmlAttribute attribute in element["Control"].Attributes)
+				{
+					System.ComponentModel.PropertyDescriptor property = System.ComponentModel.TypeDescriptor.GetProperties(Control)[attribute.Name];
+					property.SetValue(Control, property.Converter.ConvertFromInvariantString(attribute.Value));
+				}
 		}
 	}
 

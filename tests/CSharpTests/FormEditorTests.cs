@@ -111,6 +111,16 @@ public class FormEditorTests : IDisposable
 		Assert.Equal(10, nodes[1].Bounds.X, 0);
 		Assert.Equal(30, nodes[1].Bounds.Y, 0);
 		Assert.All(nodes, n => Assert.Same(view, n.Control.Parent));
+		Assert.True(((TextBox)nodes[1].Control).Multiline);
+		Assert.Equal(Ui.Px(60, 50).Y - Ui.Px(10, 30).Y, nodes[1].Control.Height);
+		// A one-line text box leaves the rest of its node bare: no picture of it is drawn there.
+		((TextBox)nodes[1].Control).Multiline = false;
+		using (Bitmap image = new Bitmap(view.Width, view.Height))
+		{
+			view.DrawToBitmap(image, new Rectangle(Point.Empty, view.Size));
+			Point below = Ui.Px(35, 47);
+			Assert.Equal(form.BackColor.ToArgb(), image.GetPixel(below.X, below.Y).ToArgb());
+		}
 	}
 
 	[Fact]
