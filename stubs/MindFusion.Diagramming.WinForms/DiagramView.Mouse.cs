@@ -348,9 +348,9 @@ namespace MindFusion.Diagramming.WinForms
 		private void CreateNode(DiagramNode node)
 		{
 			diagram.RaiseInitializeNode(node);
+			diagram.RaiseNodeCreated(node);
 			if (diagram.SelectAfterCreate)
 				diagram.Select(node);
-			diagram.RaiseNodeCreated(node);
 			Drop(node);
 		}
 

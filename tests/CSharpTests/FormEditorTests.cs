@@ -74,7 +74,11 @@ public class FormEditorTests : IDisposable
 	[Fact]
 	public void DrawingCreatesLiveControlsInitializedByType()
 	{
+		// The property grid gets the new button once it is named.
+		string shown = null;
+		diagram.NodeActivated += (s, e) => shown = shown ?? ((ControlNode)e.Node).Control.Text;
 		DrawOneOfEach();
+		Assert.Equal("Button1", shown);
 		Control[] controls = diagram.Nodes.Cast<ControlNode>().Select(n => n.Control).ToArray();
 		Assert.IsType<Button>(controls[0]);
 		Assert.Equal("Button1", controls[0].Text);
