@@ -247,7 +247,10 @@ namespace MindFusion.Diagramming.WinForms
 				ShapeNode over = diagram.GetNodeAt(ClientToDoc(e.Location)) as ShapeNode;
 				string tip = over != null ? over.ToolTip : "";
 				if (toolTip.GetToolTip(this) != tip)
+				{
+					toolTip.Hide(this);
 					toolTip.SetToolTip(this, tip);
+				}
 			}
 			if (drag == Drag.None)
 				return;
