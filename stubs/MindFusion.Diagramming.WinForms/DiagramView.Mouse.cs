@@ -414,6 +414,8 @@ namespace MindFusion.Diagramming.WinForms
 		{
 			if (ControlMouseAction == ControlMouseAction.SelectNode)
 				OnMouseDown(ToView(sender, e));
+			// The click selects the node; the keys still go to the control.
+			((Control)sender).Focus();
 		}
 
 		private void OnControlMouseMove(object sender, MouseEventArgs e)

@@ -96,6 +96,7 @@ public class FormEditorTests : IDisposable
 		Control textBox = ((ControlNode)diagram.Nodes[1]).Control;
 		Ui.Click(textBox, MouseButtons.Left, new Point(5, 5));
 		Assert.Same(textBox, Ui.Field<PropertyGrid>(form, "props").SelectedObject);
+		Assert.Same(textBox, form.ActiveControl);
 	}
 
 	[Fact]
