@@ -846,8 +846,7 @@ namespace FCDemoNET
                 pars.TreatWarningsAsErrors = false;
 
                 // Referenced by file name, so the MindFusion assemblies must be findable by the
-                // compiler, for example beside the running executable. The names keep the files'
-                // case, which a case-sensitive file system needs.
+                // compiler, for example beside the running executable.
                 pars.ReferencedAssemblies.Add("System.dll");
                 pars.ReferencedAssemblies.Add("System.Xml.dll");
                 pars.ReferencedAssemblies.Add("System.Drawing.dll");

@@ -1,7 +1,7 @@
 namespace FCDemoNET
 {
 	using System;
-
+	
 	public partial class MainForm : System.Windows.Forms.Form
 	{
 		private void InitializeComponent()

@@ -111,8 +111,10 @@ namespace MindFusion.Diagramming
 		/// stand-in draws in millimetres whatever it says.</summary>
 		public GraphicsUnit MeasureUnit { get; set; } = GraphicsUnit.Millimeter;
 
-		/// <summary>Settings the stand-in keeps without acting on them.</summary>
+		/// <summary>Whether nodes with outgoing links show an expander button.</summary>
 		public bool NodesExpandable { get; set; }
+
+		/// <summary>Settings the stand-in keeps without acting on them.</summary>
 		public RestrictToBounds RestrictItemsToBounds { get; set; }
 		public HitTestPriority HitTestPriority { get; set; }
 

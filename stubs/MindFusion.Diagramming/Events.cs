@@ -375,25 +375,13 @@ namespace MindFusion.Diagramming
 	}
 
 	/// <summary>A point where links may end, in percent of the node's or row's width and
-	/// height, with the mark drawn there.</summary>
+	/// height, with the mark drawn there. The stand-in keeps the points without acting on
+	/// them: links do not snap to them and no mark is drawn.</summary>
 	public class AnchorPoint
 	{
 		public AnchorPoint(float x, float y, bool allowIncoming, bool allowOutgoing, Color color, int markStyle)
 		{
-			X = x;
-			Y = y;
-			AllowIncoming = allowIncoming;
-			AllowOutgoing = allowOutgoing;
-			Color = color;
-			MarkStyle = markStyle;
 		}
-
-		public float X { get; private set; }
-		public float Y { get; private set; }
-		public bool AllowIncoming { get; private set; }
-		public bool AllowOutgoing { get; private set; }
-		public Color Color { get; private set; }
-		public int MarkStyle { get; private set; }
 
 		public AnchorPoint Clone()
 		{

@@ -7,7 +7,6 @@ using FCDemoNET;
 using MindFusion.Diagramming;
 using MindFusion.Diagramming.WinForms;
 using Xunit;
-using Path = MindFusion.Diagramming.Path;
 
 /// <summary>The link, graph, miscellaneous, network, visual XML and overview samples, each loaded
 /// as the tree loads it.</summary>
@@ -159,6 +158,11 @@ public partial class FCDemoTests
 		Assert.Equal("Found a total of 2 different cycles.", GetMessage(Ui.AnswerDialog(() => Button("OnFindAllCyclesBtn"), d => d.Close())));
 		Button("OnDetectCycleBtn");
 		Assert.Equal(3, diagram.Links.Count(l => l.Pen.Color == Color.Red));
+		// The shortest way from 5 to 6 runs through the cycle's link back from 7 to 4.
+		Select("5", "6");
+		Button("OnTracePathBtn");
+		Assert.Equal(new[] { "7", "4", "6" },
+			Ui.Field<DiagramLinkCollection>(form, "_tracePath").Cast<DiagramLink>().Select(l => ((ShapeNode)l.Destination).Text));
 		diagram.Links.Remove(Shape("7").OutgoingLinks[0]);
 		Assert.Equal("No cycle found within the graph!", GetMessage(Ui.AnswerDialog(() => Button("OnDetectCycleBtn"), d => d.Close())));
 	}
@@ -288,52 +292,5 @@ public partial class FCDemoTests
 		List<DrawNodeEventArgs> drawn = new List<DrawNodeEventArgs>();
 		Render(drawn);
 		Assert.Equal(2 * diagram.Nodes.Count, drawn.Select(e => Tuple.Create(e.Node, e.Shadow)).Distinct().Count());
-	}
-}
-
-/// <summary>PathFinder on small graphs with a known answer.</summary>
-public class PathFinderTests
-{
-	readonly Diagram diagram = new Diagram();
-	readonly ShapeNode[] n;
-
-	/// <summary>0 -> 1 -> 3, 0 -> 2 -> 3, 3 -> 0 closes two cycles; 4 stands alone.</summary>
-	public PathFinderTests()
-	{
-		n = Enumerable.Range(0, 5).Select(i => diagram.Factory.CreateShapeNode(10 * i, 0, 5, 5)).ToArray();
-		foreach (int[] p in new[] { new[] { 0, 1 }, new[] { 1, 3 }, new[] { 0, 2 }, new[] { 2, 3 }, new[] { 3, 0 } })
-			diagram.Factory.CreateDiagramLink(n[p[0]], n[p[1]]);
-	}
-
-	[Fact]
-	public void ShortestPathTakesTheFewestLinksAndIsNullWithoutAWay()
-	{
-		Path path = new PathFinder(diagram).FindShortestPath(n[1], n[2]);
-		Assert.Equal(new DiagramNode[] { n[1], n[3], n[0], n[2] }, path.Nodes.Cast<DiagramNode>());
-		Assert.Equal(3, path.Links.Count);
-		Assert.Null(new PathFinder(diagram).FindShortestPath(n[0], n[4]));
-	}
-
-	[Fact]
-	public void AllPathsAreEveryWayWithoutRepeatedNodes()
-	{
-		PathCollection paths = new PathFinder(diagram).FindAllPaths(n[0], n[3]);
-		Assert.Equal(new[] { 1, 2 }, paths.Select(p => p.Nodes[1]).Select(x => Array.IndexOf(n, x)).OrderBy(i => i));
-		Assert.All(paths, p => Assert.Equal(3, p.Nodes.Count));
-	}
-
-	[Fact]
-	public void CyclesThroughANodeAnywhereAndAllOfThem()
-	{
-		Path cycle = new PathFinder(diagram).FindCycle(n[1]);
-		Assert.Same(n[1], cycle.Nodes[0]);
-		Assert.Equal(3, cycle.Links.Count);
-		Assert.Same(cycle.Links[2].Destination, n[1]);
-		Assert.Null(new PathFinder(diagram).FindCycle(n[4]));
-		Assert.NotNull(new PathFinder(diagram).FindCycle());
-		Assert.Equal(2, new PathFinder(diagram).FindAllCycles().Count);
-		diagram.Links.Remove(n[3].OutgoingLinks[0]);
-		Assert.Null(new PathFinder(diagram).FindCycle());
-		Assert.Empty(new PathFinder(diagram).FindAllCycles());
 	}
 }

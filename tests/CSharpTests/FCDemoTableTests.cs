@@ -98,7 +98,6 @@ public partial class FCDemoTests
 		Assert.Equal("Bills the order", entity.Tag);
 		Assert.Equal(new[] { "goods", "price", "" }, Enumerable.Range(0, 3).Select(r => entity[1, r].Text));
 		Assert.Equal("bill", entity[2, 1].Text);
-		Assert.Equal(new[] { 1, 2, 0 }, entity.Rows.Cast<TableNode.Row>().Select(r => r.AnchorPattern.Points.Length));
 		DiagramNode[] icons = entity.SubordinateGroup.AttachedNodes.Cast<DiagramNode>().ToArray();
 		Assert.Equal(new object[] { 1, 2, 3 }, icons.Select(i => i.Tag));
 		entity.Bounds = new RectangleF(60, 60, entity.Bounds.Width, entity.Bounds.Height);

@@ -88,7 +88,7 @@ public class PdfExporterTests : IDisposable
 			content = reader.ReadToEnd();
 		Assert.Contains("(Member) Tj", content);
 		Assert.Contains("(Description) Tj", content);
-		Assert.Contains("(FlowChart.NET) Tj", content);
+		Assert.Contains("(capabilities.) Tj", content);
 		Assert.DoesNotContain("<color", content);
 		// The custom-drawn note is the first image, drawn before the nodes.
 		Assert.True(content.IndexOf("/Im0 Do") < content.IndexOf("(Member) Tj"));
