@@ -194,10 +194,12 @@ namespace FCDemoNET
 						g.DrawImage(image, new Rectangle((int)i, (int)j, (int)width, (int)height), 0, 0, image.Width, image.Height, GraphicsUnit.Pixel, ia);
 					}
 
+				ia.Dispose();
 				return;
 			}
 			
 			g.DrawImage(image, new Rectangle((int)(rect.X + x), (int)(rect.Y + y), (int)width, (int)height), 0, 0, image.Width, image.Height, GraphicsUnit.Pixel, ia);
+			ia.Dispose();
 		}
 
 		public static int TransparencyInvisible = 0;

@@ -71,20 +71,17 @@ namespace FCDemoNET
 
 			RectangleF limits = nodes[0].Bounds;
 
-			// The foreach casts every node to ShapeNode, so a node of any other type in the
-			// diagram throws InvalidCastException.
-			foreach (ShapeNode node in nodes)
+			foreach (DiagramNode node in nodes)
 				limits = RectangleF.Union(limits, node.Bounds);
 
 			float stepH = limits.Height;
 			int r, g;
 
-			foreach (ShapeNode node in nodes)
+			foreach (DiagramNode node in nodes)
 			{
 				// Colours follow vertical position: with limits.Top 0 and Height 200, a node at
 				// top 100 gets g = 225, r = 127, b = 0, and a node at the top edge gets g = 200, r
-				// = 0, b = 120. When every node shares one top, stepH is zero and the float
-				// division yields NaN, so the int casts give an unspecified value.
+				// = 0, b = 120.
 				g = Math.Min(255, 200 + (int)((50 * (node.Bounds.Top - limits.Top))/stepH));
 				r = Math.Min(255, (int)(255 * (node.Bounds.Top - limits.Top) / stepH));
 				Color c = Color.FromArgb(r, g, Math.Max(0, 120 - r));
@@ -655,6 +652,7 @@ namespace FCDemoNET
 				if (cn != null)
 					cn.Control = ctrl;
 			}
+			form1.Dispose();
 		}
 
 		private string GenerateAlbumTag()

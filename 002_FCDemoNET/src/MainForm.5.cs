@@ -464,10 +464,9 @@ namespace FCDemoNET
 				e.Graphics.FillPath(aiBackBrush, fillPathBase);
 				aiBackBrush.Dispose();	
 
-				// This reads the origin node's Tag as a boxed float, so it relies on the origin
-				// being set and on nodes created in this step getting Tag = 0f in
-				// diagram_NodeCreated.
-				if(bases < arrow && (float)e.Link.Origin.Tag == 100)
+				// Nodes created in this step get Tag = 0f in diagram_NodeCreated; an origin
+				// without a float Tag gets no closing line.
+				if(bases < arrow && e.Link.Origin != null && e.Link.Origin.Tag is float && (float)e.Link.Origin.Tag == 100)
 				{
 					e.Graphics.DrawLine(linePen, wheelL, wheelR); // closing line from the other side
 				}

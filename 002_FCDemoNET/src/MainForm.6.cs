@@ -77,6 +77,7 @@ namespace FCDemoNET
 						// The layout size limits the wrapped text to 35x50 units before the tip
 						// node is sized from it.
 						SizeF sz = g.MeasureString((string)tn.Tag, e.Node.Font, new SizeF(35, 50));
+						g.Dispose();
 
 							// The node with Tag 2 is reused as the tooltip. It starts fully
 							// transparent, and _ermTimer, with _animSteps reset to 0, fades it in.
@@ -364,9 +365,9 @@ namespace FCDemoNET
 						if (e.Shadow)
 							return;
 
-						// Assumes every node in this step carries a float Tag holding a fill
-						// percentage from 0 to 100. A missing or non-float Tag throws here.
-						float effLevel = (float)e.Node.Tag;
+						// A float Tag holds the fill percentage from 0 to 100; a node without one
+						// is drawn empty.
+						float effLevel = e.Node.Tag is float ? (float)e.Node.Tag : 0;
 
 						SolidBrush sb = new SolidBrush(Color.FromArgb(125, Color.Gray));
 						e.Graphics.FillEllipse(sb, e.Bounds);
@@ -432,6 +433,7 @@ namespace FCDemoNET
 								img.Height,                   
 								GraphicsUnit.Pixel,
 								iAttr);			
+							iAttr.Dispose();
 						}
 					}
 				}

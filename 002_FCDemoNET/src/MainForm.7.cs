@@ -114,7 +114,9 @@ namespace FCDemoNET
                         ClassInfoForm dialog = new ClassInfoForm();
                         dialog.EditedClass = e.Table;
 
-                        if (dialog.ShowDialog() != DialogResult.OK)
+                        DialogResult result = dialog.ShowDialog();
+                        dialog.Dispose();
+                        if (result != DialogResult.OK)
                             break;
 
                         // Counts header rows seen so far. Rows after the first header get icon 0;
@@ -858,9 +860,14 @@ namespace FCDemoNET
                 ICodeCompiler comp = provider.CreateCompiler();
                 CompilerResults res = comp.CompileAssemblyFromSource(pars, source);
 
-                if (res.Errors.Count > 0)
+                if (res.Errors.HasErrors)
                 {
-                    MessageBox.Show(res.Errors[0].ErrorText);
+                    foreach (CompilerError error in res.Errors)
+                        if (!error.IsWarning)
+                        {
+                            MessageBox.Show(error.ErrorText);
+                            break;
+                        }
                     return;
                 }
 

@@ -447,7 +447,7 @@ namespace FCDemoNET
 			if(node.Value == "")
 				return;
 
-			if(xIndent < maxXIndent) maxXIndent = xIndent;
+			if(xIndent > maxXIndent) maxXIndent = xIndent;
 
 			// Nodes are 30 by 5, stacked 8 apart, and each level is indented 25. For example, a
 			// root at (5,5) puts its first child at (30,13) and a grandchild at (55,21).
@@ -585,14 +585,14 @@ namespace FCDemoNET
 			if(e.Object is Group) tag = ((Group)e.Object).Tag;
 			else if (!(e.Object is AnchorPoint)) tag = ((DiagramItem)e.Object).Tag;
 
-			// The format is "type name;ToString()", for example "System.Int32;42". A null tag
-			// produces an empty string.
+			// The format is "type name;value" with the value in the invariant culture, for example
+			// "System.Int32;42" or "System.Single;1.5". A null tag produces an empty string.
 			string s = "";
 			if(tag != null)
 			{
 				s = tag.GetType().ToString();
 				s += ";";
-				s += tag.ToString();
+				s += String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0}", tag);
 			}
 
 			XmlNode t = e.Context.XmlDocument.CreateTextNode(s);

@@ -1,8 +1,10 @@
 using System;
 using System.Collections;
+using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Reflection;
+using System.Threading;
 using System.Windows.Forms;
 using MindFusion.Diagramming;
 using MindFusion.Diagramming.WinForms;
@@ -20,7 +22,17 @@ public partial class FCDemoTests
 		Shape("In stock?").Tag = DateTime.Today;
 		string file = Ui.TempFile(".xml");
 		Ui.AnswerDialog(() => Menu("_menuItemExportXML"), d => Ui.ChooseFile(d, Ui.TempFile(".xml")));
-		Ui.AnswerDialog(() => Menu("_menuItemExportXML"), d => Ui.ChooseFile(d, file));
+		// Written where a comma is the decimal separator, the float reads back all the same.
+		CultureInfo culture = CultureInfo.CurrentCulture;
+		Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+		try
+		{
+			Ui.AnswerDialog(() => Menu("_menuItemExportXML"), d => Ui.ChooseFile(d, file));
+		}
+		finally
+		{
+			Thread.CurrentThread.CurrentCulture = culture;
+		}
 		Assert.Contains(">System.Int32;42<", File.ReadAllText(file));
 
 		for (int i = 0; i < 2; i++)
@@ -80,6 +92,12 @@ public partial class FCDemoTests
 	[Fact]
 	public void ShowCompilesTheCSharpAndVisualBasicSnippetsIntoAFormWithItsDiagramOnceAndReusesIt()
 	{
+		// A snippet that compiles with a warning is shown all the same.
+		string page = Ui.TempFile(".htm");
+		File.WriteAllText(page, "<html><body><p id=\"FlowchartsFlowchart.cs\">int unused = 0;</p></body></html>");
+		Ui.Field<AxSHDocVw.AxWebBrowser>(form, "_sourceCode").Navigate(page + "?FlowchartsFlowchart.cs");
+		Assert.Equal("S.C", Ui.AnswerDialog(() => Button("OnShowBtn"), d => d.Close()).GetType().FullName);
+
 		Choose("Database relationship diagram");
 		Func<Form, Diagram> shown = d => d.Controls.OfType<DiagramView>().Single().Diagram;
 		Form first = Ui.AnswerDialog(() => Button("OnShowBtn"), d =>
@@ -91,7 +109,7 @@ public partial class FCDemoTests
 		Assert.Equal("Database relationship diagram", first.Text);
 		Form second = Ui.AnswerDialog(() => Button("OnShowBtn"), d => d.Close());
 		Assert.Same(first.GetType().Assembly, second.GetType().Assembly);
-		Assert.Single(Ui.Field<SortedList>(form, "_sampleCodeAssemblies").Keys);
+		Assert.Equal(2, Ui.Field<SortedList>(form, "_sampleCodeAssemblies").Count);
 
 		Ui.Field<ComboBox>(form, "_languageCombo").SelectedIndex = 1;
 		string caption = null;

@@ -106,6 +106,11 @@ public partial class FCDemoTests
 		Assert.All(diagram.Links, l => Assert.Equal(100f, l.Tag));
 		Assert.All(diagram.Nodes, n => Assert.Equal(100f, n.Tag));
 		Assert.NotEqual(Color.White, ((MindFusion.Drawing.SolidBrush)diagram.Nodes.Last().Brush).Color);
+
+		// A link whose origin has no float tag is drawn without the closing line, the origin empty.
+		diagram.Links[0].Tag = 50f;
+		diagram.Links[0].Origin.Tag = null;
+		Assert.NotNull(Render());
 	}
 
 	[Fact]

@@ -135,6 +135,8 @@ public partial class FCDemoTests
 	public void SpringLayoutFallsBackOnBadInputSeparatesTheNodesAndColoursThemByHeight()
 	{
 		Choose("Spring layout");
+		// Nodes of any kind are coloured.
+		diagram.Factory.CreateTableNode(0, 0, 20, 20);
 		SetText("_iterationsEdit", "many");
 		SetText("_nodeDistanceEdit", "");
 		Button("OnLayout2Btn");
