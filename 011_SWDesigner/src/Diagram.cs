@@ -51,17 +51,13 @@ namespace SWDesigner
 				switch(reader.Name)
 				{
 					case "Name":
-						// Step onto the text node to take its value, then onto the end tag; an
-						// empty element has no text node, so this skips past it.
-						reader.Read();
-						_name = reader.Value;
-						reader.Read();
+						// Takes the element's text and stops on its end tag; an empty element
+						// gives "" and stays where it is.
+						_name = reader.ReadString();
 						break;
 						
 					case "Image":
-						reader.Read();
-						_diagData = reader.Value;
-						reader.Read();
+						_diagData = reader.ReadString();
 						break;					
 								
 				}

@@ -534,8 +534,8 @@ namespace SWDesigner
 		{
 			string fname = name;
 			int i = -1;
-			// Removes every invalid path character, one per pass; "a|b<c" becomes "abc".
-			while((i = fname.IndexOfAny(Path.InvalidPathChars)) != -1)
+			// Removes every invalid file name character, one per pass; "a|b/c" becomes "abc".
+			while((i = fname.IndexOfAny(Path.GetInvalidFileNameChars())) != -1)
 			{
 				fname = fname.Remove(i, 1);
 			}

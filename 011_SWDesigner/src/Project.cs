@@ -40,6 +40,7 @@ namespace SWDesigner
 			writer.WriteStartDocument(true);
 			writer.WriteStartElement("Project");
 			writer.WriteAttributeString("Version", FileFormatVersion.ToString());
+			writer.WriteAttributeString("Title", _title);
 			
 			// Each diagram writes its own .cdg file while its Id is listed here.
 			SaveDiagrams(writer);
@@ -49,8 +50,7 @@ namespace SWDesigner
 			writer.Close();
 
 			_modified = false;
-			// Returns false even after a successful save.
-			return false;
+			return true;
 		}
 
 		private bool SaveDiagrams(XmlWriter writer)
@@ -89,6 +89,8 @@ namespace SWDesigner
 						switch(reader.Name)
 						{
 							case "Project":
+								if(reader.NodeType == XmlNodeType.Element)
+									_title = reader.GetAttribute("Title");
 								break;
 
 							case "Diagrams":

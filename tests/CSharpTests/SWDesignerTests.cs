@@ -92,8 +92,8 @@ public class SWDesignerTests : IDisposable
 		Assert.False(Ui.Field<MenuItem>(form, "_menuAdd").Enabled);
 		Assert.False(Ui.Field<MenuItem>(form, "_menuSave").Enabled);
 
-		// The character that is invalid in paths here is dropped from the folder name.
-		Menu("_menuNew", Type(title + "\0"));
+		// The characters that are invalid in file names here are dropped from the folder name.
+		Menu("_menuNew", Type(title + "/\0"));
 		Assert.Equal(MainForm.ProjectFolder + title + Path.DirectorySeparatorChar,
 			Ui.Field<string>(Ui.Field<Project>(form, "_project"), "_folder"));
 		idle(this, EventArgs.Empty);
@@ -208,6 +208,8 @@ public class SWDesignerTests : IDisposable
 		table.InsertRow(0);
 		table[0, 0].Text = "Pay()";
 		LinkNoteToTable(window, (ShapeNode)diagram.Nodes[1]);
+		Ui.Field<TreeView>(form, "_tvProject").SelectedNode = Root.Nodes[0];
+		Ui.AnswerDialog(Ui.Field<MenuItem>(form, "_cmenuRename").PerformClick, Type(""));
 		Ui.Field<MenuItem>(form, "_menuSave").PerformClick();
 		Assert.True(File.Exists(MainForm.ProjectFolder + title + "/Project.cdp"));
 		Assert.True(File.Exists(MainForm.ProjectFolder + title + "/Main.cdg"));
@@ -217,10 +219,11 @@ public class SWDesignerTests : IDisposable
 		Ui.Field<OpenFileDialog>(form, "_dlgOpen").FileName = MainForm.ProjectFolder + title + "/Project.cdp";
 		Menu("_menuOpen", d => ((Button)d.AcceptButton).PerformClick());
 		TreeView tree = Ui.Field<TreeView>(form, "_tvProject");
-		tree.SelectedNode = Root.Nodes.Cast<TreeNode>().Single(n => n.Text == "Main");
+		tree.SelectedNode = Root.Nodes.Cast<TreeNode>().Single(n => n.Text == "");
 		Ui.Call(tree, "OnKeyDown", new KeyEventArgs(Keys.Return));
+		Assert.Equal(title, Ui.Field<Project>(form, "_project").Title);
 
-		diagram = Chart(Window("Main"));
+		diagram = Chart(Window(""));
 		table = diagram.Nodes.OfType<TableNode>().Single();
 		Assert.Equal("Interface", table.Caption);
 		Assert.True(table.Font.Italic);
