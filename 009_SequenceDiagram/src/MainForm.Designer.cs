@@ -71,6 +71,7 @@ namespace SequenceDiagram
             this.diagram1.NodeModified += new MindFusion.Diagramming.NodeEventHandler(this.diagram1_NodeModified);
             this.diagram1.DrawBackground += new MindFusion.Diagramming.DiagramEventHandler(this.diagram1_DrawBackground);
             this.diagram1.NodeCreated += new MindFusion.Diagramming.NodeEventHandler(this.diagram1_NodeCreated);
+            this.diagram1.NodeDeleted += new MindFusion.Diagramming.NodeEventHandler(this.diagram1_NodeDeleted);
             // 
             // MainForm
             // 

@@ -217,7 +217,16 @@ namespace SequenceDiagram
                 // Lifelines stop at y=2100. Only objects are in NodeColection, so message boxes
                 // get none.
                 e.Graphics.DrawLine(Line, Node.Bounds.X + Node.Bounds.Width / 2, Node.Bounds.Y + Node.Bounds.Height, Node.Bounds.X + Node.Bounds.Width / 2, 2100);
+
+                Line.Dispose();
             }
+        }
+
+        private void diagram1_NodeDeleted(object sender, NodeEventArgs e)
+        {
+            NodeColection.Remove(e.Node);
+
+            TextColection.Remove(e.Node);
         }
 
         private void diagram1_LinkCreated(object sender, LinkEventArgs e)

@@ -238,6 +238,8 @@ namespace MindFusion.Diagramming
 				step.Execute();
 			if (l != null && LinkDeleted != null)
 				LinkDeleted(this, new LinkEventArgs(l));
+			if (node != null && NodeDeleted != null)
+				NodeDeleted(this, new NodeEventArgs(node));
 		}
 
 		/// <summary>Whether the user may draw a link between the nodes.</summary>
@@ -275,6 +277,7 @@ namespace MindFusion.Diagramming
 		public event NodeEventHandler NodeClicked;
 		public event CellEventHandler CellClicked;
 		public event LinkEventHandler LinkDeleted;
+		public event NodeEventHandler NodeDeleted;
 
 		/// <summary>Raised before the user deletes a node or a link; a handler may refuse.</summary>
 		public event NodeValidationEventHandler NodeDeleting;

@@ -165,5 +165,11 @@ public class SequenceDiagramTests : IDisposable
 		Ui.Key(view, Keys.Delete);
 		Assert.DoesNotContain(message, diagram.Nodes);
 		Assert.Equal(2, diagram.Nodes.Count);
+
+		// A deleted object leaves its slot to the next one dropped.
+		Ui.Click(view, MouseButtons.Right, Ui.Px(66, 20));
+		Ui.Key(view, Keys.Delete);
+		Ui.Drop(view, ListShape("Object"), Ui.Px(150, 120));
+		Assert.Equal(new RectangleF(54, 10, 24, 24), diagram.Nodes.Last().Bounds);
 	}
 }
