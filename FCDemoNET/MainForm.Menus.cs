@@ -384,7 +384,7 @@ namespace FCDemoNET
 
 		#endregion
 
-		#region _
+		#region Diagram events
 
 
 		void diagram_DrawLink(object sender, DrawLinkEventArgs e)
