@@ -193,8 +193,7 @@ namespace FCDemoNET
 		private void OnVesselsTimer(object sender, System.EventArgs e)
 		{
 			// check if the current demo is selected
-			Step currStep = (Step)this._stepsList.SelectedNode.Tag;
-			if (currStep != Step.LinksCustomDraw)
+			if (CurrentStep != Step.LinksCustomDraw)
 				return;
 
 			// vessels wetness
