@@ -109,8 +109,7 @@ Public Class Form1
             ' @@IDENTITY must run on the same connection as the insert, because it reports that
             ' connection's last generated ID.
             Dim cmd As New System.Data.OleDb.OleDbCommand("select @@IDENTITY", Me.dbConn)
-            Dim id As Integer = 0
-            id = CType(cmd.ExecuteScalar, Integer)
+            Dim id As Integer = CType(cmd.ExecuteScalar, Integer)
             ' The generated ID is written back so later FindByID lookups find this row.
             e.Row("ID") = id
         End If
