@@ -46,8 +46,8 @@ namespace SWDesigner
 		private Diagram _diagram;
 		private Font _fntIface;
 		private Font _fntEnum;
-		private TableNode _obj;
-		private int _r;
+		private TableNode _table;
+		private int _row;
 		#endregion 
 
 		#region Constructor/Destructor
@@ -509,52 +509,52 @@ namespace SWDesigner
 
 		private void _menuUp_Click(object sender, System.EventArgs e)
 		{
-			// Row 0 has no row above it, and _r equal to RowCount means no row was hit.
-			if (_r > 0 && _r < _obj.RowCount && _obj.RowCount > 1)
+			// Row 0 has no row above it, and _row equal to RowCount means no row was hit.
+			if (_row > 0 && _row < _table.RowCount && _table.RowCount > 1)
 			{
 				// Only the cell text is swapped, so the row count and node height stay the same.
-				string text = _obj[0, _r - 1].Text;
-				_obj[0, _r - 1].Text = _obj[0, _r].Text;
-				_obj[0, _r].Text = text;
+				string text = _table[0, _row - 1].Text;
+				_table[0, _row - 1].Text = _table[0, _row].Text;
+				_table[0, _row].Text = text;
 			}
 		}
 
 		private void _menuDown_Click(object sender, System.EventArgs e)
 		{
 			// Also false for the RowCount value that stands for a click off every row.
-			if (_r < _obj.RowCount - 1)
+			if (_row < _table.RowCount - 1)
 			{
-				string text = _obj[0, _r + 1].Text;
-				_obj[0, _r + 1].Text = _obj[0, _r].Text;
-				_obj[0, _r].Text = text;
+				string text = _table[0, _row + 1].Text;
+				_table[0, _row + 1].Text = _table[0, _row].Text;
+				_table[0, _row].Text = text;
 			}
 		}
 
 		private void _menuInsert_Click(object sender, System.EventArgs e)
 		{
-			_obj.InsertRow(_r);
-			_obj[0, _r].Text = "<item>";
+			_table.InsertRow(_row);
+			_table[0, _row].Text = "<item>";
 
-			RectangleF rc = _obj.Bounds;
+			RectangleF rc = _table.Bounds;
 			// The box grows by one row height for each inserted row, because new tables start with
 			// no rows and only the move handle is enabled.
-			rc.Height += _obj.RowHeight;
-			_obj.Bounds = rc;
+			rc.Height += _table.RowHeight;
+			_table.Bounds = rc;
 		}
 
 		private void _menuDelete_Click(object sender, System.EventArgs e)
 		{
 			// Skips the RowCount value that stands for a click off every row, so there is always a
 			// row to delete.
-			if (_r >= _obj.RowCount)
+			if (_row >= _table.RowCount)
 				return;
 
-			_obj.DeleteRow(_r);
+			_table.DeleteRow(_row);
 
-			RectangleF rc = _obj.Bounds;
+			RectangleF rc = _table.Bounds;
 			// Shrinks by one row height to mirror the insert.
-			rc.Height -= _obj.RowHeight;
-			_obj.Bounds = rc;
+			rc.Height -= _table.RowHeight;
+			_table.Bounds = rc;
 		}
 
 		private void _btnDelete_Click(object sender, System.EventArgs e)
@@ -652,18 +652,18 @@ namespace SWDesigner
 		private void diagram_NodeClicked(object sender, MindFusion.Diagramming.NodeEventArgs e)
 		{
 			TableNode node = e.Node as TableNode;
-			// Only this button value on a table node opens the row menu; the node and row are kept
-			// in _obj and _r for the menu handlers.
-			if ((int)e.MouseButton == 0x200000 && node != null)
+			// Only a right click on a table node opens the row menu; the node and row are kept
+			// in _table and _row for the menu handlers.
+			if (e.MouseButton == MouseButtons.Right && node != null)
 			{
-				_obj = node;
+				_table = node;
 				int r = 0, c = 0;
 				node.CellFromPoint(e.MousePosition, ref r, ref c);
-				_r = r;
+				_row = r;
 				// A click off every row leaves r negative; it becomes RowCount, so Insert adds at
 				// the end while Delete, Up and Down do nothing.
-				if (_r < 0)
-					_r = _obj.RowCount;
+				if (_row < 0)
+					_row = _table.RowCount;
 				_cmenu.Show(diagramView, diagramView.DocToClient(e.MousePosition));
 			}
 		}
