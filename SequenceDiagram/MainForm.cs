@@ -237,18 +237,14 @@ namespace SequenceDiagram
         /// <summary>
         /// When the two boxes' vertical ranges overlap, the link is a straight horizontal line at
         /// the middle of the overlap. Otherwise it is routed as a cascade between side midpoints.
-        /// MinTop holds the larger top and MaxBottom the smaller bottom. For example, 40-64 against
+        /// OverlapTop holds the larger top and OverlapBottom the smaller bottom. For example, 40-64 against
         /// 50-80 gives 50, 64 and Half=57.
         /// </summary>
         private void ArrangeLinks()
         {
-            float MinRight;
+            float OverlapBottom;
 
-            float MaxBottom;
-
-            float MaxLeft;
-
-            float MinTop;
+            float OverlapTop;
 
             float Half;
 
@@ -261,18 +257,18 @@ namespace SequenceDiagram
                 {
                     if (link.Origin.Bounds.Y > link.Destination.Bounds.Y)
                     {
-                        MinTop = link.Origin.Bounds.Y;
+                        OverlapTop = link.Origin.Bounds.Y;
                     }
                     else
-                        MinTop = link.Destination.Bounds.Y;
+                        OverlapTop = link.Destination.Bounds.Y;
                     if (link.Origin.Bounds.Y + link.Origin.Bounds.Height < link.Destination.Bounds.Y + link.Destination.Bounds.Height)
                     {
-                        MaxBottom = link.Origin.Bounds.Y + link.Origin.Bounds.Height;
+                        OverlapBottom = link.Origin.Bounds.Y + link.Origin.Bounds.Height;
                     }
                     else
-                        MaxBottom = link.Destination.Bounds.Y + link.Destination.Bounds.Height;
+                        OverlapBottom = link.Destination.Bounds.Y + link.Destination.Bounds.Height;
 
-                    if (MaxBottom >= MinTop)
+                    if (OverlapBottom >= OverlapTop)
                     {
                         // One segment means exactly two control points, so indices 0 and 1 are the
                         // only ones.
@@ -282,7 +278,7 @@ namespace SequenceDiagram
 
                         link.Style = LinkStyle.Polyline;
 
-                        Half = MinTop + (MaxBottom - MinTop) / 2;
+                        Half = OverlapTop + (OverlapBottom - OverlapTop) / 2;
 
                         link.ControlPoints[0] = new PointF(link.Origin.Bounds.X + link.Origin.Bounds.Width, Half);
 
@@ -310,18 +306,18 @@ namespace SequenceDiagram
                 {
                     if (link.Origin.Bounds.Y > link.Destination.Bounds.Y)
                     {
-                        MinTop = link.Origin.Bounds.Y;
+                        OverlapTop = link.Origin.Bounds.Y;
                     }
                     else
-                        MinTop = link.Destination.Bounds.Y;
+                        OverlapTop = link.Destination.Bounds.Y;
                     if (link.Origin.Bounds.Y + link.Origin.Bounds.Height < link.Destination.Bounds.Y + link.Destination.Bounds.Height)
                     {
-                        MaxBottom = link.Origin.Bounds.Y + link.Origin.Bounds.Height;
+                        OverlapBottom = link.Origin.Bounds.Y + link.Origin.Bounds.Height;
                     }
                     else
-                        MaxBottom = link.Destination.Bounds.Y + link.Destination.Bounds.Height;
+                        OverlapBottom = link.Destination.Bounds.Y + link.Destination.Bounds.Height;
 
-                    if (MaxBottom >= MinTop)
+                    if (OverlapBottom >= OverlapTop)
                     {
                         link.SegmentCount = 1;
 
@@ -329,7 +325,7 @@ namespace SequenceDiagram
 
                         link.Style = LinkStyle.Polyline;
 
-                        Half = MinTop + (MaxBottom - MinTop) / 2;
+                        Half = OverlapTop + (OverlapBottom - OverlapTop) / 2;
 
                         link.ControlPoints[0] = new PointF(link.Origin.Bounds.X, Half);
 
