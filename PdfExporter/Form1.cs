@@ -100,7 +100,7 @@ namespace PdfExporter
 			this.btnPdfExport.Size = new System.Drawing.Size(128, 23);
 			this.btnPdfExport.TabIndex = 2;
 			this.btnPdfExport.Text = "Export to PDF";
-			this.btnPdfExport.Click += new System.EventHandler(this.button1_Click);
+			this.btnPdfExport.Click += new System.EventHandler(this.btnPdfExport_Click);
 			// 
 			// pbTile
 			// 
@@ -206,7 +206,7 @@ namespace PdfExporter
 			diagram1.Factory.CreateDiagramLink(n5, n6);
 		}
 
-		private void button1_Click(object sender, System.EventArgs e)
+		private void btnPdfExport_Click(object sender, System.EventArgs e)
 		{
 			// One SaveFileDialog serves all three exports, so each handler sets its own extension
 			// and filter first.
