@@ -22,7 +22,7 @@ public class ControlsTests : IDisposable
 		diagram = Ui.Field<Diagram>(form, "diagram");
 		view = Ui.Field<DiagramView>(form, "diagramView");
 		toolbar = Ui.Field<ShapeToolBar>(form, "shapeToolBar1");
-		overview = Ui.Field<OverviewForm>(form, "_form");
+		overview = Ui.Field<OverviewForm>(form, "_overviewForm");
 	}
 
 	public void Dispose()

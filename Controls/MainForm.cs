@@ -28,7 +28,7 @@ namespace Controls
 		private MindFusion.Diagramming.WinForms.DiagramView diagramView;
 		private System.ComponentModel.Container components = null;
 		private MindFusion.Diagramming.Diagram diagram;
-		private OverviewForm _form;
+		private OverviewForm _overviewForm;
 
 		/// <summary>
 		/// Initializes the form and 
@@ -38,13 +38,13 @@ namespace Controls
 		{
 			InitializeComponent();
 
-			_form = new OverviewForm();
+			_overviewForm = new OverviewForm();
 			// The overview must be given the view before it is shown so it has a diagram to draw.
-			_form.SetView (diagramView);
+			_overviewForm.SetView (diagramView);
 			// Owning the overview keeps it above the main window and closes and minimizes it along
 			// with it.
-			_form.Owner = this;
-			_form.Show ();
+			_overviewForm.Owner = this;
+			_overviewForm.Show ();
 		}
 
 		/// <summary>
